@@ -1,0 +1,15 @@
+namespace Wellalor.ApplicationToolkit.My
+{
+	
+	
+	/// <summary>
+	/// MyApplication extends the Microsoft.VisualBasic.ApplicationServices.ApplicationBase class.
+	/// </summary>
+	[global::System.CodeDom.Compiler.GeneratedCodeAttribute("MyTemplate", "11.0.0.0")]
+	[global::System.ComponentModel.EditorBrowsableAttribute(global::System.ComponentModel.EditorBrowsableState.Never)]
+	internal class MyApplication : global::Microsoft.VisualBasic.ApplicationServices.ApplicationBase {
+
+		public MyApplication() {
+		}
+	}
+}

@@ -1,0 +1,341 @@
+Imports Autodesk.Revit.DB
+Imports DevExpress.Utils.Menu
+Imports DevExpress.XtraBars
+Imports DevExpress.XtraEditors
+Imports DevExpress.XtraSpreadsheet
+Imports DevExpress.XtraSpreadsheet.Commands
+Imports DevExpress.XtraSpreadsheet.Menu
+Imports Wellalor.RevitAddin.Tables.Data
+Imports QlmLicenseLib
+
+Namespace Wellalor.RevitAddin.Tables.Dialogs
+
+  Partial Public Class MainForm
+    Inherits DevExpress.XtraBars.Ribbon.RibbonForm
+
+    Dim _doc As Document
+
+    Private Sub bbiColumnInfo_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Dim column As TableColumn = WorksheetUtils.GetSelectedTableColumn(sscMain.ActiveWorksheet)
+      If column Is Nothing Then Return
+      Dim boundAttribute As ObjectAttribute = column.BoundAttribute
+      ' Columns without a bound attribute have no description, so no flyout is shown.
+      If boundAttribute Is Nothing Then Return
+      LabelControl1.Text = boundAttribute.Description
+      FlyoutPanel1.ShowBeakForm()
+    End Sub
+
+    ''' <summary>
+    ''' Picks Revit elements into the selected cells of a bound column. BeginUpdate is only called
+    ''' after the dialog returns OK, so the Finally block must check the lock state rather than
+    ''' always calling EndUpdate.
+    ''' </summary>
+    Private Sub bbiSelectElements_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        Dim column As TableColumn = WorksheetUtils.GetSelectedTableColumn(sscMain.ActiveWorksheet)
+        If column Is Nothing Then Return
+        Dim elements As List(Of Element) = column.GetSelectionDatasource(_doc)
+        ' An empty or missing data source returns before the dialog opens. The dialog's category
+        ' caption comes from the first element only.
+        If elements Is Nothing OrElse elements.Count = 0 Then Return
+        Using dialog As New SimpleElementDialog(elements, ElementUtils.GetCategoryName(elements.First()), True, False, Nothing)
+          If dialog.ShowDialog(Me) = DialogResult.OK Then
+            sscMain.BeginUpdate()
+            Dim ws As DevExpress.Spreadsheet.Worksheet = sscMain.ActiveWorksheet
+            ' Paste-special writes one element per row, starting at the active cell. Row hidden by
+            ' a filter are passed over, so three picked elements fill the next three visible rows
+            ' even if hidden rows lie between them.
+            If dialog.PasteSpecial Then
+              Dim columnIndex As Integer = ws.Selection.LeftColumnIndex
+              Dim rowIndex As Integer = ws.SelectedCell.TopRowIndex
+              For Each elem As Element In dialog.SelectedElements
+                ws(rowIndex, columnIndex).SetValue(ElementFormatter.GetCellValue(elem))
+                rowIndex = GetNextVisibleRowIndex(rowIndex, ws)
+              Next
+            ElseIf column.BoundAttribute.IsMultiValue Then
+              Dim targetColumnIndex As Integer = ws.SelectedCell.LeftColumnIndex
+              Dim targetRowIndex As Integer = ws.Selection.TopRowIndex
+              ws(targetRowIndex, targetColumnIndex).SetValue(ElementUtils.JoinElementNames(dialog.SelectedElements))
+            Else
+              ' Writes the same single element to every selected cell, leaving cells in hidden
+              ' rows unchanged.
+              For Each cell As DevExpress.Spreadsheet.Cell In ws.Selection
+                If ws.Rows(cell.RowIndex).Visible Then
+                  cell.SetValue(ElementFormatter.GetCellValue(dialog.SelectedElement))
+                End If
+              Next
+            End If
+            ' Picking a type through the element-type parameter also copies that type's parameter
+            ' values into the other type-sourced columns of the same rows, keeping those columns
+            ' consistent with the new type.
+            If TypeOf column.BoundAttribute Is InternParameter Then
+              Dim builtinParam As BuiltInParameter = CType(column.BoundAttribute, InternParameter).BuiltinParameter
+              If builtinParam = BuiltInParameter.ELEM_TYPE_PARAM Then
+                For Each otherColumn As TableColumn In column.Table.Columns
+                  ' Hidden columns are deliberately left untouched.
+                  If Not otherColumn.Visible Then
+                  ElseIf otherColumn.BoundAttribute.Source = AttributeSource.TypeElement Then
+                    ' The lookup is by the column's attribute name, so a column whose name matches
+                    ' no parameter on the picked type is passed over.
+                    Dim param As Parameter = dialog.SelectedElement.LookupParameter(otherColumn.BoundAttribute.Name)
+                    If param IsNot Nothing Then
+                      Dim paramValue As String = String.Empty
+                      ' String parameters are read raw. Other storage types use the display
+                      ' string, which includes units and formatting.
+                      If param.StorageType = StorageType.String Then
+                        paramValue = param.AsString()
+                      Else
+                        paramValue = param.AsValueString()
+                      End If
+                      ' An empty value never overwrites a cell, so existing content stays when the
+                      ' type lacks a value.
+                      If Not String.IsNullOrEmpty(paramValue) Then
+                        Dim columnIndex As Integer = otherColumn.GetColumnIndex()
+                        For Each cell As DevExpress.Spreadsheet.Cell In ws.Selection
+                          ' Only visible rows of the original selection are updated, matching the
+                          ' rows written above.
+                          If ws.Rows(cell.RowIndex).Visible Then
+                            ws(cell.RowIndex, columnIndex).SetValue(paramValue)
+                          End If
+                        Next
+                      End If
+                    End If
+                  End If
+                Next
+              End If
+            End If
+          End If
+        End Using
+      Catch ex As Exception
+        ' Errors are reported to the user instead of propagating into the host. Finally still
+        ' releases the update lock.
+        UIUtils.ShowErrorDialog(ex)
+      Finally
+        ' Returns taken inside the Try, and exceptions, both reach this point. The check keeps
+        ' BeginUpdate and EndUpdate balanced when BeginUpdate was never called.
+        If sscMain.IsUpdateLocked Then
+          sscMain.EndUpdate()
+        End If
+      End Try
+    End Sub
+
+    Private Sub bbiCreateSheets_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+
+      Try
+        CreationFactory.CreateSheets(sscMain.ActiveWorksheet)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+
+    End Sub
+
+    Private Sub bbiCreateLevels_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiCreateLevels.ItemClick
+      Try
+        CreationFactory.CreateLevels(sscMain.ActiveWorksheet)
+
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+
+    End Sub
+
+    Private Sub bbiCreateGrids_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        CreationFactory.CreateGrids(sscMain.ActiveWorksheet)
+
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+
+    End Sub
+
+    Private Sub bbiCreateViews_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        CreationFactory.CreateViews(sscMain.ActiveWorksheet)
+
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiAllInstanceElements_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiAllInstanceElements.ItemClick
+      Try
+        SpecialListFactory.CreateSpecialListAllInstanceElements(sscMain, _doc, False)
+
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiAllInstanceElementsOfAllModels_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiAllInstanceElementsOfActiveView.ItemClick
+      Try
+        SpecialListFactory.CreateSpecialListAllInstanceElements(sscMain, _doc, True)
+
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiModelElementsOfAllModels_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        SpecialListFactory.CreateSpecialistModelelements(sscMain, _doc, True)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiModelElements_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        SpecialListFactory.CreateSpecialistModelelements(sscMain, _doc, False)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiAllInstanceElementsOfActiveView_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        SpecialListFactory.CreateSpecialistModelelements(sscMain, _doc, False)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiSLDetailGroupTypes_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiSLDetailGroupTypes.ItemClick
+      Try
+        SpecialListFactory.CreateSpecialListDetailGroupTypes(sscMain)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiSLTextNoteTypes_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        SpecialListFactory.CreateSpecialListTextNoteTypes(sscMain)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiSLViews_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        SpecialListFactory.CreateSpecialistViews(sscMain)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiSLModelGroupInstances_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiSLModelGroupInstances.ItemClick
+      Try
+        SpecialListFactory.CreateSLModelGroupInstances(sscMain)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiSLViewTemplates_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        SpecialListFactory.CreateSpecialistViewTemplates(sscMain)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiSLCADLayers_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        SpecialListFactory.CreateSpecialListCadLayers(sscMain)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+    Private Sub bbiSLFillPatterns_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        SpecialListFactory.CreateSpecialListFillPatterns(sscMain)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+    Private Sub bbiSLFilters_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiSLFilters.ItemClick
+      Try
+        SpecialListFactory.CreateSpecialListViewFilters(sscMain)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+    Private Sub bbiSLLinePatterns_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        SpecialListFactory.CreateSpecialListLinePatterns(sscMain)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+    Private Sub bbiSLMaterials_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiSLMaterials.ItemClick
+      Try
+        SpecialListFactory.CreateSpecialListMaterials(sscMain)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+    Private Sub bbiSharedParameterCategoryMatrix_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        Dim ws As DevExpress.Spreadsheet.Worksheet = sscMain.ActiveWorksheet
+        Dim categories As New List(Of Autodesk.Revit.DB.Category)
+        ' Cancelling the dialog leaves the list empty, which ends the command below without
+        ' writing a report.
+        Using dialog As New CategoriesDialog(_doc.Settings.Categories, True, Nothing)
+          If dialog.ShowDialog(Me) = DialogResult.OK Then
+            categories = dialog.SelectedCategories
+          End If
+        End Using
+        ' No categories, whether cancelled or none chosen, means no report. The active worksheet
+        ' is left unchanged in that case.
+        If categories.Count = 0 Then Return
+        ReportFactory.CreateSharedParameterCategoryMatrixReport(ws, _doc, categories, True)
+
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiCategoriesTable_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        ' The active sheet is cleared before import, so its previous contents are lost even if the
+        ' import then fails.
+        WorksheetUtils.ClearWorksheet(sscMain.ActiveWorksheet)
+        Dim tmpCatCol As New CategoryCollection
+
+        ' The table exposes every attribute the category collection offers as its columns.
+        Dim t As New Table(tmpCatCol.GetAvailableAttributes, tmpCatCol, False)
+        sscMain.ActiveWorksheet.Import(t)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+
+      End Try
+    End Sub
+
+    Private Sub bbiSLGroupTypes_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        ' Shares its factory method with bbiSLModelGroupTypes. Only the final argument differs.
+        SpecialListFactory.CreateSpecialListGroupTypes(sscMain, _doc, False)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiSLIndependentTags_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        SpecialListFactory.CreateSpecialListIndependentTags(sscMain)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiSLModelGroupTypes_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+      Try
+        SpecialListFactory.CreateSpecialListGroupTypes(sscMain, _doc, True)
+      Catch ex As Exception
+        UIUtils.ShowErrorDialog(ex)
+      End Try
+    End Sub
+
+  End Class
+End Namespace

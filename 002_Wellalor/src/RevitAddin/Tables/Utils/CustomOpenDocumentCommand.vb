@@ -1,0 +1,19 @@
+Imports DevExpress.XtraSpreadsheet
+Imports DevExpress.XtraSpreadsheet.Commands
+
+Namespace Wellalor.RevitAddin.Tables.Utils
+    Partial Public Class CustomOpenDocumentCommand
+        Inherits OpenDocumentCommand
+
+        Public Sub New(control As ISpreadsheetControl)
+            MyBase.New(control)
+        End Sub
+
+        ''' <summary>
+        ''' The base open logic is not called; only executeAction runs.
+        ''' </summary>
+        Public Overrides Sub Execute()
+            executeAction.Invoke()
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,18 @@
+using Microsoft.VisualBasic.Devices;
+using System.CodeDom.Compiler;
+using System.ComponentModel;
+using System.Diagnostics;
+
+namespace Wellalor.RevitUtilities.My
+{
+    [EditorBrowsable(EditorBrowsableState.Never)]
+    [GeneratedCode("MyTemplate", "11.0.0.0")]
+    internal class MyComputer : Computer
+    {
+        [EditorBrowsable(EditorBrowsableState.Never)]
+        [DebuggerHidden]
+        public MyComputer()
+        {
+        }
+    }
+}
