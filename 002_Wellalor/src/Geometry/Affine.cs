@@ -47,5 +47,19 @@ namespace Wellalor.Geometry
 			sheary = 0;
 			rot = 0;
 		}
+		
+		/// <summary>
+		/// Splits the matrix into the scale, x shear and rotation (degrees) that Matrix.Scale,
+		/// Shear(shearx, 0) and Rotate, each prepended to the one after it, build back.
+		/// </summary>
+		private void Decompose()
+		{
+			float[] m = _matrix.Elements;
+			scalex = (float)Math.Sqrt(m[0] * m[0] + m[1] * m[1]);
+			scaley = (m[0] * m[3] - m[1] * m[2]) / scalex;
+			shearx = (m[0] * m[2] + m[1] * m[3]) / (scalex * scaley);
+			sheary = 0;
+			rot = (float)(Math.Atan2(m[1], m[0]) * 180 / Math.PI);
+		}
 	}
 }

@@ -143,8 +143,8 @@ namespace Wellalor.Geometry
 
         /// <summary>
         /// Returns 0 as soon as any polygon puts the point on its outline. Otherwise returns 1 when
-        /// some polygon counted toward positive, or when no polygon has a positive RotateDirection
-        /// (an empty boundary included), and -1 otherwise.
+        /// the point lies in more outer polygons than holes, or in no hole of a boundary with no
+        /// outer polygon (an empty boundary included), and -1 otherwise.
         /// </summary>
         public int ContainsPoint(PointXY point)
         {
@@ -170,7 +170,7 @@ namespace Wellalor.Geometry
                 }
                 else if ((polygon.RotateDirection < 0) & (result < 0))
                 {
-                    positive++;
+                    equal++;
                 }
             }
 

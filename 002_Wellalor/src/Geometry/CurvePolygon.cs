@@ -239,11 +239,9 @@ namespace Wellalor.Geometry
                         i += 1;
                         next = _segments[(i + 1) % _segments.Count] as Line;
                     }
-                    if (i <= _segments.Count - 1)
-                    {
-                        result.Add(new Line(curve.StartPoint, _segments[i].EndPoint));
-                        continue;
-                    }
+                    // A run that reaches past the last segment ends with the last one.
+                    result.Add(new Line(curve.StartPoint, _segments[Math.Min(i, _segments.Count - 1)].EndPoint));
+                    continue;
                 }
                 result.Add(curve);
             }

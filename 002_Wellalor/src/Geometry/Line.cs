@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Drawing;
 using System.Drawing.Drawing2D;
 
 namespace Wellalor.Geometry
@@ -40,6 +41,30 @@ namespace Wellalor.Geometry
             _startPoint.Translate(dx, dy);
             _endPoint.Translate(dx, dy);
             _boundingBox.Translate(dx, dy);
+        }
+
+        /// <summary>
+        /// Drawn like the other shapes, about 2 device units wide at any zoom, with the arrow heads
+        /// ShowArrow asks for and, while LabelWithLength is set, the rounded length at the middle.
+        /// </summary>
+        public override void OnPaint(Graphics g)
+        {
+            float scale = g.Transform.Elements[0];
+            using (Pen p = new Pen(_color, 2 / scale))
+            {
+                if (_ShowArrow != ShowArrowMode.None) p.CustomEndCap = new AdjustableArrowCap(4, 4);
+                if (_ShowArrow == ShowArrowMode.BothArrow) p.CustomStartCap = new AdjustableArrowCap(4, 4);
+                g.DrawLine(p, (float)_startPoint.X, (float)_startPoint.Y, (float)_endPoint.X, (float)_endPoint.Y);
+            }
+            if (_labelWithLength)
+            {
+                PointXY m = GetMiddlePoint();
+                using (Font f = new Font(FontFamily.GenericSansSerif, 12 / scale, GraphicsUnit.Pixel))
+                using (Brush b = new SolidBrush(_color))
+                {
+                    g.DrawString(Math.Round(_length, MassPercision).ToString(), f, b, (float)m.X, (float)m.Y);
+                }
+            }
         }
 
         public override PointXY GetMiddlePoint()
@@ -154,7 +179,7 @@ namespace Wellalor.Geometry
             // start, 1 at the end, and outside that range beyond the ends. Distance is measured to
             // the infinite line.
             rel.Parameter = ((_startPoint.Y - pt.Y) * (_startPoint.Y - _endPoint.Y) - (_startPoint.X - pt.X) * (_endPoint.X - _startPoint.X)) / (_length * _length);
-            rel.Distance = Math.Abs((_startPoint.Y - pt.Y) * (_startPoint.X - _endPoint.X)
+            rel.Distance = Math.Abs((_startPoint.Y - pt.Y) * (_endPoint.X - _startPoint.X)
                 - (_startPoint.X - pt.X) * (_endPoint.Y - _startPoint.Y)) / _length;
             return rel;
         }

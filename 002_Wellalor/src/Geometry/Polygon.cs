@@ -211,27 +211,22 @@ namespace Wellalor.Geometry
                 }
                 else if (y1 * y2 == 0)
                 {
-                    // One end touches the x axis. Whether that hit counts is decided from ym, the
-                    // y of the node before this edge, together with yp.
+                    // One end touches the x axis. Right of the point, a node on the axis counts
+                    // once, from the edge that starts at it, when ym, the y of the node before it,
+                    // and y2 lie on opposite sides; an edge lying on the axis counts when ym and
+                    // yp, the y of the node after it, do.
                     double ym = templst[(i - 1 + templst.Count) % templst.Count].Y;
-                    double yp = templst[(i + 1) % templst.Count].Y;
-                    if ((y1 + y2 != 0) & ((y1 == 0 & y2 * ym < 0) | (y2 == 0 & y1 * yp < 0)))
+                    double yp = templst[(i + 2) % templst.Count].Y;
+                    if ((x1 > 0) & (((y1 + y2 != 0) & (y1 == 0 & y2 * ym < 0)) | ((y1 + y2 == 0) & (ym * yp < 0))))
                     {
                         rs += 1;
                     }
-                    else if (!((y1 + y2 == 0) & (ym * yp < 0)))
+                    else if ((y1 == 0 & y2 == 0) & (x1 * x2 <= 0))
                     {
                         // An edge lying on the x axis with ends on both sides of the origin
                         // contains the point.
-                        if ((y1 == 0 & y2 == 0) & (x1 * x2 <= 0))
-                        {
-                            flag = true;
-                            break;
-                        }
-                    }
-                    else
-                    {
-                        rs += 1;
+                        flag = true;
+                        break;
                     }
                 }
             }

@@ -76,6 +76,115 @@ namespace Wellalor.Geometry
         }
 
         /// <summary>
+        /// Point at t of the path length, as on a line: 0 at the start, 1 at the end. Beyond them
+        /// the first or the last piece is extended.
+        /// </summary>
+        public override PointXY Evaluate(double t)
+        {
+            List<Line> pieces = GetPieces();
+            double d = t * _length;
+            int i = 0;
+            while (i < pieces.Count - 1 && d > pieces[i].Length)
+            {
+                d -= pieces[i].Length;
+                i++;
+            }
+            return pieces[i].Evaluate(d / pieces[i].Length);
+        }
+
+        public override PointXY GetMiddlePoint()
+        {
+            return Evaluate(0.5);
+        }
+
+        public override bool IsPointInBuffer(PointXY point, double bufferSize)
+        {
+            return GetPieces().Exists(piece => piece.IsPointInBuffer(point, bufferSize));
+        }
+
+        /// <summary>
+        /// Parallel only when every piece is, which means the chain runs straight.
+        /// </summary>
+        public override bool IsParallel(Curve segment)
+        {
+            return GetPieces().TrueForAll(piece => piece.IsParallel(segment));
+        }
+
+        /// <summary>
+        /// The side of the piece nearest to the point.
+        /// </summary>
+        public override double GetSide(PointXY point)
+        {
+            return GetNearestPiece(point, out double before).GetSide(point);
+        }
+
+        /// <summary>
+        /// Direction, rotation angle and rotation direction use the chord from start to end point,
+        /// as a line reads any other curve.
+        /// </summary>
+        public override PointXY GetDirection()
+        {
+            return _endPoint.Subtract(_startPoint).Normalize();
+        }
+
+        public override double GetRotationAngle(Curve segment)
+        {
+            return new Line(_startPoint, _endPoint).GetRotationAngle(segment);
+        }
+
+        public override int GetRotationDirection(Curve segment)
+        {
+            return new Line(_startPoint, _endPoint).GetRotationDirection(segment);
+        }
+
+        /// <summary>
+        /// Foot point on the nearest piece: Parameter is its share of the path length, so Evaluate
+        /// of it gives the foot point back, and Distance is the distance to it.
+        /// </summary>
+        public override ProjectResult Project(PointXY pt)
+        {
+            Line piece = GetNearestPiece(pt, out double before);
+            double t = Math.Max(0, Math.Min(1, piece.Project(pt).Parameter));
+            ProjectResult rel = new ProjectResult();
+            rel.Parameter = (before + t * piece.Length) / _length;
+            rel.Distance = piece.Evaluate(t).Distance(pt);
+            return rel;
+        }
+
+        /// <summary>
+        /// The straight pieces between consecutive points; a repeated point gives no piece.
+        /// </summary>
+        private List<Line> GetPieces()
+        {
+            List<Line> pieces = new List<Line>();
+            for (int i = 0; i <= _points.Count - 2; i++)
+            {
+                if (_points[i].Distance(_points[i + 1]) > 0) pieces.Add(new Line(_points[i], _points[i + 1]));
+            }
+            return pieces;
+        }
+
+        private Line GetNearestPiece(PointXY pt, out double before)
+        {
+            Line nearest = null;
+            double best = double.MaxValue;
+            double length = 0;
+            before = 0;
+            foreach (Line piece in GetPieces())
+            {
+                double distance = piece.Evaluate(Math.Max(0, Math.Min(1, piece.Project(pt).Parameter))).Distance(pt);
+                if (distance < best)
+                {
+                    best = distance;
+                    nearest = piece;
+                    before = length;
+                }
+                length += piece.Length;
+            }
+            return nearest;
+        }
+
+        /// <summary>
         /// overridden method for display the segment
         /// </summary>
         /// <param name="g">graphic instance</param>

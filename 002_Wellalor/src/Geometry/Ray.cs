@@ -1,6 +1,7 @@
 namespace Wellalor.Geometry
 {
     using System;
+    using System.Drawing;
 
     /// <summary>
     /// class ray
@@ -51,6 +52,21 @@ namespace Wellalor.Geometry
         {
             // Only the start moves, because the direction is a vector.
             _startPoint.Translate(dx, dy);
+        }
+
+        /// <summary>
+        /// A ray has no end, so it is drawn past the far side of the visible area.
+        /// </summary>
+        /// <param name="g">graphic instance</param>
+        public override void OnPaint(Graphics g)
+        {
+            RectangleF r = g.VisibleClipBounds;
+            double reach = Math.Abs(_startPoint.X - r.X) + Math.Abs(_startPoint.Y - r.Y) + r.Width + r.Height;
+            PointXY end = _startPoint.Add(_direction.Multiply(reach / _direction.GetLength()));
+            using (Pen p = new Pen(_color, 2 / g.Transform.Elements[0]))
+            {
+                g.DrawLine(p, (float)_startPoint.X, (float)_startPoint.Y, (float)end.X, (float)end.Y);
+            }
         }
 
         /// <summary>
