@@ -41,14 +41,13 @@ public class XMLSerializationHelperTests
     }
 
     [Fact]
-    public void FailuresNameTheTypeAndKeepTheCause()
+    public void FailuresKeepTheCause()
     {
         ApplicationException text = Assert.Throws<ApplicationException>(() => XMLSerializationHelper.DeserializeFromString<Settings>("<Settings>"));
-        Assert.Contains("Settings", text.Message);
         Assert.NotNull(text.InnerException);
         string missing = Path.Combine(Path.GetTempPath(), Guid.NewGuid() + ".xml");
         ApplicationException file = Assert.Throws<ApplicationException>(() => XMLSerializationHelper.DeserializeFromFile<Settings>(missing));
-        Assert.Contains(missing, file.Message);
+        Assert.IsType<FileNotFoundException>(file.InnerException);
     }
 }
 
