@@ -51,7 +51,7 @@ Public Class RevitEntryInstaller
             CreateRevitAddins(Context.Parameters("Path_Destination"))
             MyBase.Install(stateSaver)
         Catch ex As Exception
-            MessageBox.Show(String.Format(Strings.ERROR_OCCURRED & ex.Message, Strings.FAMILY_DOCTOR), Strings.INSTALL_ERROR, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(String.Format(Strings.ERROR_OCCURRED, Strings.FAMILY_DOCTOR) & ex.Message, Strings.INSTALL_ERROR, MessageBoxButtons.OK, MessageBoxIcon.Error)
             MyBase.Rollback(stateSaver)
         End Try
     End Sub
@@ -67,7 +67,7 @@ Public Class RevitEntryInstaller
             ' called by installer to clean up revit addins folders
             Cleanup()
         Catch ex As Exception
-            MessageBox.Show(String.Format(Strings.UNINSTALL_ERROR_OCCURRED & ex.Message, Strings.FAMILY_DOCTOR), Strings.INSTALL_ERROR, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(String.Format(Strings.UNINSTALL_ERROR_OCCURRED, Strings.FAMILY_DOCTOR) & ex.Message, Strings.INSTALL_ERROR, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

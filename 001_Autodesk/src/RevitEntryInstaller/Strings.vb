@@ -8,12 +8,12 @@ Namespace RevitEntryInstaller
         ''' <summary>
         ''' Text for showing alert in dialog
         ''' </summary>
-        Public Const ERROR_OCCURRED As String = "An error occurred:"
+        Public Const ERROR_OCCURRED As String = "An error occurred in {0}: "
 
         ''' <summary>
         ''' Text for showing alert in dialog when uninstalling
         ''' </summary>
-        Public Const UNINSTALL_ERROR_OCCURRED As String = "An error occurred during uninstall:"
+        Public Const UNINSTALL_ERROR_OCCURRED As String = "An error occurred during uninstall of {0}: "
 
         ''' <summary>
         ''' Text for showing title in dialug

@@ -43,5 +43,13 @@ Namespace Autodesk.RevitAddIns
         Friend Sub New()
         End Sub
 
+        ''' <summary>
+        ''' Creates an application entry with its name, assembly path, id, class and vendor.
+        ''' </summary>
+        Public Sub New(ByVal name As String, ByVal assembly As String, ByVal addInId As Guid, ByVal fullClassName As String, ByVal vendorId As String)
+            MyBase.New(assembly, addInId, fullClassName, vendorId)
+            m_Name = name
+        End Sub
+
     End Class
 End Namespace

@@ -109,5 +109,53 @@ Namespace Autodesk.RevitAddIns
         Friend Const RST2011_64bitRegGUID As String = "{23853368-22DD-4817-904B-DB04ADE9B0C8}"
         Friend Const RME2011_64bitRegGUID As String = "{C31F3560-0007-4955-9F65-75CB47F82DB5}"
         Friend Const RVT2013_64bitRegGUID As String = "{2F816EFF-FACE-4000-AC88-C9AAA4A05E5D}"
+
+        ''' <summary>
+        ''' The names the manifest reader and writer use, joined to the constants above.
+        ''' </summary>
+        Friend Const ROOT_ELEMENT_NAME As String = ROOT_NODE
+        Friend Const ROOT_ELEMENT_NAME_OLD As String = ROOT_NODE_SINGLE
+        Friend Const ADD_IN_ELEMENT_NAME As String = ADDIN_NODE
+        Friend Const TYPE_ATTRIBUTE_NAME As String = TYPE_ATTRIBUTE
+        Friend Const TYPE_ATTRIBUTE_VALUE_RVTADDIN As String = APPLICATION_NODE
+        Friend Const TYPE_ATTRIBUTE_VALUE_RVTCMD As String = COMMAND_NODE
+        Friend Const TYPE_ATTRIBUTE_VALUE_RVTDBPLUGIN As String = DBAPPLICATION_NODE
+        Friend Const ASSEMBLY_NODE_NAME As String = ASSEMBLY
+        Friend Const ADD_IN_ID_NODE_NAME As String = ADDINID
+        Friend Const CLIENT_ID_NODE_NAME As String = CLIENTID
+        Friend Const FULL_CLASS_NAME_NODE_NAME As String = FULLCLASSNAME
+        Friend Const NAME_NODE_NAME As String = NAME_NODE
+        Friend Const TEXT_NODE_NAME As String = TEXT_NODE
+        Friend Const DESCRIPTION_NODE_NAME As String = DESCRIPTION
+        Friend Const LARGE_IMAGE_NODE_NAME As String = LARGEIMAGE
+        Friend Const LONG_DESCRIPTION_NODE_NAME As String = LONGDESCRIPTION
+        Friend Const TOOLTIP_IMAGE_NODE_NAME As String = TOOLTIPIMAGE
+        Friend Const AVAILABILITY_CLASS_NAME_NODE_NAME As String = AVAILABILITYCLASSNAME
+        Friend Const VISIBILITY_MODE_NODE_NAME As String = VISIBILITYMODE
+        Friend Const DISCIPLINE_NODE_NAME As String = DISCIPLINE
+        Friend Const LANGUAGE_TYPE_NODE_NAME As String = LANGUAGETYPE_NODE
+        Friend Const SUPPRESSED_WARNING As String = SUPPRESSEDWARNING
+        Friend Const VENDOR_ID_NODE_NAME As String = VENDORID
+        Friend Const VENDOR_DESCRIPTION_NODE_NAME As String = VENDORDESCRIPTION
+        Friend Const PRODUCT_IMAGE_NAME As String = PRODUCTIMAGE
+        Friend Const PRODUCT_DESCRIPTION_NAME As String = PRODUCTDESCRIPTION
+        Friend Const PRODUCT_VERSION_NAME As String = PRODUCTVERSION
+        Friend Const ALLOW_LOAD_INTO_EXISTING_SESSION As String = ALLOWLOADINGINTOEXISTINGSESSION
+        Friend Const REVIT_ADD_IN_DB_LOAD_IN_WORKER_NAME As String = LOADINREVITWORKER
+
+        ''' <summary>
+        ''' Read values are trimmed and upper-cased before they are compared with these, so they
+        ''' stay upper case.
+        ''' </summary>
+        Friend Const TRUE_VALUE_STRING As String = "TRUE"
+        Friend Const REVIT_ADD_IN_DB_LOAD_IN_WORKER_NAME_TRUE As String = TRUE_VALUE_STRING
+        Friend Const REVIT_ADD_IN_DB_LOAD_IN_WORKER_NAME_FALSE As String = "FALSE"
+
+        ''' <summary>
+        ''' A flags enum's text joins its names with NODE_SEPARATOR_NULL; it is split on
+        ''' NODE_SEPARATOR to write one node per flag.
+        ''' </summary>
+        Friend Const NODE_SEPARATOR As String = ","
+        Friend Const NODE_SEPARATOR_NULL As String = ", "
     End Class
 End Namespace

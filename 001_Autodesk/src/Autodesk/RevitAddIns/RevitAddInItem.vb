@@ -71,6 +71,17 @@ Namespace Autodesk.RevitAddIns
             Me.ClientIdString = addInId.ToString()
             Me.VendorId = vendorId
         End Sub
+
+        ''' <summary>
+        ''' Gives the item empty text fields and no id, ready to be read from a manifest or filled in.
+        ''' </summary>
+        Private Shared Sub InitializeItem(ByVal item As RevitAddInItem)
+            item.Assembly = String.Empty
+            item.AddInId = Guid.Empty
+            item.FullClassName = String.Empty
+            item.VendorId = String.Empty
+            item.VendorDescription = String.Empty
+        End Sub
     End Class
 
     Friend Class RevitAddInItemComparer

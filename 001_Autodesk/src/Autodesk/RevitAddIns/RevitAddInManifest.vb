@@ -58,6 +58,17 @@ Namespace Autodesk.RevitAddIns
             Me.New(CType(Nothing, String))
         End Sub
 
+        ''' <summary>
+        ''' Creates a manifest bound to the given file name, with empty lists
+        ''' </summary>
+        Public Sub New(ByVal fileName As String)
+            m_fullName = fileName
+            m_fileName = Path.GetFileName(fileName)
+            m_addInApplications = New List(Of RevitAddInApplication)
+            m_addInCommands = New List(Of RevitAddInCommand)
+            m_addInDBApplications = New List(Of RevitAddInDBApplication)
+        End Sub
+
 #End Region
 
 #Region "Class properties"
@@ -125,15 +136,15 @@ Namespace Autodesk.RevitAddIns
         ''' <summary>
         ''' Saves the RevitAddInManifest to disk under given name and optionally new path
         ''' </summary>
-        ''' <param name="fileName">New file name and path of the manifest file. Must have the extension .xml. The path should exist.</param>
+        ''' <param name="fileName">New file name and path of the manifest file. Must have the extension .addin. The path should exist.</param>
         Public Sub SaveAs(ByVal fileName As String)
             Dim myFileInfo As FileInfo
             Dim myXmlWriter As XmlTextWriter
 
             'check arguments and state, we don't want unexpected exceptions since they are hard to trace in a windows installer
             If (String.IsNullOrEmpty(fileName)) Then Throw New ArgumentNullException("attempt to save a manifest to an empty filename")
-            ' The extension check ignores case, so "Tool.XML" is accepted.
-            If (Not fileName.ToLower.EndsWith(".xml")) Then Throw New ArgumentException("Invalid filename (must have an extension of .xml" & " '" & fileName)
+            ' The extension check ignores case, so "Tool.ADDIN" is accepted.
+            If (Not fileName.ToLower.EndsWith(RevitAddInConstants.ADDIN)) Then Throw New ArgumentException("Invalid filename (must have an extension of .addin" & " '" & fileName)
 
             ' FileInfo rejects a malformed path here, before any file is touched.
             myFileInfo = New FileInfo(fileName)
@@ -822,7 +833,7 @@ Namespace Autodesk.RevitAddIns
                 Case ManifestErrorKind.AddInElement
                     Return String.Format("Invalid manifest file {0}, node {1} is invalid", name, RevitAddInConstants.ADD_IN_ELEMENT_NAME)
                 Case ManifestErrorKind.CommandElement
-                    Return String.Format("Invalid manifest file {0}, child element {1} or {2} is invalid", name, RevitAddInConstants.TYPE_ATTRIBUTE_VALUE_RVTADDIN, RevitAddInConstants.TYPE_ATTRIBUTE_VALUE_RVTCMD, RevitAddInConstants.TYPE_ATTRIBUTE_VALUE_RVTDBPLUGIN)
+                    Return String.Format("Invalid manifest file {0}, child element {1}, {2} or {3} is invalid", name, RevitAddInConstants.TYPE_ATTRIBUTE_VALUE_RVTADDIN, RevitAddInConstants.TYPE_ATTRIBUTE_VALUE_RVTCMD, RevitAddInConstants.TYPE_ATTRIBUTE_VALUE_RVTDBPLUGIN)
                 Case Else
                     Return Nothing
             End Select

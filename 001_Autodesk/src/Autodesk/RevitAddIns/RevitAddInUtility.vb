@@ -67,4 +67,18 @@ Public Enum VisibilityMode
   NotVisibleWhenNoActiveDocument = 4
 End Enum
 
+<Flags>
+Public Enum Discipline
+  Any = 0
+  Architecture = 1
+  [Structure] = 2
+  MEP = 4
+End Enum
+
+Friend Enum ManifestErrorKind
+  Manifest
+  AddInElement
+  CommandElement
+End Enum
+
 End Namespace

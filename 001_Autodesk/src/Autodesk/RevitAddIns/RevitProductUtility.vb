@@ -409,7 +409,7 @@ Namespace Autodesk.RevitAddIns
 
             ' The managed Registry reads the view matching this process's bitness. If the key is
             ' not there, the native calls below try each view explicitly.
-            Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Uninstall\").OpenSubKey(id)
+            Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Uninstall\")?.OpenSubKey(id)
 
             If key IsNot Nothing Then
                 product.SetInstallLocation(CStr(key.GetValue("InstallLocation")))
@@ -457,6 +457,7 @@ Namespace Autodesk.RevitAddIns
             RegQueryValueEx(keyHandle, "DisplayName", 0, valType, buffer, pathLength)
             product.SetName(buffer.ToString())
 
+            pathLength = 4
             RegQueryValueEx(keyHandle, "Language", 0, valType, installLanguage, pathLength)
             product.setLanguage(convertLanguageCodeToType(CInt(installLanguage)))
 
@@ -512,7 +513,9 @@ Namespace Autodesk.RevitAddIns
             Dim DisplayNameLength As Int32
             Dim InstallLocationLength As Int32
 
-            r = New Regex("Autodesk Revit \w+ (\d+)")
+            ' A product code {xxxxxxxx-VVSS-DDAA-LLLL-xxxxxxxxxxxx}: version 11 to 19 (decimal), then
+            ' in hex subversion ($1), discipline ($2), architecture ($3) and language ($4).
+            r = New Regex("^\{[0-9A-F]{8}-(?<version>1\d)([0-9A-F]{2})-([0-9A-F]{2})([0-9A-F]{2})-([0-9A-F]{4})-[0-9A-F]{12}\}")
 
             m = r.Match(s)
 
@@ -521,7 +524,7 @@ Namespace Autodesk.RevitAddIns
                 Return getInstalledRevitProductByID(s)
             End If
 
-            versionCode = Int32.Parse(m.Result("VERSION_CODE_PATTERN"))
+            versionCode = Int32.Parse(m.Result("${version}"))
             architecture = If(m.Result("$3").CompareTo("ARCHITECTURE_32BIT_VALUE") = 0, AddInArchitecture.OS32bit, AddInArchitecture.OS64bit)
             version = converVersionCodeToVersion(versionCode)
 
