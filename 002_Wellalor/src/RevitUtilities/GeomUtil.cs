@@ -305,7 +305,7 @@ namespace Wellalor.RevitUtilities
         }
 
         /// <param name="index">Decide which end of curve1 to caculate distance to curve2, 0, start point; 1, endpoint</param>
-        public static double CalcDistanceBetweenCurve(Curve curve1, Curve curve2, int index)
+        public static double CalcDistanceBetweenCurve(Curve curve1, Curve curve2, int index = 0)
         {
             // index picks curve1's start (0) or end (1). The same index picks which end of curve2
             // supplies the height used below.

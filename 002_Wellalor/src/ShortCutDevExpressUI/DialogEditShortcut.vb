@@ -99,6 +99,41 @@ Public Class DialogEditShortcut
     Private m_strInitialDesc As String
     Private m_bOverWrite As Boolean
 
+    Private Sub New(ByVal scManager As ShortcutManager, ByVal shortcut As ShortcutBase, ByVal mode As Integer,
+                    ByVal strInitialName As String, ByVal strInitialDesc As String,
+                    ByVal dialogStrings As DialogEditShortcutStrings,
+                    ByVal categoryStrings As DialogEditCategory.DialogEditCategoryStrings,
+                    ByVal bOverWrite As Boolean)
+        InitializeComponent()
+        m_SCManager = scManager
+        m_SC = shortcut
+        m_DialogMode = mode
+        m_strInitialName = strInitialName
+        m_strInitialDesc = strInitialDesc
+        m_DialogCategoryStrings = categoryStrings
+        m_bOverWrite = bOverWrite
+
+        ReplaceInstanceNames()
+        Dim s As DialogEditShortcutStrings = If(dialogStrings, New DialogEditShortcutStrings())
+        Default_DialogCaption_New_With_Instance = If(String.IsNullOrEmpty(s.DialogCaption_New), Default_DialogCaption_New, s.DialogCaption_New)
+        Default_DialogCaption_Edit_With_Instance = If(String.IsNullOrEmpty(s.DialogCaption_Edit), Default_DialogCaption_Edit, s.DialogCaption_Edit)
+        Default_DialogCaption_ExportSingleShortcut_With_Instance = If(String.IsNullOrEmpty(s.DialogCaption_ExportSingleShortcut), Default_DialogCaption_ExportSingleShortcut, s.DialogCaption_ExportSingleShortcut)
+        Default_LabelName_With_Instance = If(String.IsNullOrEmpty(s.LabelName), Default_LabelName, s.LabelName)
+        Default_LabelCategory_With_Instance = If(String.IsNullOrEmpty(s.LabelCategory), Default_LabelCategory, s.LabelCategory)
+        Default_LabelDescription_With_Instance = If(String.IsNullOrEmpty(s.LabelDescription), Default_LabelDescription, s.LabelDescription)
+        Default_ButtonCategory_NoCategory_With_Instance = If(String.IsNullOrEmpty(s.ButtonCategory_NoCategory), Default_ButtonCategory_NoCategory, s.ButtonCategory_NoCategory)
+        Default_ButtonOK_With_Instance = If(String.IsNullOrEmpty(s.ButtonOK), Default_ButtonOK, s.ButtonOK)
+        Default_ButtonCancel_With_Instance = If(String.IsNullOrEmpty(s.ButtonCancel), Default_ButtonCancel, s.ButtonCancel)
+        Default_ContextMenu_NewCategory_With_Instance = If(String.IsNullOrEmpty(s.ContextMenu_NewCategory), Default_ContextMenu_NewCategory, s.ContextMenu_NewCategory)
+        Default_Error_NameEmpty_With_Instance = If(String.IsNullOrEmpty(s.Error_NameEmpty), Default_Error_NameEmpty, s.Error_NameEmpty)
+        Default_Error_NameExisting_With_Instance = If(String.IsNullOrEmpty(s.Error_NameExisting), Default_Error_NameExisting, s.Error_NameExisting)
+        Default_Error_NameReadOnly_With_Instance = If(String.IsNullOrEmpty(s.Error_NameReadOnly), Default_Error_NameReadOnly, s.Error_NameReadOnly)
+        Default_Error_ExportSingleShortcutFailed_With_Instance = If(String.IsNullOrEmpty(s.Error_ErrorExportSingleShortcutFailed), Default_Error_ExportSingleShortcutFailed, s.Error_ErrorExportSingleShortcutFailed)
+        Default_MessageBoxCaption_Overwrite_With_Instance = If(String.IsNullOrEmpty(s.MessageBoxCaption_Overwrite), Default_MessageBoxCaption_Overwrite, s.MessageBoxCaption_Overwrite)
+        Default_MessageBoxText_Overwrite_With_Instance = If(String.IsNullOrEmpty(s.MessageBoxText_Overwrite), Default_MessageBoxText_Overwrite, s.MessageBoxText_Overwrite)
+        Default_FileFilterShortcutSources_With_Instance = If(String.IsNullOrEmpty(s.FileFilterShortcutSources), Default_FileFilterShortcutSources, s.FileFilterShortcutSources)
+    End Sub
+
     Private Property SCManager As ShortcutManager
         Get
             Return m_SCManager
@@ -271,20 +306,20 @@ Public Class DialogEditShortcut
             'Get the name of our instance in plural form.
             If m_SCManager.TypeNamesPlural.TryGetValue(SC.Type, strInstanceNamePlural) = True Then
                 'Combine the default strings with the instance name.
-                Default_DialogCaption_New = Utilities.ReplaceInstance(Default_DialogCaption_New, strInstanceName, strInstanceNamePlural)
-                Default_DialogCaption_Edit = Utilities.ReplaceInstance(Default_DialogCaption_Edit, strInstanceName, strInstanceNamePlural)
-                Default_LabelName = Utilities.ReplaceInstance(Default_LabelName, strInstanceName, strInstanceNamePlural)
-                Default_LabelCategory = Utilities.ReplaceInstance(Default_LabelCategory, strInstanceName, strInstanceNamePlural)
-                Default_LabelDescription = Utilities.ReplaceInstance(Default_LabelDescription, strInstanceName, strInstanceNamePlural)
-                Default_ButtonCategory_NoCategory = Utilities.ReplaceInstance(Default_ButtonCategory_NoCategory, strInstanceName, strInstanceNamePlural)
-                Default_ButtonOK = Utilities.ReplaceInstance(Default_ButtonOK, strInstanceName, strInstanceNamePlural)
-                Default_ButtonCancel = Utilities.ReplaceInstance(Default_ButtonCancel, strInstanceName, strInstanceNamePlural)
-                Default_ContextMenu_NewCategory = Utilities.ReplaceInstance(Default_ContextMenu_NewCategory, strInstanceName, strInstanceNamePlural)
-                Default_Error_NameEmpty = Utilities.ReplaceInstance(Default_Error_NameEmpty, strInstanceName, strInstanceNamePlural)
-                Default_Error_NameExisting = Utilities.ReplaceInstance(Default_Error_NameExisting, strInstanceName, strInstanceNamePlural)
-                Default_Error_NameReadOnly = Utilities.ReplaceInstance(Default_Error_NameReadOnly, strInstanceName, strInstanceNamePlural)
-                Default_MessageBoxCaption_Overwrite = Utilities.ReplaceInstance(Default_MessageBoxCaption_Overwrite, strInstanceName, strInstanceNamePlural)
-                Default_MessageBoxText_Overwrite = Utilities.ReplaceInstance(Default_MessageBoxText_Overwrite, strInstanceName, strInstanceNamePlural)
+                Default_DialogCaption_New = Utilities.UniqueReplace(Default_DialogCaption_New, strInstanceName, strInstanceNamePlural)
+                Default_DialogCaption_Edit = Utilities.UniqueReplace(Default_DialogCaption_Edit, strInstanceName, strInstanceNamePlural)
+                Default_LabelName = Utilities.UniqueReplace(Default_LabelName, strInstanceName, strInstanceNamePlural)
+                Default_LabelCategory = Utilities.UniqueReplace(Default_LabelCategory, strInstanceName, strInstanceNamePlural)
+                Default_LabelDescription = Utilities.UniqueReplace(Default_LabelDescription, strInstanceName, strInstanceNamePlural)
+                Default_ButtonCategory_NoCategory = Utilities.UniqueReplace(Default_ButtonCategory_NoCategory, strInstanceName, strInstanceNamePlural)
+                Default_ButtonOK = Utilities.UniqueReplace(Default_ButtonOK, strInstanceName, strInstanceNamePlural)
+                Default_ButtonCancel = Utilities.UniqueReplace(Default_ButtonCancel, strInstanceName, strInstanceNamePlural)
+                Default_ContextMenu_NewCategory = Utilities.UniqueReplace(Default_ContextMenu_NewCategory, strInstanceName, strInstanceNamePlural)
+                Default_Error_NameEmpty = Utilities.UniqueReplace(Default_Error_NameEmpty, strInstanceName, strInstanceNamePlural)
+                Default_Error_NameExisting = Utilities.UniqueReplace(Default_Error_NameExisting, strInstanceName, strInstanceNamePlural)
+                Default_Error_NameReadOnly = Utilities.UniqueReplace(Default_Error_NameReadOnly, strInstanceName, strInstanceNamePlural)
+                Default_MessageBoxCaption_Overwrite = Utilities.UniqueReplace(Default_MessageBoxCaption_Overwrite, strInstanceName, strInstanceNamePlural)
+                Default_MessageBoxText_Overwrite = Utilities.UniqueReplace(Default_MessageBoxText_Overwrite, strInstanceName, strInstanceNamePlural)
             End If
         End If
 

@@ -242,20 +242,20 @@ Namespace ShortCutDevExpressUI
       ' Only these per-instance Default_ fields are rewritten, never the shared resources. Texts
       ' the caller supplied later through DialogStrings still take precedence where they are
       ' non-empty.
-      Default_MessageBoxCaption_DeleteCategory = Utilities.ReplaceLabels(Default_MessageBoxCaption_DeleteCategory, SingularTypeName, PluralTypeName)
-      Default_MessageBoxCaption_DeleteShortcuts = Utilities.ReplaceLabels(Default_MessageBoxCaption_DeleteShortcuts, SingularTypeName, PluralTypeName)
-      Default_Message_ConfirmDeleteCategory = Utilities.ReplaceLabels(Default_Message_ConfirmDeleteCategory, SingularTypeName, PluralTypeName)
-      Default_Message_ConfirmDeleteShortcuts = Utilities.ReplaceLabels(Default_Message_ConfirmDeleteShortcuts, SingularTypeName, PluralTypeName)
-      Default_DialogCaption_Shortcuts = Utilities.ReplaceLabels(Default_DialogCaption_Shortcuts, SingularTypeName, PluralTypeName)
-      Default_DialogCaption_Categories = Utilities.ReplaceLabels(Default_DialogCaption_Categories, SingularTypeName, PluralTypeName)
-      Default_LabelCategories = Utilities.ReplaceLabels(Default_LabelCategories, SingularTypeName, PluralTypeName)
-      Default_LabelShortcuts = Utilities.ReplaceLabels(Default_LabelShortcuts, SingularTypeName, PluralTypeName)
-      Default_ButtonEdit = Utilities.ReplaceLabels(Default_ButtonEdit, SingularTypeName, PluralTypeName)
-      Default_ButtonDelete = Utilities.ReplaceLabels(Default_ButtonDelete, SingularTypeName, PluralTypeName)
-      Default_ButtonClose = Utilities.ReplaceLabels(Default_ButtonClose, SingularTypeName, PluralTypeName)
+      Default_MessageBoxCaption_DeleteCategory = Utilities.UniqueReplace(Default_MessageBoxCaption_DeleteCategory, SingularTypeName, PluralTypeName)
+      Default_MessageBoxCaption_DeleteShortcuts = Utilities.UniqueReplace(Default_MessageBoxCaption_DeleteShortcuts, SingularTypeName, PluralTypeName)
+      Default_Message_ConfirmDeleteCategory = Utilities.UniqueReplace(Default_Message_ConfirmDeleteCategory, SingularTypeName, PluralTypeName)
+      Default_Message_ConfirmDeleteShortcuts = Utilities.UniqueReplace(Default_Message_ConfirmDeleteShortcuts, SingularTypeName, PluralTypeName)
+      Default_DialogCaption_Shortcuts = Utilities.UniqueReplace(Default_DialogCaption_Shortcuts, SingularTypeName, PluralTypeName)
+      Default_DialogCaption_Categories = Utilities.UniqueReplace(Default_DialogCaption_Categories, SingularTypeName, PluralTypeName)
+      Default_LabelCategories = Utilities.UniqueReplace(Default_LabelCategories, SingularTypeName, PluralTypeName)
+      Default_LabelShortcuts = Utilities.UniqueReplace(Default_LabelShortcuts, SingularTypeName, PluralTypeName)
+      Default_ButtonEdit = Utilities.UniqueReplace(Default_ButtonEdit, SingularTypeName, PluralTypeName)
+      Default_ButtonDelete = Utilities.UniqueReplace(Default_ButtonDelete, SingularTypeName, PluralTypeName)
+      Default_ButtonClose = Utilities.UniqueReplace(Default_ButtonClose, SingularTypeName, PluralTypeName)
       ' The file filter has no counterpart in DialogManageStrings. After this step it is used as
       ' is by both the import and export dialogs.
-      Default_ShortcutSetFileFilter = Utilities.ReplaceLabels(Default_ShortcutSetFileFilter, SingularTypeName, PluralTypeName)
+      Default_ShortcutSetFileFilter = Utilities.UniqueReplace(Default_ShortcutSetFileFilter, SingularTypeName, PluralTypeName)
 
     End Sub
 

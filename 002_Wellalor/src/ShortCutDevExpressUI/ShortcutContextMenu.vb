@@ -92,6 +92,48 @@ Public Class ShortcutContextMenu
     ''' The captions are formatted only when both the singular and plural names exist for m_strName.
     ''' Otherwise the Default_ strings are left unformatted.
     ''' </summary>
+    Public Sub New(ByVal scManager As ShortcutManager, ByVal strName As String, ByVal typeWS As Type,
+                   ByVal shortcutClickHandler As ItemClickEventHandler, ByVal shortcutNewHandler As ItemClickEventHandler,
+                   ByVal owner As IWin32Window, ByVal beforePopupHandler As System.ComponentModel.CancelEventHandler,
+                   ByVal showDescriptionOnMouse As ShowDescriptionOnMouseOver, ByVal clearDescriptionOnMouse As ClearDescriptionOnMouseMouseLeave,
+                   ByVal recentItems As Integer, ByVal recentItemsSeparately As Integer, ByVal mostUsedItems As Integer,
+                   ByVal menuStrings As ShortcutContextMenuStrings,
+                   ByVal editShortcutStrings As DialogEditShortcut.DialogEditShortcutStrings,
+                   ByVal editCategoryStrings As DialogEditCategory.DialogEditCategoryStrings,
+                   ByVal manageStrings As DialogManage.DialogManageStrings,
+                   ByVal autoUpdate As Boolean)
+        ShortcutManager = scManager
+        m_strName = strName
+        m_TypeWS = typeWS
+        m_ShortcutClickHandler = shortcutClickHandler
+        m_ShortcutNewHandler = shortcutNewHandler
+        m_Owner = owner
+        m_BeforePopupHandler = beforePopupHandler
+        m_ShowDescriptionOnMouse = showDescriptionOnMouse
+        m_ClearDescriptionOnMouse = clearDescriptionOnMouse
+        RecentItemsToShow = recentItems
+        RecentItemsToShowSeparately = recentItemsSeparately
+        MostUsedItemsToShow = mostUsedItems
+        m_DialogEditShortcutStrings = editShortcutStrings
+        m_DialogEditCategoryStrings = editCategoryStrings
+        m_DialogManageStrings = manageStrings
+        bAutoUpdate = autoUpdate
+        m_Manager = Me.Manager
+
+        SetStrings()
+        If menuStrings Is Nothing Then menuStrings = New ShortcutContextMenuStrings()
+        m_strMenuTextCaption_New = If(String.IsNullOrEmpty(menuStrings.MenuItem_ShortcutNew), Default_MenuItem_ShortcutNew, menuStrings.MenuItem_ShortcutNew)
+        m_strMenuTextCaption_Shortcuts = If(String.IsNullOrEmpty(menuStrings.MenuItem_ShortcutManage), Default_MenuItem_ShortcutManage, menuStrings.MenuItem_ShortcutManage)
+        m_strMenuTextCaption_Categories = If(String.IsNullOrEmpty(menuStrings.MenuItem_CategoriesManage), Default_MenuItem_CategoriesManage, menuStrings.MenuItem_CategoriesManage)
+        m_strSubMenuTextCaption_ShortcutRecent = If(String.IsNullOrEmpty(menuStrings.MenuItem_ShortcutRecent), Default_MenuItem_ShortcutRecent, menuStrings.MenuItem_ShortcutRecent)
+        m_strSubMenuTextCaption_ShortcutMostUsed = If(String.IsNullOrEmpty(menuStrings.MenuItem_ShortcutMostUsed), Default_MenuItem_ShortcutMostUsed, menuStrings.MenuItem_ShortcutMostUsed)
+        m_strSubMenuTextCaption_ShortcutAlphabetical = If(String.IsNullOrEmpty(menuStrings.MenuItem_ShortcutAlphabetical), Default_MenuItem_ShortcutAlphabetical, menuStrings.MenuItem_ShortcutAlphabetical)
+        m_strSubMenuTextCaption_ShortcutCommon = If(String.IsNullOrEmpty(menuStrings.MenuItem_ShortcutCommon), Default_MenuItem_ShortcutCommon, menuStrings.MenuItem_ShortcutCommon)
+
+        SetMenu()
+        AddHandler Me.BeforePopup, AddressOf ShortcutContextMenu_BeforePopup
+    End Sub
+
     Private Sub SetStrings()
         'Setting the Strings
         Dim strTypeNameSingular As String = String.Empty
@@ -100,13 +142,13 @@ Public Class ShortcutContextMenu
             If m_ShortcutManager.TypeNamesPlural.TryGetValue(m_strName, strTypeNamePlural) Then
                 ' Each caption is formatted with the singular name as the first argument and the
                 ' plural name as the second.
-                Default_MenuItem_ShortcutNew = Utilities.Sprintf(Default_MenuItem_ShortcutNew, strTypeNameSingular, strTypeNamePlural)
-                Default_MenuItem_ShortcutManage = Utilities.Sprintf(Default_MenuItem_ShortcutManage, strTypeNameSingular, strTypeNamePlural)
-                Default_MenuItem_CategoriesManage = Utilities.Sprintf(Default_MenuItem_CategoriesManage, strTypeNameSingular, strTypeNamePlural)
-                Default_MenuItem_ShortcutRecent = Utilities.Sprintf(Default_MenuItem_ShortcutRecent, strTypeNameSingular, strTypeNamePlural)
-                Default_MenuItem_ShortcutMostUsed = Utilities.Sprintf(Default_MenuItem_ShortcutMostUsed, strTypeNameSingular, strTypeNamePlural)
-                Default_MenuItem_ShortcutAlphabetical = Utilities.Sprintf(Default_MenuItem_ShortcutAlphabetical, strTypeNameSingular, strTypeNamePlural)
-                Default_MenuItem_ShortcutCommon = Utilities.Sprintf(Default_MenuItem_ShortcutCommon, strTypeNameSingular, strTypeNamePlural)
+                Default_MenuItem_ShortcutNew = Utilities.UniqueReplace(Default_MenuItem_ShortcutNew, strTypeNameSingular, strTypeNamePlural)
+                Default_MenuItem_ShortcutManage = Utilities.UniqueReplace(Default_MenuItem_ShortcutManage, strTypeNameSingular, strTypeNamePlural)
+                Default_MenuItem_CategoriesManage = Utilities.UniqueReplace(Default_MenuItem_CategoriesManage, strTypeNameSingular, strTypeNamePlural)
+                Default_MenuItem_ShortcutRecent = Utilities.UniqueReplace(Default_MenuItem_ShortcutRecent, strTypeNameSingular, strTypeNamePlural)
+                Default_MenuItem_ShortcutMostUsed = Utilities.UniqueReplace(Default_MenuItem_ShortcutMostUsed, strTypeNameSingular, strTypeNamePlural)
+                Default_MenuItem_ShortcutAlphabetical = Utilities.UniqueReplace(Default_MenuItem_ShortcutAlphabetical, strTypeNameSingular, strTypeNamePlural)
+                Default_MenuItem_ShortcutCommon = Utilities.UniqueReplace(Default_MenuItem_ShortcutCommon, strTypeNameSingular, strTypeNamePlural)
             End If
         End If
     End Sub

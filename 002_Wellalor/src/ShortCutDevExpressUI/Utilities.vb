@@ -16,6 +16,11 @@ Namespace ShortCutDevExpressUI
         Private contextTypeInfo As Type
         Private neutralResourcesCulture As CultureInfo
 
+        Public Sub New(t As Type)
+            MyBase.New(t)
+            contextTypeInfo = t
+        End Sub
+
         Protected Overrides Function InternalGetResourceSet(culture As CultureInfo, createIfNotExists As Boolean, tryParents As Boolean) As ResourceSet
             Dim rs As ResourceSet
             Dim objResourceFileName As String

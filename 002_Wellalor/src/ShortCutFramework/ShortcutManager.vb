@@ -39,6 +39,13 @@ Namespace ShortCutFramework
 
 #Region "Initialization"
 
+        Public Sub New()
+            NewShortcutTable(Shortcuts)
+            dctCategories = New Dictionary(Of String, Boolean)
+            TypeNamesSingular = New Dictionary(Of String, String)
+            TypeNamesPlural = New Dictionary(Of String, String)
+        End Sub
+
         ''' <summary>
         ''' These column names are the ones used by every Select filter and in the XML. The
         ''' parameter is ByRef so the caller's variable receives the new table.
@@ -1329,6 +1336,10 @@ Namespace ShortCutFramework
             Inherits StringWriter
 
             Private mod_encoding As System.Text.Encoding
+
+            Public Sub New(encoding As System.Text.Encoding)
+                mod_encoding = encoding
+            End Sub
 
             ''' <summary>
             ''' XmlWriter takes the encoding for the XML declaration from the writer's Encoding. A

@@ -14,6 +14,15 @@ Namespace ShortCutFramework
 		''' </summary>
 		Public Shared SourceExtension As String = "." & Reflection.Assembly.GetCallingAssembly.GetName.Name
 
+		Public Sub New(name As String, type As SourceType, location As String, isReadOnly As Boolean, settings As Object, projectLocation As String)
+			_name = name
+			_type = type
+			_location = location
+			_isReadOnly = isReadOnly
+			_settings = settings
+			_projectLocation = projectLocation
+		End Sub
+
 		Private _name As String
 		Public ReadOnly Property Name As String
 			Get

@@ -157,6 +157,78 @@ Friend Module WorkbookDataStore
 
   End Function
 
+  ''' <summary>
+  ''' The table on the sheet that holds the sheet's active cell, else the sheet's first table;
+  ''' Nothing when the sheet has no table.
+  ''' </summary>
+  Public Function GetTable(ByVal sheet As DevExpress.Spreadsheet.Worksheet) As Wellalor.RevitAddin.Tables.Data.Table
+    Dim tables As List(Of Wellalor.RevitAddin.Tables.Data.Table) = GetCustomData(sheet.Workbook).GetAllObjectsFromSheet(sheet).OfType(Of Wellalor.RevitAddin.Tables.Data.Table)().ToList()
+    Dim active As DevExpress.Spreadsheet.Cell = sheet.Selection(0)
+    Dim found As Wellalor.RevitAddin.Tables.Data.Table = tables.FirstOrDefault(Function(t) t.DefinedName IsNot Nothing AndAlso t.Worksheet.Range.FromLTRB(t.LeftColumnIndex, t.HeaderRowIndex, t.RightColumnIndex, Math.Max(t.HeaderRowIndex, Math.Max(t.DataLastRowIndex, t.FooterRowIndex))).IsIntersecting(active))
+    Return If(found, tables.FirstOrDefault())
+  End Function
+
+  ''' <summary> The column of GetTable(sheet) under the sheet's active cell, or Nothing. </summary>
+  Public Function GetTableColumn(ByVal sheet As DevExpress.Spreadsheet.Worksheet) As Wellalor.RevitAddin.Tables.Data.TableColumn
+    Dim table As Wellalor.RevitAddin.Tables.Data.Table = GetTable(sheet)
+    If table Is Nothing Then Return Nothing
+    Dim columnIndex As Integer = sheet.Selection.LeftColumnIndex
+    Return table.Columns.FirstOrDefault(Function(c) c.Visible AndAlso c.GetColumnIndex() = columnIndex)
+  End Function
+
+  ''' <summary>
+  ''' Sheet column indexes of the selection that belong to columns of GetTable(sheet); with
+  ''' onlyVisible, hidden sheet columns are left out. Empty when the sheet has no table.
+  ''' </summary>
+  Public Function GetSelectedColumns(ByVal sheet As DevExpress.Spreadsheet.Worksheet, ByVal onlyVisible As Boolean) As List(Of Integer)
+    Dim result As New List(Of Integer)
+    Dim table As Wellalor.RevitAddin.Tables.Data.Table = GetTable(sheet)
+    If table Is Nothing Then Return result
+    Dim tableColumns As List(Of Integer) = table.Columns.Where(Function(c) c.Visible).Select(Function(c) c.GetColumnIndex()).ToList()
+    For index As Integer = sheet.Selection.LeftColumnIndex To sheet.Selection.RightColumnIndex
+      If tableColumns.Contains(index) AndAlso (Not onlyVisible OrElse sheet.Columns(index).Visible) Then
+        result.Add(index)
+      End If
+    Next
+    Return result
+  End Function
+
+  ''' <summary> Takes every table and single field off the sheet and clears its cells. </summary>
+  Public Sub ClearWorksheet(ByVal sheet As DevExpress.Spreadsheet.Worksheet)
+    For Each connected As Wellalor.RevitAddin.Tables.Data.ConnectedObject In GetCustomData(sheet.Workbook).GetAllObjectsFromSheet(sheet).ToList()
+      RemoveObject(sheet, connected)
+    Next
+    sheet.Clear(sheet.GetUsedRange())
+  End Sub
+
+  ''' <summary> Takes the table or single field off the sheet and out of the workbook's data. </summary>
+  Public Sub RemoveObject(ByVal sheet As DevExpress.Spreadsheet.Worksheet, ByVal connected As Wellalor.RevitAddin.Tables.Data.ConnectedObject)
+    connected.DisconnectWorkbook(sheet.Workbook)
+    GetCustomData(sheet.Workbook).ConnectedObjects.Remove(connected)
+  End Sub
+
+  ''' <summary>
+  ''' Places the table on the sheet with its header row at the active cell, binds it to the
+  ''' workbook's data and loads its rows.
+  ''' </summary>
+  Public Sub AddTable(ByVal sheet As DevExpress.Spreadsheet.Worksheet, ByVal table As Wellalor.RevitAddin.Tables.Data.Table)
+    Dim top As Integer = sheet.Selection.TopRowIndex
+    Dim left As Integer = sheet.Selection.LeftColumnIndex
+    Dim width As Integer = Math.Max(1, table.Columns.Where(Function(c) c.Visible).Count())
+    Dim data As Wellalor.RevitAddin.Tables.Data.CustomData = GetCustomData(sheet.Workbook)
+    table.ConnectDefinedName(sheet, sheet.Range.FromLTRB(left, top, left + width - 1, top))
+    data.ConnectedObjects.Add(table)
+    table.LoadData()
+  End Sub
+
+  ''' <summary> Places the single field on the sheet's active cell and shows its value there. </summary>
+  Public Sub AddSingleField(ByVal sheet As DevExpress.Spreadsheet.Worksheet, ByVal field As Wellalor.RevitAddin.Tables.Data.SingleField)
+    Dim cell As DevExpress.Spreadsheet.Range = sheet.Range.FromLTRB(sheet.Selection.LeftColumnIndex, sheet.Selection.TopRowIndex, sheet.Selection.LeftColumnIndex, sheet.Selection.TopRowIndex)
+    field.ConnectDefinedName(AddSingleFieldName(sheet.Workbook, GetType(Wellalor.RevitAddin.Tables.Data.SingleField), cell))
+    GetCustomData(sheet.Workbook).ConnectedObjects.Add(field)
+    field.LoadData()
+  End Sub
+
 #End Region ' Public Methods
 
 #Region "Private Methods"

@@ -41,8 +41,8 @@ Namespace Wellalor.RevitAddin.Tables
                 ' or its namespace leaves the button pointing at nothing.
                 Dim button As PushButton = DirectCast(panel.AddItem(New PushButtonData(System.Reflection.Assembly.GetExecutingAssembly.ManifestModule.MDStreamVersion.ToString, My.Resources.ConfigureTablesCommandName, assemblyLocation, "Wellalor.RevitAddin.Tables.MainCommand")), PushButton)
                 button.Enabled = True
-                button.LargeImage = ToImageSource(My.Resources.Tables)
-                button.Image = ToImageSource(My.Resources.TablesSmall)
+                button.LargeImage = Utils.Helpers.ToBitmapSource(My.Resources.Tables)
+                button.Image = Utils.Helpers.ToBitmapSource(My.Resources.TablesSmall)
 
                 ' Builds MainForm with no document and disposes it at once; a constructor failure
                 ' fails startup here.

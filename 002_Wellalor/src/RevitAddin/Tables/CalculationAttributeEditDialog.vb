@@ -53,7 +53,7 @@ Public Class CalculationAttributeEditDialog
         ' The name is always required; the formula may stay empty only for attributes that are not
         ' calculation attributes.
         If String.IsNullOrWhiteSpace(Me.beName.Text) Or (Me._isCustomAttribute And String.IsNullOrWhiteSpace(Me.beFormula.Text)) Then
-            MessageHelper.ShowWarning(My.Resources.CalculationAttributeMissingInput)
+            Utils.Helpers.ShowWarning(My.Resources.CalculationAttributeMissingInput)
             Return
         End If
 

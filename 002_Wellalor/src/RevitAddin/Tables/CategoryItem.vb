@@ -4,6 +4,10 @@ Namespace Wellalor.RevitAddin.Tables
     Partial Public Class CategoryItem
 
         Private _category As Category
+
+        Public Sub New(category As Category)
+            _category = category
+        End Sub
         Public ReadOnly Property BIC As BuiltInCategory
             Get
                 ' Casts the category id to BuiltInCategory; a category that is not built in gives

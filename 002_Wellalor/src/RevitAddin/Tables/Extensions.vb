@@ -12,7 +12,7 @@ Namespace Wellalor.RevitAddin.Tables
 #Region "String"
         Function JoinElementsWithSeparator(elements As List(Of Element)) As String
             ' Names keep the list's order; an empty list gives an empty string.
-            Return String.Join(Utils.Constants.SeperatorInObjectList, elements.Select(Function(e) ElementNames.GetName(e)))
+            Return String.Join(Utils.Constants.SeperatorInObjectList, elements.Select(Function(e) e.Name))
         End Function
 #End Region
 
@@ -23,7 +23,7 @@ Namespace Wellalor.RevitAddin.Tables
             End If
             ' Returns the first element whose parameter text equals the sheet number, or Nothing
             ' when none matches.
-            For Each e As Element In BuildBCFItems.FilteredElementsOfCategory(vs.Document, CType(-2000280, BuiltInCategory), True)
+            For Each e As Element In New FilteredElementCollector(vs.Document).OfCategory(CType(-2000280, BuiltInCategory)).WhereElementIsNotElementType()
                 Dim v As Parameter = e.Parameter(CType(-1007401, BuiltInParameter))
 
                 If v IsNot Nothing AndAlso v.AsString = vs.SheetNumber Then
@@ -51,6 +51,36 @@ Namespace Wellalor.RevitAddin.Tables
                 attributes.Add(ClassProperty.Create(GetType(View), "ViewTypeId", Nothing, False, AttributeSource.Element, Nothing))
             End If
             Return attributes
+        End Function
+
+        ''' <summary> The document's elements of the given class. </summary>
+        <System.Runtime.CompilerServices.Extension>
+        Function GetElements(doc As Document, elementClass As Type) As List(Of Element)
+            Return New FilteredElementCollector(doc).OfClass(elementClass).ToElements().ToList()
+        End Function
+
+        <System.Runtime.CompilerServices.Extension>
+        Function GetElements(Of T As Element)(doc As Document) As List(Of T)
+            Return New FilteredElementCollector(doc).OfClass(GetType(T)).Cast(Of T)().ToList()
+        End Function
+
+        ''' <summary> The document's types (isElementType) or instances of the category. </summary>
+        <System.Runtime.CompilerServices.Extension>
+        Function GetElementsOfCategory(doc As Document, category As BuiltInCategory, isElementType As Boolean) As List(Of Element)
+            Dim collector As FilteredElementCollector = New FilteredElementCollector(doc).OfCategory(category)
+            Return If(isElementType, collector.WhereElementIsElementType(), collector.WhereElementIsNotElementType()).ToElements().ToList()
+        End Function
+
+        ''' <summary> The title block placed on the sheet, or Nothing. </summary>
+        <System.Runtime.CompilerServices.Extension>
+        Function GetTitleBlock(sheet As ViewSheet) As Element
+            Return New FilteredElementCollector(sheet.Document, sheet.Id).OfCategory(BuiltInCategory.OST_TitleBlocks).FirstElement()
+        End Function
+
+        ''' <summary> The text an element is shown and picked by in a cell. </summary>
+        <System.Runtime.CompilerServices.Extension>
+        Function ElementLabel(element As Element) As String
+            Return element.Name
         End Function
 
         Function GetElementIdAttribute() As ObjectAttribute
@@ -197,7 +227,7 @@ Namespace Wellalor.RevitAddin.Tables
             End If
 
             ' Every selected object must be an Element, or the cast throws.
-            Dim selectedIds As List(Of DB.ElementId) = WorksheetTable.FromWorksheet(sheet).GetSelectedObjects(False, False).Cast(Of Element).Select(Function(e) e.Id).ToList
+            Dim selectedIds As List(Of DB.ElementId) = WorkbookData.WorkbookDataStore.GetTable(sheet).GetSelectedObjects(False, False).Cast(Of Element).Select(Function(e) e.Id).ToList
 
             If selectedIds.Count = 0 Then
                 MessageBox.Show(My.Resources.NoElementsSelected)

@@ -55,7 +55,7 @@ Namespace Wellalor.RevitAddin.Tables
 
                 ' Exceptions from licensing, the update check or the form are logged, not shown,
                 ' and the command fails.
-                LogException(New ApplicationException(My.Resources.CommandFailed + "", ex))
+                Utils.Helpers.HandleException(New ApplicationException(My.Resources.CommandFailed + "", ex))
 
                 Return Result.Failed
             End Try
@@ -77,7 +77,7 @@ Namespace Wellalor.RevitAddin.Tables
 
             If Not isLicensed Then
 
-                If Not String.IsNullOrEmpty(reason) Then ErrorMsg(reason)
+                If Not String.IsNullOrEmpty(reason) Then Utils.Helpers.ShowError(reason)
 
                 Using wizard As New LicenseWizard()
                     wizard.ShowDialog()
@@ -91,7 +91,7 @@ Namespace Wellalor.RevitAddin.Tables
             ' Warns only while fewer than five days remain: 4 warns, 5 does not. Clearing the flag
             ' shows it once.
             If isLicensed AndAlso validator.IsEvaluation AndAlso MyRegistry.ShowTrialExpirationWarning AndAlso validator.RemainingDays < 5 Then
-                WarningMsg(String.Format(My.Resources.TrialExpiresInDays, validator.RemainingDays))
+                Utils.Helpers.ShowWarning(String.Format(My.Resources.TrialExpiresInDays, validator.RemainingDays))
                 MyRegistry.ShowTrialExpirationWarning = False
             End If
 

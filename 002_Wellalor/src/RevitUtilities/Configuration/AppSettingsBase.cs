@@ -533,7 +533,7 @@ namespace Wellalor.RevitUtilities.Configuration
                 }
 
                 if (servernameparameter != null && servernameparameter.StorageType == StorageType.String
-                   && !string.IsNullOrWhiteSpace(servernameparameter.ToString()))
+                   && !string.IsNullOrWhiteSpace(servernameparameter.AsString()))
                 {
                     // The parameter may list several admin files separated by ';', tried in order.
                     // The first one that resolves decides: its mainCPKeyname value, resolved

@@ -2,17 +2,6 @@ Imports System.Drawing
 
 Namespace Wellalor.RevitAddin.Tables.Configuration
 
-    Public Enum StartFileMode
-        ''' <summary>
-        ''' Чистый файл
-        ''' </summary>
-        Empty
-        ''' <summary>
-        ''' Указанный файл
-        ''' </summary>
-        CustomFile
-    End Enum
-
     ''' <summary>
     ''' Stored in My.Settings.GlobalSettings; a new instance has zero sizes, False flags, Empty mode
     ''' and Nothing strings.

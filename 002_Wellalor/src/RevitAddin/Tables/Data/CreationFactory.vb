@@ -17,7 +17,7 @@ Public Class CreationFactory
         Dim cd As Table = Nothing
 
         ' Runs before the dialog opens, so it takes effect even when the user cancels.
-        Worksheet.PrepareWorksheet()
+        WorkbookData.WorkbookDataStore.ClearWorksheet(Worksheet)
 
         Dim dialog As TableEditDialog = Nothing
         Dim levelsElementCollection As ElementCollection = Nothing
@@ -26,7 +26,7 @@ Public Class CreationFactory
         cd = New Table(Nothing, levelsElementCollection, False)
 
         ' Set before the dialog is built so the dialog opens with this title.
-        cd.Caption = Labels.Levels
+        cd.Caption = My.Resources.Labels.Levels
         dialog = New TableEditDialog(cd, Worksheet.Workbook)
 
 
@@ -36,7 +36,7 @@ Public Class CreationFactory
 
             ' Any other result drops the table without touching the worksheet.
             If result = DialogResult.OK Then
-                Worksheet.AddTable(cd)
+                WorkbookData.WorkbookDataStore.AddTable(Worksheet, cd)
 
             End If
         Finally
@@ -52,13 +52,13 @@ Public Class CreationFactory
     Public Shared Sub CreateViews(Worksheet As Worksheet)
         Dim cd As Table = Nothing
 
-        Worksheet.PrepareWorksheet()
+        WorkbookData.WorkbookDataStore.ClearWorksheet(Worksheet)
 
         Dim dialog As TableEditDialog = Nothing
         Dim viewsElementCollection As ElementCollection = Nothing
         viewsElementCollection = ElementCollection.CreateOnlyForNewElements(BuiltInCategory.OST_Views)
         cd = New Table(Nothing, viewsElementCollection, False)
-        cd.Caption = Labels.Views
+        cd.Caption = My.Resources.Labels.Views
         dialog = New TableEditDialog(cd, Worksheet.Workbook)
 
 
@@ -66,7 +66,7 @@ Public Class CreationFactory
             Dim result As DialogResult = dialog.ShowDialog
 
             If result = DialogResult.OK Then
-                Worksheet.AddTable(cd)
+                WorkbookData.WorkbookDataStore.AddTable(Worksheet, cd)
 
             End If
         Finally
@@ -83,20 +83,20 @@ Public Class CreationFactory
     Public Shared Sub CreateSheets(Worksheet As Worksheet)
         Dim cd As Table = Nothing
 
-        Worksheet.PrepareWorksheet()
+        WorkbookData.WorkbookDataStore.ClearWorksheet(Worksheet)
 
         Dim dialog As TableEditDialog = Nothing
         Dim sheetsElementCollection As ElementCollection = Nothing
         sheetsElementCollection = ElementCollection.CreateOnlyForNewElements(BuiltInCategory.OST_Sheets)
         cd = New Table(Nothing, sheetsElementCollection, False)
-        cd.Caption = Labels.Sheets
+        cd.Caption = My.Resources.Labels.Sheets
         dialog = New TableEditDialog(cd, Worksheet.Workbook)
 
         Try
             Dim result As DialogResult = dialog.ShowDialog
 
             If result = DialogResult.OK Then
-                Worksheet.AddTable(cd)
+                WorkbookData.WorkbookDataStore.AddTable(Worksheet, cd)
 
             End If
         Finally
@@ -113,13 +113,13 @@ Public Class CreationFactory
     Public Shared Sub CreateRooms(Worksheet As Worksheet)
         Dim cd As Table = Nothing
 
-        Worksheet.PrepareWorksheet()
+        WorkbookData.WorkbookDataStore.ClearWorksheet(Worksheet)
 
         Dim dialog As TableEditDialog = Nothing
         Dim roomsElementCollection As ElementCollection = Nothing
         roomsElementCollection = ElementCollection.CreateOnlyForNewElements(BuiltInCategory.OST_Rooms)
         cd = New Table(Nothing, roomsElementCollection, False)
-        cd.Caption = Labels.Rooms
+        cd.Caption = My.Resources.Labels.Rooms
         dialog = New TableEditDialog(cd, Worksheet.Workbook)
 
 
@@ -127,7 +127,7 @@ Public Class CreationFactory
             Dim result As DialogResult = dialog.ShowDialog
 
             If result = DialogResult.OK Then
-                Worksheet.AddTable(cd)
+                WorkbookData.WorkbookDataStore.AddTable(Worksheet, cd)
 
             End If
         Finally

@@ -142,6 +142,10 @@ Namespace Wellalor.RevitAddin.Tables.Data
         ''' The given list serves as both the filtered and the displayed rows. No FilterData is set,
         ''' so GetData never refreshes it.
         ''' </summary>
+        ''' <summary> An empty collection; its FilterData decides what GetData collects. </summary>
+        Public Sub New()
+        End Sub
+
         Protected Sub New(elements As List(Of Element))
 
             _filteredElements = elements
@@ -412,7 +416,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                 End If
 
                 '-------------------------------------------------------------------------     ROOM TAG PARAMETER  ------------------------------------ 
-                If TryGetProperty(elem, "RoomNumber") Then
+                If elem.GetType().GetProperty("RoomNumber") IsNot Nothing Then
                     Dim lstBicHostCat As New List(Of BuiltInCategory)
                     lstBicHostCat.Add(CType(-2000011, BuiltInCategory))
                     lstBicHostCat.Add(CType(-2000038, BuiltInCategory))
@@ -461,7 +465,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                     If analyticalModel Is Nothing And Constants.CategoriesWithAnalyticalModel.Contains(
                                                         CType(elem.Category.Id.IntegerValue, BuiltInCategory)) Then
 
-                        Dim hostElem As Element = CollectorFilters.ElementsOfCategory(elem.Document, CType(elem.Category.Id.IntegerValue, BuiltInCategory), True) _
+                        Dim hostElem As Element = elem.Document.GetElementsOfCategory(CType(elem.Category.Id.IntegerValue, BuiltInCategory), False) _
                                                                   .FirstOrDefault(Function(it As Element) it.GetAnalyticalModel() IsNot Nothing)
 
                         If Not hostElem Is Nothing Then
@@ -478,9 +482,9 @@ Namespace Wellalor.RevitAddin.Tables.Data
                 End If
 
                 '-------------------------------------------------------------------------     ROOM PARAMETER   ----------------------------------------
-                Dim withToRoomTag As Boolean = TryGetProperty(elem, "ToRoom")
-                Dim withFromRoomTag As Boolean = TryGetProperty(elem, "FromRoom")
-                Dim withSpaceTag As Boolean = TryGetProperty(elem, "Space")
+                Dim withToRoomTag As Boolean = elem.GetType().GetProperty("ToRoom") IsNot Nothing
+                Dim withFromRoomTag As Boolean = elem.GetType().GetProperty("FromRoom") IsNot Nothing
+                Dim withSpaceTag As Boolean = elem.GetType().GetProperty("Space") IsNot Nothing
 
                 If (withToRoomTag OrElse withFromRoomTag OrElse withSpaceTag) Then
 
@@ -591,7 +595,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 
                 '-----------------------------------------------------------------------------------------------------------------------------
                 '-----------------------    SCHEDULEFIELD PARAMETER SHORTCUT --------------------------------------------------------------
-                For Each vs As ViewSchedule In CollectorFilters.OfType(Of ViewSchedule)(elem.Document).Where(
+                For Each vs As ViewSchedule In elem.Document.GetElements(Of ViewSchedule)().Where(
                                                     Function(it As ViewSchedule) _
                                                                       it.Definition.IsKeySchedule AndAlso
                                                                       it.Definition.CategoryId = elem.Category.Id)
@@ -739,7 +743,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
         Private Overloads Shared Function LookupAvailableAttributes(doc As Document, category As BuiltInCategory, isElementType As Boolean, includeAllSources As Boolean) As List(Of ObjectAttribute)
 
             Dim result As New List(Of ObjectAttribute)()
-            Dim elem As Element = CollectorFilters.ElementsOfCategory(doc, category, Not isElementType).FirstOrDefault()
+            Dim elem As Element = doc.GetElementsOfCategory(category, isElementType).FirstOrDefault()
 
             If elem Is Nothing Then
 
@@ -770,7 +774,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                     If isElementType Then
                         ' One symbol per family name is enough to collect that family's own
                         ' parameters. Distinct relies on the equality of ObjectAttribute.
-                        Dim symbols As List(Of FamilySymbol) = CollectorFilters.ElementsOfCategory(doc, category, False) _
+                        Dim symbols As List(Of FamilySymbol) = doc.GetElementsOfCategory(category, True) _
                                                                                .Where(Function(it As Element) TypeOf it Is FamilySymbol) _
                                                                                .Cast(Of FamilySymbol)() _
                                                                                .GroupBy(Function(it As FamilySymbol) it.FamilyName) _
@@ -784,7 +788,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                             familyAttrs = familyAttrs.Distinct().ToList()
                         End If
                     Else
-                        Dim instances As List(Of FamilyInstance) = CollectorFilters.ElementsOfCategory(doc, category, True) _
+                        Dim instances As List(Of FamilyInstance) = doc.GetElementsOfCategory(category, False) _
                                                                                    .Where(Function(it As Element) TypeOf it Is FamilyInstance) _
                                                                                    .Cast(Of FamilyInstance)() _
                                                                                    .GroupBy(Function(it As FamilyInstance) it.Symbol.FamilyName) _
@@ -1057,7 +1061,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
             ' an AttributeException tied to this entry is thrown. The entry is removed from the
             ' caller's list.
             Dim numberAttrData As ObjectAttributeData = GetAttributeData(elementlist, "Room Nummer", CType(-1012113, BuiltInParameter), True, False)
-            Dim roomPhase As Phase = CollectorFilters.OfType(Of Phase)(document).FirstOrDefault(Function(item As Phase) item.Name = CType(numberAttrData.Value, String))
+            Dim roomPhase As Phase = document.GetElements(Of Phase)().FirstOrDefault(Function(item As Phase) item.Name = CType(numberAttrData.Value, String))
             If roomPhase Is Nothing Then
                 Throw New AttributeException(String.Format("Phase with name {0} does not exists.", numberAttrData.Value), numberAttrData)
 
@@ -1074,7 +1078,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
             ' The title block entry may be empty. When no title block type matches, the sheet is
             ' created without a title block.
             Dim tbName As ObjectAttributeData = GetAttributeData(elementlist, "TitleBlock", CType(-1002050, BuiltInParameter), AttributeSource.TitleBlock, True, True)
-            Dim titleblock As ElementType = CollectorFilters.ElementTypeByName(document, CType(-2000280, BuiltInCategory), CType(tbName.Value, String))
+            Dim titleblock As ElementType = document.GetElementsOfCategory(CType(-2000280, BuiltInCategory), True).OfType(Of ElementType)().FirstOrDefault(Function(t) t.Name = CType(tbName.Value, String))
             Dim vs As ViewSheet = ViewSheet.Create(document, If(titleblock Is Nothing, ElementId.InvalidElementId, titleblock.Id))
 
             Return vs
@@ -1090,14 +1094,14 @@ Namespace Wellalor.RevitAddin.Tables.Data
 
             Dim planName As ObjectAttributeData = GetAttributeData(elementlist, "Plan Name", CType(-1005166, BuiltInParameter), True, False)
             Dim levelName As ObjectAttributeData = GetAttributeData(elementlist, "Level", CType(-1002050, BuiltInParameter), True, False)
-            Dim viewLevel As Level = CollectorFilters.ByName(Of Level)(document, CType(planName.Value, String))
+            Dim viewLevel As Level = document.GetElements(Of Level)().FirstOrDefault(Function(t) t.Name = CType(planName.Value, String))
 
             If viewLevel Is Nothing Then
                 Throw New AttributeException(String.Format("Level with name {0} not exists.", planName.Value), planName)
             End If
 
 
-            Dim viewType As ElementType = CollectorFilters.TypeByName(Of ViewFamilyType)(document, CType(levelName.Value, String))
+            Dim viewType As ElementType = document.GetElements(Of ViewFamilyType)().FirstOrDefault(Function(t) t.Name = CType(levelName.Value, String))
             If viewType Is Nothing Then
                 Throw New AttributeException(String.Format("Plan View with name {0} not exists.", levelName.Value), levelName)
             End If

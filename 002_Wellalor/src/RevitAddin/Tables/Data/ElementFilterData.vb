@@ -57,6 +57,19 @@ Namespace Wellalor.RevitAddin.Tables.Data
             Me.IsElementType = iselementtype
         End Sub
 
+        Public Sub New(onlyModelElement As Boolean, iselementtype As Boolean, scope As FilterScope)
+            Me.New(New List(Of BuiltInCategory), iselementtype)
+            Me.OnlyModelElement = onlyModelElement
+            Me.Scope = scope
+        End Sub
+
+        ''' <summary> The elements a schedule lists: its category, in its view when it has one. </summary>
+        Public Sub New(vs As ViewSchedule)
+            Me.New(CType(vs.Definition.CategoryId.IntegerValue, BuiltInCategory), False)
+            Me.IncludeLinkedElement = vs.Definition.IncludeLinkedFiles
+            Me.ViewUniqueID = vs.UniqueId
+        End Sub
+
         Public Sub New(type As Type)
             MyBase.New()
             Me.Categories = New List(Of BuiltInCategory)
@@ -212,7 +225,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                 End Using
             End If
             If includeLinkeElement Then
-                For Each link As RevitLinkInstance In doc.GetLinks(Of RevitLinkInstance)()
+                For Each link As RevitLinkInstance In doc.GetElements(Of RevitLinkInstance)()
                     Dim linkdoc As Document = link.GetLinkDocument
                     ' Links whose document is not loaded are skipped.
                     If linkdoc IsNot Nothing Then

@@ -127,7 +127,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                             Case BuiltInCategory.INVALID
                                 Return Nothing
                             Case CType(-2000279, BuiltInCategory)
-                                Return revitdoc.GetElements(Of ViewFamilyType)().Where(Function(it As ViewFamilyType) RevitUtils.IsViewType(it)).Cast(Of Element)().ToList()
+                                Return revitdoc.GetElements(Of ViewFamilyType)().Where(Function(it As ViewFamilyType) IsViewType(it)).Cast(Of Element)().ToList()
                             Case Else
                                 Return revitdoc.GetElementsOfCategory(category, False)
                         End Select
@@ -217,7 +217,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                     ' SetValue converts back with the same flag, so reading and writing use the
                     ' same units.
                     If UseDisplayUnit Then
-                        Return RevitUtils.ConvertFromInternalUnits(parameter.AsDouble(), parameter.DisplayUnitType)
+                        Return ToDoubleRounded(parameter.AsDouble(), parameter.DisplayUnitType)
                     Else
                         Return parameter.AsDouble()
                     End If
@@ -238,7 +238,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
             ' Comparing with GetValue's own output (labels, booleans, display units) means an
             ' unchanged cell returns False without writing to the model.
             Dim currentValue As Object = GetValue(a)
-            If CompareUtils.AreEqual(c, currentValue) Then
+            If Utils.Helpers.ValuesEqual(c, currentValue) Then
                 Return False
             End If
             ' A read-only parameter that is not shared is reported as handled (True) without being
@@ -336,7 +336,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
         Private Function GetIntegerValueFromText(revitdoc As Document, parameterId As BuiltInParameter, text As String) As Integer?
             Select Case parameterId
                 Case CType(-1002053, BuiltInParameter)
-                    Dim worksets As System.Collections.Generic.List(Of Workset) = RevitUtils.GetWorksets(revitdoc, WorksetKind.UserWorkset)
+                    Dim worksets As System.Collections.Generic.List(Of Workset) = CollectWorksets(revitdoc, WorksetKind.UserWorkset)
                     ' Only user worksets are searched, by exact name; with duplicate names the
                     ' first one wins.
                     Dim workset As Workset = worksets.FirstOrDefault(Function(it As Workset) it.Name = text)

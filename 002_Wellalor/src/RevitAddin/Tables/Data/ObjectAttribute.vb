@@ -212,9 +212,9 @@ Namespace Wellalor.RevitAddin.Tables.Data
                 Case AttributeSource.ProjectInfo
                     Return element.Document.ProjectInformation
                 Case AttributeSource.TitleBlock
-                    Return TryCast(element, ViewSheet).TitleBlock
+                    Return TryCast(element, ViewSheet).GetTitleBlock()
                 Case AttributeSource.TitleBlockType
-                    Dim bloc As Element = TryCast(element, ViewSheet).TitleBlock
+                    Dim bloc As Element = TryCast(element, ViewSheet).GetTitleBlock()
                     Return If(bloc IsNot Nothing, element.Document.GetElement(bloc.GetTypeId()), Nothing)
                 Case AttributeSource.Analytical
                     Return element.GetAnalyticalModel()

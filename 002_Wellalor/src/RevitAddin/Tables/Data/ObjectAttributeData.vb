@@ -6,6 +6,8 @@ Namespace Wellalor.RevitAddin.Tables.Data
         Public Property Cell As Cell
         Public Property Value As Object
         Public Property Exception As Exception
+        ''' <summary> Sheet column index of the cell. </summary>
+        Public Property Column As Integer
         Public Function SaveData(obj As Object, ignoreNullOrEmpty As Boolean) As Boolean
             ' Reset so an earlier save's error does not linger.
             Me.Exception = Nothing

@@ -16,7 +16,7 @@ Public Class ReportFactory
     ''' summed.
     ''' </summary>
     Public Shared Sub CreateModelBasedElementsReport(ByVal Worksheet As Worksheet, ByVal RevitDBDocument As Document)
-        Worksheet.ClearWorksheet()
+        WorkbookData.WorkbookDataStore.ClearWorksheet(Worksheet)
 
         ' Only this report passes a filter scope. The other reports pass a single category, a
         ' class or a workset collection.
@@ -56,7 +56,7 @@ Public Class ReportFactory
 
         ReportTable.FormatOptions.ShowGridLines = False
         ReportTable.FormatOptions.ShowSheetHeadings = True
-        Worksheet.AddTable(ReportTable)
+        WorkbookData.WorkbookDataStore.AddTable(Worksheet, ReportTable)
     End Sub
 
     ''' <summary>
@@ -114,7 +114,7 @@ Public Class ReportFactory
         ReportTable.FormatOptions.ShowGridLines = False
         ReportTable.FormatOptions.ShowSheetHeadings = True
 
-        Worksheet.AddTable(ReportTable)
+        WorkbookData.WorkbookDataStore.AddTable(Worksheet, ReportTable)
 
     End Sub
 
@@ -123,7 +123,7 @@ Public Class ReportFactory
     ''' group becomes one row.
     ''' </summary>
     Public Shared Sub CreatePlacedRoomsReport(ByVal Worksheet As Worksheet, ByVal RevitDBDocument As Document)
-        Worksheet.ClearWorksheet()
+        WorkbookData.WorkbookDataStore.ClearWorksheet(Worksheet)
 
         Dim CategoriesFilter As ElementCollection = ElementCollection.Create(BuiltInCategory.OST_Rooms, False)
 
@@ -157,7 +157,7 @@ Public Class ReportFactory
         ReportTable.FormatOptions.ShowGridLines = False
         ReportTable.FormatOptions.ShowSheetHeadings = True
 
-        Worksheet.AddTable(ReportTable)
+        WorkbookData.WorkbookDataStore.AddTable(Worksheet, ReportTable)
 
     End Sub
 
@@ -188,7 +188,7 @@ Public Class ReportFactory
         Dim obAttribs As List(Of ObjectAttribute)
         Dim FormulaMessage As String
 
-        Worksheet.ClearWorksheet()
+        WorkbookData.WorkbookDataStore.ClearWorksheet(Worksheet)
 
         CategoryBuiltInCategory = Nothing
         Using CategoryDialog As Dialogs.CategoriesDialog = New Dialogs.CategoriesDialog(RevitDBDocument.Settings.Categories, False, Nothing)
@@ -227,7 +227,7 @@ Public Class ReportFactory
 
         ReportTable.ShowGrandTotal = True
         ReportTable.ShowGrandTotalCount = True
-        Worksheet.AddTable(ReportTable)
+        WorkbookData.WorkbookDataStore.AddTable(Worksheet, ReportTable)
 
         FirstColumnIndex = ReportTable.Columns(0).GetColumnIndex()
         DataFirstRowIndex = ReportTable.DataFirstRowIndex
@@ -288,7 +288,7 @@ Public Class ReportFactory
 
         'Counts the views by whether they are placed on a sheet
 
-        Worksheet.ClearWorksheet()
+        WorkbookData.WorkbookDataStore.ClearWorksheet(Worksheet)
 
         Dim obAttribs As List(Of ObjectAttribute)
         Dim CategoriesFilter As ElementCollection
@@ -328,7 +328,7 @@ Public Class ReportFactory
 
         ReportTable.FormatOptions.ShowGridLines = False
         ReportTable.FormatOptions.ShowSheetHeadings = True
-        Worksheet.AddTable(ReportTable)
+        WorkbookData.WorkbookDataStore.AddTable(Worksheet, ReportTable)
     End Sub
 
 
@@ -347,7 +347,7 @@ Public Class ReportFactory
         'different formats for the header row and for the category columns
         'create the footer
 
-        Worksheet.ClearWorksheet()
+        WorkbookData.WorkbookDataStore.ClearWorksheet(Worksheet)
 
         Const NumColumnsBetween As Integer = 4
         Const CaptionRowName As String = "k_SHAREDPARAMETER"
@@ -546,13 +546,13 @@ Public Class ReportFactory
     Public Shared Sub CreateViewFamilyReport(ByVal Worksheet As Worksheet, ByVal RevitDBDocument As Document)
         'This is a report that counts the views per view family.
 
-        Worksheet.ClearWorksheet()
+        WorkbookData.WorkbookDataStore.ClearWorksheet(Worksheet)
 
         Dim CategoriesFilter As ElementCollection
         CategoriesFilter = ElementCollection.Create(BuiltInCategory.OST_Views, False)
         ' Adds the extra view attributes before the filters and columns that read from this
         ' collection are set up.
-        CategoriesFilter.ExtraAvailableAttributes.AddRange(Utils.Funktionen.GetViewAttributes())
+        CategoriesFilter.ExtraAvailableAttributes.AddRange(SpecialListAttributes.GetAllViewBasicPropertiesList())
         CategoriesFilter.AttributeFilters.Add(AttributeFilter.Create(ClassProperty.Create(GetType(Autodesk.Revit.DB.View), My.Resources.PropertyNames.c_View, Nothing, False, AttributeSource.Element, Nothing), AttributeFilterType.Equal, False))
 
         Dim obAttribs As List(Of ObjectAttribute)
@@ -586,7 +586,7 @@ Public Class ReportFactory
         ReportTable.FormatOptions.ShowGridLines = False
         ReportTable.FormatOptions.ShowSheetHeadings = True
 
-        Worksheet.AddTable(ReportTable)
+        WorkbookData.WorkbookDataStore.AddTable(Worksheet, ReportTable)
 
     End Sub
 
@@ -598,7 +598,7 @@ Public Class ReportFactory
 
         ' This report will list out numbers of elements against each workset
 
-        Worksheet.ClearWorksheet()
+        WorkbookData.WorkbookDataStore.ClearWorksheet(Worksheet)
 
         ' Collections to store worksets and elements info
         Dim worksets As New WorksetCollection
@@ -639,7 +639,7 @@ Public Class ReportFactory
         ReportTable.FormatOptions.ShowGridLines = False
         ReportTable.FormatOptions.ShowSheetHeadings = True
 
-        Worksheet.AddTable(ReportTable)
+        WorkbookData.WorkbookDataStore.AddTable(Worksheet, ReportTable)
 
     End Sub
 

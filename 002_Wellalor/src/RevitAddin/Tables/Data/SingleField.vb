@@ -15,7 +15,13 @@ Namespace Wellalor.RevitAddin.Tables.Data
 
 #Region "Constructors"
         Friend Sub New()
+            MyBase.New(String.Empty)
+        End Sub
 
+        ''' <summary> A field showing the attribute of the target, a Document or an Element. </summary>
+        Public Sub New(target As Object, attribute As ObjectAttribute)
+            MyBase.New(String.Empty)
+            SetAttribute(target, attribute)
         End Sub
 #End Region
 

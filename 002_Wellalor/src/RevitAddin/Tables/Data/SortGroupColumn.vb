@@ -24,10 +24,34 @@ Partial Public Class SortGroupColumn
   <System.Xml.Serialization.XmlIgnore()>
   Public Property Column() As TableColumn
 
+  ''' <summary> The rule refers to a column. </summary>
+  Public ReadOnly Property HasColumn As Boolean
+    Get
+      Return Column IsNot Nothing
+    End Get
+  End Property
+
+  ''' <summary> The rule's column is still shown in the table. </summary>
+  Public ReadOnly Property IsValid As Boolean
+    Get
+      Return Column IsNot Nothing AndAlso Column.Visible
+    End Get
+  End Property
+
+  ''' <summary> Every rule with a column sorts the rows by it. </summary>
+  Public ReadOnly Property IsSorted As Boolean
+    Get
+      Return HasColumn
+    End Get
+  End Property
+
   ''' <summary>
   ''' Only the column's ID is kept, and Column stays Nothing until a caller sets it. The column
   ''' argument must not be Nothing, since its ID is read.
   ''' </summary>
+  Public Sub New()
+  End Sub
+
   Public Sub New(ByVal column As TableColumn)
 
     MyBase.New()

@@ -1,6 +1,6 @@
 Imports Autodesk.Revit.DB
 Imports DevExpress.XtraSpreadsheet
-Imports Wellalor.RevitAddin.Tables.My.Resources
+Imports My.Resources
 Namespace Wellalor.RevitAddin.Tables.Data
 ''' <summary>
 ''' Builds each fixed review list: every method configures an ElementCollection and then hands it,
@@ -189,6 +189,17 @@ Public Class SpecialListFactory
         Dim SpecialListItems As ElementCollection
         SpecialListItems = ElementCollection.Create(GetType(DimensionType))
         CreateSpecialList(SpecialListItems, SpreadSheet, ElementListStrings.elementlistname_1773)
+    End Sub
+    ''' <summary>
+    ''' Puts the list on the active sheet as a table titled with the list's name: the element name,
+    ''' then the list's extra columns.
+    ''' </summary>
+    Private Shared Sub CreateSpecialList(ByVal SpecialListItems As ElementCollection, ByVal SpreadSheet As SpreadsheetControl, ByVal title As String)
+        Dim attributes As New List(Of ObjectAttribute) From {ClassProperty.Create(GetType(Element), "Name", Nothing, False, AttributeSource.Element, Nothing)}
+        attributes.AddRange(SpecialListItems.ExtraAvailableAttributes)
+        Dim table As New Table(attributes, SpecialListItems, False)
+        table.Caption = title
+        WorkbookData.WorkbookDataStore.AddTable(SpreadSheet.ActiveWorksheet, table)
     End Sub
 End Class
 End Namespace

@@ -59,10 +59,9 @@ Namespace Wellalor.RevitAddin.Tables.Data
         End Function
 
         ''' <summary>
-        ''' Protected Constructor, as this instance shall be created
-        ''' through the static factory method only.
+        ''' Instances are created through the static factory method, and by ObjectAttribute.Clone.
         ''' </summary>
-        Protected Sub New()
+        Friend Sub New()
             MyBase.New()
         End Sub
 
@@ -87,7 +86,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                     End If
                     ' Elements are counted in the active document, not in the document the workset
                     ' came from.
-                    Return Utils.CollectorHelper.GetWorksetElements(Utils.MyRegistry.ActiveUIDocument.Document, wset).Count
+                    Return New FilteredElementCollector(Utils.MyRegistry.ActiveUIDocument.Document).WherePasses(New ElementWorksetFilter(wset.Id)).GetElementCount()
                 Case SpecialParameterType.Workset_Active
                     Dim wset As Workset = TryCast(obj, Workset)
                     If wset IsNot Nothing Then
@@ -99,7 +98,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                     If elem Is Nothing Then
                         Return Nothing
                     End If
-                    Return Utils.ElementHelper.GetInstanceCount(elem)
+                    Return New FilteredElementCollector(elem.Document).WhereElementIsNotElementType().Where(Function(i) i.GetTypeId() = elem.Id).Count()
                 Case SpecialParameterType.Count
                     ' Each object contributes 1, so summing the column gives the row count.
                     Return 1
@@ -170,7 +169,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 
             For Each viewId As ElementId In sheet.GetAllPlacedViews()
                 Dim viewElem As Autodesk.Revit.DB.Element = sheet.Document.GetElement(viewId)
-                lst.Add(Utils.ElementHelper.GetValueForString(viewElem))
+                lst.Add(Utils.Helpers.ToDisplayString(viewElem))
             Next
 
             Return String.Join(Utils.Constants.SeperatorInObjectList, lst)
@@ -277,7 +276,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
             ' if it is a room, try ClosedShell method.
             Dim rm = TryCast(elem, Autodesk.Revit.DB.Architecture.Room)
             If Not rm Is Nothing Then
-                Dim solids As List(Of Solid) = Utils.GeometryUtils.GetSolids(rm.ClosedShell)
+                Dim solids As List(Of Solid) = FilterForValidatedSolids(rm.ClosedShell)
                 If solids.Count > 0 Then
                     boundRect = solids.First().GetBoundingBox()
                 End If
@@ -287,13 +286,13 @@ Namespace Wellalor.RevitAddin.Tables.Data
 
             Select Case Me.SpecialType
                 Case SpecialParameterType.Geometry_Max_Height
-                    Return Utils.GeometryUtils.ConvertFromInternalUnits(boundRect.Max.Z, displayUnits)
+                    Return ToDoubleRounded(boundRect.Max.Z, displayUnits)
                 Case SpecialParameterType.Geometry_Min_Height
-                    Return Utils.GeometryUtils.ConvertFromInternalUnits(boundRect.Min.Z, displayUnits)
+                    Return ToDoubleRounded(boundRect.Min.Z, displayUnits)
                 Case SpecialParameterType.Geometry_Center_Height
                     ' This is the midpoint of the box heights, taken before unit conversion. For
                     ' example, Min.Z 0 and Max.Z 3 give 1.5.
-                    Return Utils.GeometryUtils.ConvertFromInternalUnits((boundRect.Min.Z + boundRect.Max.Z) / 2, displayUnits)
+                    Return ToDoubleRounded((boundRect.Min.Z + boundRect.Max.Z) / 2, displayUnits)
             End Select
 
             Return Nothing
@@ -305,7 +304,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
             Dim centroid As XYZ
             If elem Is Nothing Then Return Nothing
             ' Volume, area and centroid are all Nothing when the element has no solids.
-            solidList = Utils.GeometryUtils.GetSolids(elem)
+            solidList = GetSolidsFromElement(elem)
             If solidList.Count > 0 Then
                 Select Case Me.SpecialType
                     Case SpecialParameterType.Geometry_Volumne
@@ -336,7 +335,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 
             ' The volumes of all solids are summed before the total is converted to display volume
             ' units.
-            Return Utils.GeometryUtils.ConvertFromInternalUnits(aSolidList.Sum(Function(it) it.Volume), displayUnits)
+            Return ToDoubleRounded(aSolidList.Sum(Function(it) it.Volume), displayUnits)
         End Function
 
         Private Function GetFeatureSurfaceArea(aDoc As Document, aSolidList As List(Of Solid)) As Double
@@ -345,7 +344,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 
             ' The surface areas of all solids are summed before the total is converted to display
             ' area units.
-            Return Utils.GeometryUtils.ConvertFromInternalUnits(aSolidList.Sum(Function(it) it.SurfaceArea), displayUnits)
+            Return ToDoubleRounded(aSolidList.Sum(Function(it) it.SurfaceArea), displayUnits)
         End Function
 
         Private Function GetFeatureCentroid(aDoc As Document, aSolidList As List(Of Solid)) As XYZ
@@ -367,7 +366,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
             average = sum / volumeSum
             ' Each coordinate is converted from internal units to the document's display length
             ' units.
-            Return New XYZ(Utils.GeometryUtils.ConvertFromInternalUnits(average.X, displayUnits), Utils.GeometryUtils.ConvertFromInternalUnits(average.Y, displayUnits), Utils.GeometryUtils.ConvertFromInternalUnits(average.Z, displayUnits))
+            Return New XYZ(ToDoubleRounded(average.X, displayUnits), ToDoubleRounded(average.Y, displayUnits), ToDoubleRounded(average.Z, displayUnits))
         End Function
 
         Private Function PerformSheetOperation(obj As Object, value As Object) As Boolean
@@ -389,7 +388,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                 ' This set is the list of views to remove. Each view named in the value is taken
                 ' out of it below, and whatever is left at the end has its viewport deleted.
                 Dim allPlacedViewsSheet = sheet.GetAllPlacedViews()
-                Dim allDocViews = Utils.CollectorHelper.GetAllViews(sheet.Document, False)
+                Dim allDocViews = sheet.Document.GetElements(Of View)().Where(Function(v) Not v.IsTemplate)
 
                 Dim listNewViewIds = New List(Of ElementId)()
                 Dim outline As BoundingBoxUV = sheet.Outline
@@ -397,7 +396,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                 For Each viewName As String In arrTypes
                     ' Names are trimmed and compared with each view's display string. The first
                     ' matching view wins, and names that match no view are ignored.
-                    Dim matchedView As View = allDocViews.FirstOrDefault(Function(it) Utils.ElementHelper.GetValueForString(it) = viewName.Trim())
+                    Dim matchedView As View = allDocViews.FirstOrDefault(Function(it) Utils.Helpers.ToDisplayString(it) = viewName.Trim())
                     If Not matchedView Is Nothing Then
                         If allPlacedViewsSheet.Contains(matchedView.Id) Then
                             allPlacedViewsSheet.Remove(matchedView.Id)
@@ -623,7 +622,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
             Dim elem As Autodesk.Revit.DB.Element = CType(obj, Autodesk.Revit.DB.Element)
             ' Besides the colour, the surface pattern is switched to the first solid fill pattern
             ' in the document. Without such a pattern, only the colour changes.
-            Dim fillElem As FillPatternElement = Utils.CollectorHelper.GetElementsOfClass(Of FillPatternElement)(elem.Document) _
+            Dim fillElem As FillPatternElement = elem.Document.GetElements(Of FillPatternElement)() _
                 .FirstOrDefault(Function(it) it.GetFillPattern().IsSolidFill)
             If Not fillElem Is Nothing Then
                 ogs = ogs.SetSurfaceForegroundPatternId(fillElem.Id)
@@ -728,7 +727,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
         Public Overloads Function GetSelectionList(revitdoc As Autodesk.Revit.DB.Document) As List(Of Autodesk.Revit.DB.Element)
             Select Case Me.SpecialType
                 Case SpecialParameterType.Sheet_PlacedViews
-                    Return Utils.CollectorHelper.GetAllViews(revitdoc, False) _
+                    Return revitdoc.GetElements(Of View)().Where(Function(v) Not v.IsTemplate) _
                             .Cast(Of Autodesk.Revit.DB.Element)() _
                             .Where(Function(it) String.IsNullOrEmpty(it.Parameter(CType(-1005206, BuiltInParameter)).AsString())).ToList()
                 Case Else

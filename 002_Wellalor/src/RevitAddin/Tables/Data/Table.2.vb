@@ -5,26 +5,6 @@ Namespace Wellalor.RevitAddin.Tables.Data
 	Partial Public Class Table
 		Inherits ConnectedObject
 
-		' first row of the table
-		Private topRow As Integer
-
-		' last row of the table, including the summary section
-		Private bottomRow As Integer
-
-		' first data row
-		Private firstDataRow As Integer
-
-		' last data row
-		Private lastDataRow As Integer
-
-		' first column of the table
-		Private leftColumn As Integer
-
-		''' <summary>
-		''' Worksheet row indexes that UpdateStyle checks to pick a row's style.
-		''' </summary>
-		Private categoryRows, summaryRows, flagRows As List(Of Integer)
-
 		''' <summary>
 		''' <see cref="Table.UpdateStyle"/>
 		''' Update a table's primary formatting 
@@ -34,7 +14,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 			Dim rowstyle As RowType
 			' A negative top row means no defined name has been connected yet, so there is nothing
 			' to format.
-			If Not (topRow >= 0) Then
+			If Not (mHeaderRowIndex >= 0) Then
 				Return
 			End If
 			' EndUpdate sits in Finally so the workbook always leaves batch mode, even when
@@ -42,17 +22,17 @@ Namespace Wellalor.RevitAddin.Tables.Data
 			Worksheet.Workbook.BeginUpdate()
 			Try
 				SetDoNotTrackObjects(True)
-				If firstDataRow >= 0 And lastDataRow >= 0 Then
+				If mDataFirstRowIndex >= 0 And mDataLastRowIndex >= 0 Then
 					rowc = 1
-					For row As Integer = firstDataRow To lastDataRow
+					For row As Integer = mDataFirstRowIndex To mDataLastRowIndex
 						If Worksheet.Rows(row).Visible Then
 							' A row listed in more than one list takes the first match: flagged,
 							' then category, then summary.
-							If flagRows.Contains(row) Then
+							If mSortGroupDataRowIndex.Contains(row) Then
 								rowstyle = RowType.FlaggedRow
-							ElseIf categoryRows.Contains(row) Then
+							ElseIf mSortGroupHeaderRowIndex.Contains(row) Then
 								rowstyle = RowType.CategoryRow
-							ElseIf summaryRows.Contains(row) Then
+							ElseIf mSortGroupFooterRowIndex.Contains(row) Then
 								rowstyle = RowType.SummaryRow
 							Else
 								' rowc grows only for visible rows, so striping keeps alternating
@@ -69,8 +49,8 @@ Namespace Wellalor.RevitAddin.Tables.Data
 						End If
 					Next
 				End If
-				If (bottomRow >= 0) Then
-					FormatRow(Worksheet, RowType.BottomRow, bottomRow)
+				If (mFooterRowIndex >= 0) Then
+					FormatRow(Worksheet, RowType.BottomRow, mFooterRowIndex)
 				End If
 			Catch ex As Exception
 				Throw New Exceptions.ApplicationException(My.Resources.TableApplicationException, ex)
@@ -92,7 +72,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 			Dim chart As DevExpress.Spreadsheet.Charts.Chart
 			' Positions are refreshed before the chart and column names are removed; the base
 			' disconnect runs last.
-			JustReposition(True, True)
+			UpdateSheetIndexes(True, True)
 			RefreshChart()
 			chart = Worksheet.Charts.GetChartById(ChartOptions.ChartId)
 			If chart IsNot Nothing Then
@@ -117,7 +97,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 			Dim columnindex As Integer
 			Dim cell As DevExpress.Spreadsheet.Cell
 			MyBase.ConnectDefinedName(worksheet, range)
-			topRow = range.TopRowIndex
+			mHeaderRowIndex = range.TopRowIndex
 			' columnindex advances only for visible columns, so headers are written side by side
 			' from the left edge.
 			columnindex = range.LeftColumnIndex
@@ -125,7 +105,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 				If Not column.Visible Then
 					Continue For
 				End If
-				cell = worksheet(topRow, columnindex)
+				cell = worksheet(mHeaderRowIndex, columnindex)
 				SetTableFormatting(column, worksheet, cell)
 				If column.IsKey Then
 					' The key column stays in the sheet for object lookup but is hidden from view.
@@ -133,7 +113,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 				End If
 				columnindex += 1
 			Next
-			JustReposition(True, True)
+			UpdateSheetIndexes(True, True)
 			SetDoNotTrackObjects(False)
 			RefreshLayout()
 		End Sub
@@ -152,8 +132,8 @@ Namespace Wellalor.RevitAddin.Tables.Data
 			Dim newtable As Table = DirectCast(MyBase.Clone, Table)
 			For Each column As TableColumn In newtable.Columns
 				' Rebinds each copied column and its attribute to the copy.
-				column.SetBoundElement(newtable)
-				column.BoundAttribute.SetBoundColumn(column)
+				column.Table = newtable
+				column.BoundAttribute.Host = column
 			Next
 			Return newtable
 		End Function
@@ -167,20 +147,20 @@ Namespace Wellalor.RevitAddin.Tables.Data
 			End If
 
 			If (keycolumn IsNot Nothing) Then
-				JustReposition(False, True)
+				UpdateSheetIndexes(False, True)
 				For Each range As DevExpress.Spreadsheet.Range In Worksheet.GetSelectedRanges()
 					' Matches by reference, so only a selected range that is exactly a column's
 					' span enables the nested lookup.
-					Dim col As TableColumn = Me.Columns.FirstOrDefault(Function(c) c.Span Is range)
+					Dim col As TableColumn = Me.Columns.FirstOrDefault(Function(c) c.DefinedName IsNot Nothing AndAlso c.DefinedName.Range Is range)
 					For rowno As Integer = range.TopRowIndex To range.BottomRowIndex
 
-						If rowno < Me.firstDataRow Then
+						If rowno < Me.mDataFirstRowIndex Then
 							Continue For
 						End If
 
 						' Rows only grow within a range, so the first row past the data ends this
 						' range.
-						If rowno > Me.lastDataRow Then
+						If rowno > Me.mDataLastRowIndex Then
 							Exit For
 						End If
 
@@ -246,15 +226,15 @@ Namespace Wellalor.RevitAddin.Tables.Data
 		Public Sub UpdateColumns()
 			Dim docmgr As DevExpress.Spreadsheet.IWorkbook = Me.Worksheet.Workbook
 			Try
-				JustReposition(True, True)
-				Dim startrow As Integer = topRow
+				UpdateSheetIndexes(True, True)
+				Dim startrow As Integer = mHeaderRowIndex
 				Dim insertcount As Integer = 0
 				Dim endrow As Integer
 				' The column span reaches the summary section when there is one.
 				If HasSummarySection Then
-					endrow = bottomRow
+					endrow = mFooterRowIndex
 				Else
-					endrow = lastDataRow
+					endrow = mDataLastRowIndex
 				End If
 
 				Dim processedFieldcount As Integer = 0
@@ -263,11 +243,11 @@ Namespace Wellalor.RevitAddin.Tables.Data
 				Dim deleterange, formatrange As DevExpress.Spreadsheet.Range
 				Dim cell As DevExpress.Spreadsheet.Cell
 				For Each column In Columns
-					insertpos = leftColumn + processedFieldcount
+					insertpos = mLeftColumnIndex + processedFieldcount
 					' Target slot is the left column plus the count of visible columns already
 					' placed, so hidden columns leave no gap.
 					formatrange = Worksheet.Range.FromLTRB(insertpos, startrow, insertpos, endrow)
-					If column.IsConnectedTo(docmgr) Then
+					If column.ValidateDefinedName(docmgr) Then
 						columnPos = column.GetColumnIndex()
 						If column.Visible Then
 							If insertpos <> columnPos Then
@@ -295,7 +275,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 						processedFieldcount = processedFieldcount + 1
 					End If
 				Next
-				JustReposition(True, False)
+				UpdateSheetIndexes(True, False)
 				RefreshLayout()
 				If insertcount > 0 Then
 					SetCellChangesRaiseEvents(False)
@@ -306,13 +286,13 @@ Namespace Wellalor.RevitAddin.Tables.Data
 		End Sub
 
 		Public Sub ClearColumnFormat()
-			Columns.ForEach(Sub(c) c.FormatSpan(Worksheet))
+			Columns.ForEach(Sub(c) c.FormatOptions.Clear())
 		End Sub
 
 		Public Sub ResetSplitRow()
-			FormatOptions.SplitRows = 0
-			' The label heading ends one row below the header, e.g. topRow 4 gives 5.
-			FormatOptions.EndLabelHeadingRows = topRow + 1
+			FormatOptions.SplitLeftPosition = 0
+			' The label heading ends one row below the header, e.g. mHeaderRowIndex 4 gives 5.
+			FormatOptions.SplitTopPosition = mHeaderRowIndex + 1
 		End Sub
 
 	End Class

@@ -6,18 +6,6 @@ Namespace Wellalor.RevitAddin.Tables.Data
 	Partial Public Class Table
 		Inherits ConnectedObject
 
-		Private bAYiEHsmLU As Integer
-		Private x7fihpZbcA As Integer
-		Private iTZiaDiG2D As Integer
-		Private KkGivbmbnb As Integer
-		Private M2gibtdcr6 As Integer
-		Private tteiYm3p1v As Integer
-		Private WeBi5bYBvM As Integer
-		Private KAlim2B8Gy As Integer
-		Private LRdil2OhGT As List(Of Integer)
-		Private FaNirf5WWs As List(Of Integer)
-		Private JZWiXkvDY9 As List(Of Integer)
-		Private NcLiJNC0MC As Range
 
 		Public Sub UpdateColumns(ByVal tablecolumns As TableColumnCollection)
 			If Not AllowChangeColumns Then
@@ -41,10 +29,10 @@ Namespace Wellalor.RevitAddin.Tables.Data
 				Worksheet.Workbook.Calculate()
 				UpdateSheetIndexes(True, True)
 
-				Dim ri As Integer = bAYiEHsmLU
+				Dim ri As Integer = mHeaderRowIndex
 				Dim colcursor As Integer = 0
 				' The grand total row is included in the rebuilt span only when it is shown.
-				Dim rcol As Integer = If(ShowGrandTotal, x7fihpZbcA, KkGivbmbnb)
+				Dim rcol As Integer = If(ShowGrandTotal, mFooterRowIndex, mDataLastRowIndex)
 
 				Dim insertcolindexspan As Integer = 0
 				Dim objcol As TableColumn = GetKeyColumn()
@@ -60,9 +48,9 @@ Namespace Wellalor.RevitAddin.Tables.Data
 
 				For index As Integer = 0 To tablecolumns.Count - 1
 					' Columns are laid out left to right from the table's leftmost column in the
-					' order of tablecolumns. With M2gibtdcr6 = 3 and two columns already placed,
+					' order of tablecolumns. With mLeftColumnIndex = 3 and two columns already placed,
 					' the next one goes to column 5.
-					newcolindex = M2gibtdcr6 + insertcolindexspan
+					newcolindex = mLeftColumnIndex + insertcolindexspan
 					Dim newcolrange As Range = Worksheet _
 						.Range _
 						.FromLTRB(newcolindex, ri, newcolindex, rcol)
@@ -79,7 +67,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 							Continue For
 						End If
 
-						If column.BelongsToPivotTable(workbook) Then
+						If column.ValidateDefinedName(workbook) Then
 							Dim existingcolindex As Integer = column.GetColumnIndex()
 							If tblcol.IsDataLinked Then
 								If newcolindex <> existingcolindex Then
@@ -212,7 +200,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 			Dim rowindex As Integer
 
 			' Recomputed when asked, or when the bounds are still unset (-1).
-			If updatecolumns Or M2gibtdcr6 = -1 Or tteiYm3p1v = -1 Then
+			If updatecolumns Or mLeftColumnIndex = -1 Or mRightColumnIndex = -1 Then
 				ld = New List(Of Integer)
 				lt = New List(Of Integer)
 
@@ -231,79 +219,76 @@ Namespace Wellalor.RevitAddin.Tables.Data
 				Next
 
 				If ld.Count > 0 Then
-					M2gibtdcr6 = ld.Min()
-					WeBi5bYBvM = lt.Min()
-					tteiYm3p1v = ld.Max()
-					KAlim2B8Gy = lt.Max()
+					mLeftColumnIndex = ld.Min()
+					mTopRowIndex = lt.Min()
+					mRightColumnIndex = ld.Max()
+					mBottomRowIndex = lt.Max()
 				End If
 			End If
 
-			If updaterows Or bAYiEHsmLU = -1 Then
+			If updaterows Or mHeaderRowIndex = -1 Then
 				shift = New RowShiftAction()
 				tblrange = DefinedName.Range
 				' rowShift is how far the table top has moved since the last call; it is 0 on the
 				' first call. A previous top of 10 and a current top of 13 give a shift of 3.
-				shift.rowShift = If(bAYiEHsmLU = -1, 0, tblrange.TopRowIndex - bAYiEHsmLU)
-				bAYiEHsmLU = tblrange.TopRowIndex
+				shift.rowShift = If(mHeaderRowIndex = -1, 0, tblrange.TopRowIndex - mHeaderRowIndex)
+				mHeaderRowIndex = tblrange.TopRowIndex
 
-				iTZiaDiG2D = tblrange.TopRowIndex + 1
-				rowindex = iTZiaDiG2D
+				mDataFirstRowIndex = tblrange.TopRowIndex + 1
+				rowindex = mDataFirstRowIndex
 				Do While Not IsInsertableColumn(rowindex)
 					rowindex += 1
 				Loop
 
-				If rowindex = iTZiaDiG2D Then
-					x7fihpZbcA = -1
-					iTZiaDiG2D = -1
-					KkGivbmbnb = -1
+				If rowindex = mDataFirstRowIndex Then
+					mFooterRowIndex = -1
+					mDataFirstRowIndex = -1
+					mDataLastRowIndex = -1
 				End If
 
 				If Not ShowGrandTotal Then
-					x7fihpZbcA = -1
-					KkGivbmbnb = rowindex - 1
+					mFooterRowIndex = -1
+					mDataLastRowIndex = rowindex - 1
 				Else
 					' The grand total takes the last row before the first insertable row, and the
 					' data ends one row above it. With top 5 and rowindex 9, the grand total is
 					' row 8 and the data ends at row 7; without a grand total the data ends at row
 					' 8.
-					x7fihpZbcA = rowindex - 1
-					KkGivbmbnb = x7fihpZbcA - 1
+					mFooterRowIndex = rowindex - 1
+					mDataLastRowIndex = mFooterRowIndex - 1
 				End If
 
 				If shift.rowShift <> 0 Then
-					If JZWiXkvDY9.Count > 0 Then
-						JZWiXkvDY9.ForEach(
-							AddressOf shift.ShiftGrandTotalIndex)
+					If mSortGroupFooterRowIndex.Count > 0 Then
+						mSortGroupFooterRowIndex = mSortGroupFooterRowIndex.Select(Function(i) i + shift.rowShift).ToList()
 					End If
 
-					If LRdil2OhGT.Count > 0 Then
-						LRdil2OhGT.ForEach(
-							AddressOf shift.ShiftColumnIndex)
+					If mSortGroupDataRowIndex.Count > 0 Then
+						mSortGroupDataRowIndex = mSortGroupDataRowIndex.Select(Function(i) i + shift.rowShift).ToList()
 					End If
 
-					If FaNirf5WWs.Count > 0 Then
-						FaNirf5WWs.ForEach(
-							AddressOf shift.ShiftTableColumnIndex)
+					If mSortGroupHeaderRowIndex.Count > 0 Then
+						mSortGroupHeaderRowIndex = mSortGroupHeaderRowIndex.Select(Function(i) i + shift.rowShift).ToList()
 					End If
 
-					If NcLiJNC0MC IsNot Nothing Then
-						NcLiJNC0MC = Worksheet.Range.FromLTRB(
-							NcLiJNC0MC.LeftColumnIndex,
-							NcLiJNC0MC.TopRowIndex + shift.rowShift,
-							NcLiJNC0MC.RightColumnIndex,
-							NcLiJNC0MC.BottomRowIndex + shift.rowShift)
+					If mGrandTotalRange IsNot Nothing Then
+						mGrandTotalRange = Worksheet.Range.FromLTRB(
+							mGrandTotalRange.LeftColumnIndex,
+							mGrandTotalRange.TopRowIndex + shift.rowShift,
+							mGrandTotalRange.RightColumnIndex,
+							mGrandTotalRange.BottomRowIndex + shift.rowShift)
 					End If
 				End If
 			End If
 
 			' The range ends at the grand total row, else at the last data row, else at the top
 			' row.
-			Dim lastrowindex As Integer = If(x7fihpZbcA > 0, x7fihpZbcA, If(KkGivbmbnb > 0, KkGivbmbnb, bAYiEHsmLU))
-			DefinedName.Range = Worksheet.Range.FromLTRB(M2gibtdcr6, bAYiEHsmLU, tteiYm3p1v, lastrowindex)
+			Dim lastrowindex As Integer = If(mFooterRowIndex > 0, mFooterRowIndex, If(mDataLastRowIndex > 0, mDataLastRowIndex, mHeaderRowIndex))
+			DefinedName.Range = Worksheet.Range.FromLTRB(mLeftColumnIndex, mHeaderRowIndex, mRightColumnIndex, lastrowindex)
 		End Sub
 
 		Private Function GetRowRange(ByVal rowindex As Integer) As Range
-			Return Worksheet.Range.FromLTRB(WeBi5bYBvM, rowindex, KAlim2B8Gy, rowindex)
+			Return Worksheet.Range.FromLTRB(mTopRowIndex, rowindex, mBottomRowIndex, rowindex)
 		End Function
 
 		Private Function GetTableRange(startrow As Integer, endrow As Integer) As Range
@@ -314,15 +299,15 @@ Namespace Wellalor.RevitAddin.Tables.Data
 			If endrow < startrow Then
 				Return Nothing
 			End If
-			Return Rp.FromLTRB(WeBi5bYBvM,
-				startrow, KAlim2B8Gy, endrow)
+			Return Rp.FromLTRB(mTopRowIndex,
+				startrow, mBottomRowIndex, endrow)
 		End Function
 
 		Private Function GetTableRange() As Range
 			Dim Rp As IRangeProvider = _
 				Worksheet.Range
-			Dim Range_Renamed As Range = Rp.FromLTRB(WeBi5bYBvM,
-				DefinedName.Range.TopRowIndex, KAlim2B8Gy,
+			Dim Range_Renamed As Range = Rp.FromLTRB(mTopRowIndex,
+				DefinedName.Range.TopRowIndex, mBottomRowIndex,
 				DefinedName.Range.BottomRowIndex)
 			Return Range_Renamed
 		End Function
@@ -376,7 +361,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 		End Function
 
 		Friend Sub AddTableColumns()
-			Dim objattrib As ObjectAttribute = Me.Datasource.KeyAttribute
+			Dim objattrib As ObjectAttribute = Me.Datasource.GetKeyAttribute()
 			If objattrib Is Nothing Then
 				Exit Sub
 			End If
@@ -388,12 +373,12 @@ Namespace Wellalor.RevitAddin.Tables.Data
 
 		Private Sub ClearDataRows()
 			Dim rowcount As Integer = 0
-			Do While Not IsDataEndRow(iTZiaDiG2D + rowcount)
+			Do While Not IsInsertableColumn(mDataFirstRowIndex + rowcount)
 				rowcount += 1
 			Loop
 
 			If rowcount > 0 Then
-				Worksheet.Rows.Remove(iTZiaDiG2D, rowcount)
+				Worksheet.Rows.Remove(mDataFirstRowIndex, rowcount)
 			End If
 
 			Dim picture As Picture

@@ -41,9 +41,9 @@ Partial Public Class Table
                 CType(y, Table.RowData).Values(icolIndex))
                 If tmp <> 0 Then
                     If Me.values.ElementAtOrDefault(icolIndex).SortOrder = SortingOrder.Descending Then
-                        Return tmp
-                    Else
                         Return -tmp
+                    Else
+                        Return tmp
                     End If
                 End If
             Next

@@ -275,7 +275,7 @@ Partial Public Class Table
 
         If Not removeKeyColumn Then
             ' The key column is needed by RefreshData and WriteData to match rows to objects.
-            EnsureKeyColumn()
+            AddTableColumns()
         End If
     End Sub
 
@@ -294,7 +294,7 @@ Partial Public Class Table
             If Not column.Visible Then
                 Continue For
             End If
-            If column.IsGap(wb) Then
+            If Not column.ValidateDefinedName(wb) Then
                 Continue For
             End If
             keepcolumns.Add(column)
@@ -589,7 +589,7 @@ Partial Public Class Table
 
         Columns.ForEach(AddressOf ReadColumnFormat)
         FormatOptions.ShowGridlines = Worksheet.ActiveView.ShowGridlines
-        FormatOptions.ShowHeadings = Worksheet.ActiveView.ShowHeadings
+        FormatOptions.ShowSheetHeadings = Worksheet.ActiveView.ShowHeadings
         FormatOptions.SplitTopPosition = GetSplitTopPosition(Worksheet)
         FormatOptions.SplitLeftPosition = GetSplitLeftPosition(Worksheet)
 

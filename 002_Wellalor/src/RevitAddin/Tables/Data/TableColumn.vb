@@ -10,6 +10,20 @@ Public Class TableColumn
 
 #Region "Constructor"
 
+	Public Sub New()
+		MyBase.New(String.Empty)
+		FormatOptions = New TableColumnFormatOptions()
+	End Sub
+
+	''' <summary> A visible column showing the attribute; the key column holds the object's key. </summary>
+	Public Sub New(attribute As ObjectAttribute, isKey As Boolean)
+		Me.New()
+		BoundAttribute = attribute
+		Me.IsKey = isKey
+		HeaderText = attribute.Name
+		Visible = True
+	End Sub
+
 	Public Property BoundAttribute As ObjectAttribute
 
 	Public Property IsKey As Boolean
@@ -32,6 +46,13 @@ Public Class TableColumn
 
 	<System.Xml.Serialization.XmlIgnore>
 	Public Property Table As Table
+
+	''' <summary> The column is shown in the sheet and connected to its header cell there. </summary>
+	Public ReadOnly Property IsDataLinked As Boolean
+		Get
+			Return Visible AndAlso DefinedName IsNot Nothing
+		End Get
+	End Property
 
 #End Region
 
@@ -127,7 +148,7 @@ Public Class TableColumn
 			Dim spParam As SpecialParameter = CType(Me.BoundAttribute, SpecialParameter)
 			Return spParam.GetSelectionList(revitdoc)
 		ElseIf Me.BoundAttribute.GetAttributeType() = GetType(Material) Then
-			Return GetAllElementsCollection(revitdoc, GetType(Material))
+			Return revitdoc.GetElements(GetType(Material))
 		End If
 		' Callers must handle Nothing for attributes that offer no pick list, and when the column
 		' has no table.

@@ -18,6 +18,16 @@ Namespace Wellalor.RevitAddin.Tables.Data
         ''' <remarks></remarks>
         Public Property HeaderStyle() As RangeFormat
 
+        Public Sub New()
+            HeaderStyle = New RangeFormat()
+            FooterStyle = New RangeFormat()
+            GroupHeaderStyle = New RangeFormat()
+            GroupFooterStyle = New RangeFormat()
+            GroupBlankStyle = New RangeFormat()
+            EvenRowStyle = New RangeFormat()
+            OddRowStyle = New RangeFormat()
+        End Sub
+
         ''' <summary>
         ''' Format of the footer (last) rows
         ''' </summary>

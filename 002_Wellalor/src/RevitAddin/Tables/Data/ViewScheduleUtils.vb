@@ -70,7 +70,7 @@ Public Class ViewScheduleUtils
             ' fields are in.
             resultTable.Columns.Add(col, False)
         Next
-        resultTable.RefreshColumns()
+        resultTable.AddTableColumns()
 
         'apply the schedule filters
         For Each schedFilter As ScheduleFilter In vs.Definition.GetFilters
@@ -139,7 +139,7 @@ Public Class ViewScheduleUtils
                 If filterElement Is Nothing Then
                     attFilter.CheckValue = Nothing
                 Else
-                    attFilter.CheckValue = ElementHelper.GetElementValue(filterElement)
+                    attFilter.CheckValue = Utils.Helpers.GetDisplayValue(filterElement)
                 End If
                 ' Element-id values only work with Equal, which also covers NotEqual since that
                 ' keeps FilterType Equal with Inverted set. Any other type is warned about and

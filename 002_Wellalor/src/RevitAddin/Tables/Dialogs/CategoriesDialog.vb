@@ -218,12 +218,12 @@ Public NotInheritable Class CategoriesDialog
             ' the user never picks one.
             GridView1.FocusedRowHandle = 0
         Catch ex As Exception
-            ExceptionLogger.Log(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
     End Sub
 
     Private Sub CategoriesDialog_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
-        GridViewHelpers.FocusAutoFilterCell(GridView1, If(_isMultiSelect, If(GridView1.Columns.Count > 1, 1, 0), 0))
+        GridTools.GridKeySearch.FocusCellForEdit(GridView1, If(_isMultiSelect, If(GridView1.Columns.Count > 1, 1, 0), 0))
     End Sub
 
     Private Sub CategoriesDialog_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
@@ -431,14 +431,14 @@ Public NotInheritable Class CategoriesDialog
         Dim focusedView As DevExpress.XtraGrid.Views.Grid.GridView = TryCast(GridControl1.FocusedView, DevExpress.XtraGrid.Views.Grid.GridView)
         If focusedView IsNot Nothing Then
             If (e.KeyCode = Keys.F) Then
-                GridViewHelpers.FocusAutoFilterCell(focusedView, 0)
+                GridTools.GridKeySearch.FocusCellForEdit(focusedView, 0)
                 e.Handled = True
             End If
         End If
     End Sub
 
     Private Sub GridView1_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles GridView1.KeyUp
-        GridViewHelpers.HandleKeyUp(GridView1, If(_isMultiSelect, 1, 0), e, Not _isMultiSelect)
+        GridTools.GridKeySearch.SearchRowOnKeyPress(GridView1, If(_isMultiSelect, 1, 0), e, Not _isMultiSelect)
     End Sub
 
 #End Region  ' Control handlers

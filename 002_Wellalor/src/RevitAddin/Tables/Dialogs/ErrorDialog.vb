@@ -1,6 +1,12 @@
 Namespace Wellalor.RevitAddin.Tables.Dialogs
 Public Class ErrorDialog
 
+    Public Sub New(ex As Exception)
+        InitializeComponent()
+        lcMessage.Text = ex.Message
+        recDetails.Text = ex.ToString()
+    End Sub
+
     Public Shared Function Show(ByVal ex As Exception) As System.Windows.Forms.DialogResult
        
         ' The dialog is disposed once the modal call returns.

@@ -8,7 +8,6 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 Partial Public Class MainForm
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
-    Private document As Document
 
     Private Sub bThingList_ItemClick(sender As Object, e As ItemClickEventArgs)
         Dim sheet As Worksheet
@@ -34,9 +33,9 @@ Partial Public Class MainForm
             ' Last() is the column added just above, so only the second sort key gets this order.
             table.SortGroupColumns.Last().SortOrder = CType(2, SortingOrder)
             table.Columns(2).CalculationType = CalculationType.Sum
-            table.ShowGrandTotals = True
+            table.ShowGrandTotal = True
             table.ShowGrandTotalCount = True
-            ExportManager.ExportTable(sheet, table)
+            WorkbookData.WorkbookDataStore.AddTable(sheet, table)
         Finally
             sscMain.EndUpdate()
         End Try
@@ -59,8 +58,8 @@ Partial Public Class MainForm
         Try
             ' Runs as a separate update batch that closes before the chart step. The refreshed
             ' data is then kept even when that step leaves early.
-            For Each connection As ConnectedObject In WorkbookData.Load(Me.sscMain.Document).ConnectedObjects
-                connection.Refresh()
+            For Each connection As ConnectedObject In WorkbookData.WorkbookDataStore.GetCustomData(Me.sscMain.Document).ConnectedObjects
+                connection.RefreshData(False)
             Next connection
         Finally
             Me.sscMain.EndUpdate()
@@ -74,14 +73,14 @@ Partial Public Class MainForm
             Dim dsRange As DevExpress.Spreadsheet.Range
             Dim chart As Chart
             Dim table As Wellalor.RevitAddin.Tables.Data.Table
-            table = ExportManager.GetExportedTable(activeSheet)
-            If table Is Nothing OrElse Not TableValidator.IsValid(table) Then
+            table = WorkbookData.WorkbookDataStore.GetTable(activeSheet)
+            If table Is Nothing OrElse Not table.ValidateDefinedName(activeSheet.Workbook) Then
                 ' Leaving here still runs the Finally block, so EndUpdate is still called.
                 Exit Sub
             End If
             ' Refreshes the table before its row indices are read, so the indices match the
             ' refreshed layout.
-            ProgressRunner.Run(New Action(Sub() table.Refresh()), Me)
+            Utils.Helpers.RunWithProgress(New Action(Sub() table.RefreshData(False)), Me)
             column = table.Columns(0).GetColumnIndex()
             firstRow = table.DataFirstRowIndex
             lastRow = table.DataLastRowIndex
@@ -110,12 +109,12 @@ Partial Public Class MainForm
         sheet = Me.sscMain.ActiveWorksheet
 
         Dim table As Wellalor.RevitAddin.Tables.Data.Table
-        table = CType(ExportManager.GetExportedTable(sheet), Wellalor.RevitAddin.Tables.Data.Table)
+        table = CType(WorkbookData.WorkbookDataStore.GetTable(sheet), Wellalor.RevitAddin.Tables.Data.Table)
         If table Is Nothing Then
             Me.sscMain.BeginUpdate()
             Try
                 CreationFactory.CreateLevels(sheet)
-                table = CType(ExportManager.GetExportedTable(sheet), Wellalor.RevitAddin.Tables.Data.Table)
+                table = CType(WorkbookData.WorkbookDataStore.GetTable(sheet), Wellalor.RevitAddin.Tables.Data.Table)
             Finally
                 Me.sscMain.EndUpdate()
             End Try
@@ -142,7 +141,7 @@ Partial Public Class MainForm
         sheet = Me.sscMain.ActiveWorksheet
         Me.sscMain.BeginUpdate()
         Try
-            CreationFactory.CreateBrowserOrganization(CType(0, BrowserOrganizationType), sheet, Me.document)
+            CreationFactory.CreateBrowserOrganization(CType(0, BrowserOrganizationType), sheet, Me.m_Doc)
         Finally
             Me.sscMain.EndUpdate()
         End Try
@@ -151,10 +150,10 @@ Partial Public Class MainForm
     Private Sub TestException(sender As Object, e As ItemClickEventArgs)
         Try
             ' Throws and catches in place so the exception passes through
-            ' AddinController.ProcessException.
+            ' Helpers.HandleException.
             Throw New Wellalor.RevitAddin.Tables.Exceptions.ApplicationException("Caption" & e.Item.AccessibleName)
         Catch ex As Exception
-            AddinController.ProcessException(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
     End Sub
 

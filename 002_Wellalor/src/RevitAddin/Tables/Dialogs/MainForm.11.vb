@@ -16,8 +16,6 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
     Partial Public Class MainForm
         Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
-        Dim menu As ShortCutDevExpressUI.ShortcutContextMenu
-        Dim shortcutMgr As ShortCutFramework.ShortcutManager
 
         ''' <summary>
         ''' Compares the active sheet's table with the table on the first other worksheet, matching
@@ -25,13 +23,13 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         ''' </summary>
         Private Sub CompareSimple(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiDCompareSimple.ItemClick
             Dim mainSheet As Worksheet = sscMain.ActiveWorksheet
-            Dim mainTable As Wellalor.RevitAddin.Tables.Data.Table = TableFunctions.GetTable(mainSheet)
+            Dim mainTable As Wellalor.RevitAddin.Tables.Data.Table = WorkbookData.WorkbookDataStore.GetTable(mainSheet)
             ' Only the first worksheet that is not the active one is used as the comparison sheet,
             ' so with three or more sheets the rest are ignored.
             Dim compSheet As Worksheet = sscMain.Document.Worksheets.FirstOrDefault(Function(ws) ws IsNot mainSheet)
             Dim compTable As Wellalor.RevitAddin.Tables.Data.Table = Nothing
             If compSheet IsNot Nothing Then
-                compTable = TableFunctions.GetTable(compSheet)
+                compTable = WorkbookData.WorkbookDataStore.GetTable(compSheet)
             End If
             If mainTable Is Nothing OrElse compTable Is Nothing Then
                 XtraMessageBox.Show(My.Resources.MsgNoTablesToCompare, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -47,7 +45,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                     ' columns differently.
                     Dim matchingColumn As Wellalor.RevitAddin.Tables.Data.TableColumn = compTable.Columns.FirstOrDefault(Function(c) c.Name = column.Name)
                     If matchingColumn IsNot Nothing Then
-                        mappings.Add(New CompTableMapping With {.MainTableColumnIndex = column.GetColumnIndex(), .ComparingTableColumnIndex = matchingColumn.GetColumnIndex()})
+                        mappings.Add(New CompTableMapping With {.ActiveTableColumnIndex = column.GetColumnIndex(), .ComparingTableColumnIndex = matchingColumn.GetColumnIndex()})
                     End If
                 End If
             Next
@@ -59,14 +57,14 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Dim mainRange As DevExpress.Spreadsheet.Range = mainTable.DefinedName.Range
             Dim compRange As DevExpress.Spreadsheet.Range = compTable.DefinedName.Range
             Dim compItems As New Dictionary(Of String, ComparingItem)
-            Dim compKeyColumn As Integer = compTable.KeyColumn.GetColumnIndex()
+            Dim compKeyColumn As Integer = compTable.GetKeyColumn().GetColumnIndex()
             ' Starts one row below the top of the range to skip the header row.
             For compRow As Integer = compRange.TopRowIndex + 1 To compRange.BottomRowIndex
                 Dim key As String = compSheet(compRow, compKeyColumn).Value.ToString()
                 ' Rows with an empty key cannot be matched and are skipped on both sides.
                 If String.IsNullOrEmpty(key) Then Continue For
                 Dim values As String = CompareFunctions.GetRowValues(compSheet, compRow, mappings, False)
-                compItems.Add(key, New ComparingItem With {.RowIndex = compRow, .Values = values})
+                compItems.Add(key, New ComparingItem With {.RowIndex = compRow, .CompareString = values})
             Next
             If compItems.Count = 0 Then
                 XtraMessageBox.Show(My.Resources.MsgNoRowsToCompare, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -77,7 +75,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Dim mainRightColumn As Integer = mainRange.RightColumnIndex
             Dim compLeftColumn As Integer = compRange.LeftColumnIndex
             Dim compRightColumn As Integer = compRange.RightColumnIndex
-            Dim mainKeyColumn As Integer = mainTable.KeyColumn.GetColumnIndex()
+            Dim mainKeyColumn As Integer = mainTable.GetKeyColumn().GetColumnIndex()
             Dim foundKeys As New List(Of String)
             Try
                 ' BeginUpdate is paired with EndUpdate in the Finally block so the control is not
@@ -92,7 +90,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                         Dim values As String = CompareFunctions.GetRowValues(mainSheet, mainRow, mappings, True)
                         ' String.Compare here is culture-sensitive and case-sensitive, so a change
                         ' in letter case alone marks the row as changed.
-                        If String.Compare(values, item.Values) <> 0 Then
+                        If String.Compare(values, item.CompareString) <> 0 Then
                             CompareFunctions.MarkRow(mainSheet, True, mainRow, mainLeftColumn, mainRightColumn)
                             CompareFunctions.MarkRow(compSheet, True, item.RowIndex, compLeftColumn, compRightColumn)
                         End If
@@ -122,7 +120,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             ' actually begun.
             sscMain.BeginUpdate()
             Try
-                SheetFunctions.RefreshSheet(sheet, doc)
+                LoadSheetObjects()
             Finally
                 sscMain.EndUpdate()
             End Try
@@ -135,7 +133,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
         Private Sub ShowSelectedObjects(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
             Dim sheet As Worksheet = sscMain.ActiveWorksheet
-            Dim table As Wellalor.RevitAddin.Tables.Data.Table = TableFunctions.GetTable(sheet)
+            Dim table As Wellalor.RevitAddin.Tables.Data.Table = WorkbookData.WorkbookDataStore.GetTable(sheet)
             If table IsNot Nothing Then
                 MsgBox(table.Name)
                 Dim objects As List(Of Object) = table.GetSelectedObjects(False, False)
@@ -146,7 +144,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         End Sub
 
         Private Sub ShowSelectedObjectList(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
-            Dim table As Wellalor.RevitAddin.Tables.Data.Table = TableFunctions.GetTable(sscMain.ActiveWorksheet)
+            Dim table As Wellalor.RevitAddin.Tables.Data.Table = WorkbookData.WorkbookDataStore.GetTable(sscMain.ActiveWorksheet)
             Dim objects As List(Of Object) = table.GetSelectedObjects(False, True)
             MsgBox("" & String.Join("", objects.Select(Function(obj) obj.ToString()).ToArray()))
         End Sub
@@ -161,44 +159,44 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                     Dim shortcut As ShortcutTable = TryCast(item.Tag, ShortcutTable)
                     ' The shortcut is stored again under its own name before its table is applied
                     ' to the active sheet.
-                    shortcutMgr.UpdateShortcut(shortcut.Name, shortcut)
+                    m_shortcutManager.UpdateShortcut(shortcut.Name, shortcut)
                     If shortcut.Table IsNot Nothing Then
-                        TableFunctions.ApplyTable(sscMain.ActiveWorksheet, shortcut.Table)
+                        WorkbookData.WorkbookDataStore.AddTable(sscMain.ActiveWorksheet, shortcut.Table)
                     End If
                 End If
             Catch ex As Exception
-                ErrorHandler.ShowError(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
         Private Sub SaveShortcut(sender As Object, e As EventArgs)
             Try
                 Dim shortcut As New ShortcutTable
-                shortcut.Table = TableFunctions.GetTable(sscMain.ActiveWorksheet)
+                shortcut.Table = WorkbookData.WorkbookDataStore.GetTable(sscMain.ActiveWorksheet)
                 ' Reads the sheet's current formatting into the table first, so the saved shortcut
                 ' keeps the layout as shown.
                 shortcut.Table.UpdateFormatFromSheet()
                 shortcut.Name = shortcut.Table.Caption
                 shortcut.Category = ""
                 ' The shortcut is stored only if the edit dialog returns True.
-                If ShortCutDevExpressUI.DialogEditShortcut.NewShortcut(shortcutMgr, shortcut, shortcut.Name, "", Me, True, Nothing, Nothing) Then
-                    shortcutMgr.UpdateShortcut(shortcut.Name, shortcut)
+                If ShortCutDevExpressUI.DialogEditShortcut.NewShortcut(m_shortcutManager, shortcut, shortcut.Name, "", Me, True, Nothing, Nothing) Then
+                    m_shortcutManager.UpdateShortcut(shortcut.Name, shortcut)
                 End If
             Catch ex As Exception
-                ErrorHandler.ShowError(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
         Private Sub ShortcutMenuOpening(sender As Object, e As System.ComponentModel.CancelEventArgs)
             ' Saving is offered only when the active sheet holds a table.
-            menu.EnableSaveShortcuts(Not (TableFunctions.GetTable(sscMain.ActiveWorksheet) Is Nothing))
+            m_shortcutContextMenu.EnableSaveShortcuts(Not (WorkbookData.WorkbookDataStore.GetTable(sscMain.ActiveWorksheet) Is Nothing))
         End Sub
 
         Private Sub CopyColumnAttribute(sender As Object, e As EventArgs)
             ' Does nothing when no table column is selected or the column has no attribute.
-            Dim column As Wellalor.RevitAddin.Tables.Data.TableColumn = TableFunctions.GetSelectedColumn(sscMain.ActiveWorksheet)
+            Dim column As Wellalor.RevitAddin.Tables.Data.TableColumn = WorkbookData.WorkbookDataStore.GetTableColumn(sscMain.ActiveWorksheet)
             If column IsNot Nothing Then
-                Dim objectAttribute As Wellalor.RevitAddin.Tables.Data.ObjectAttribute = column.Attribute
+                Dim objectAttribute As Wellalor.RevitAddin.Tables.Data.ObjectAttribute = column.BoundAttribute
                 If objectAttribute IsNot Nothing Then
                     My.Computer.Clipboard.SetText(objectAttribute.ToString())
                 End If
@@ -209,7 +207,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Try
                 Process.Start("")
             Catch ex As Exception
-                ErrorHandler.ShowError(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
@@ -221,13 +219,13 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         Private Sub LoadSheetObjects()
             ' Reloads only objects connected to the active sheet; LoadAllObjects reloads every
             ' connected object in the document.
-            For Each obj As Wellalor.RevitAddin.Tables.Data.ConnectedObject In CustomDataFunctions.GetCustomData(sscMain.Document).GetAllObjectsFromSheet(sscMain.ActiveWorksheet)
+            For Each obj As Wellalor.RevitAddin.Tables.Data.ConnectedObject In WorkbookData.WorkbookDataStore.GetCustomData(sscMain.Document).GetAllObjectsFromSheet(sscMain.ActiveWorksheet)
                 obj.LoadData()
             Next
         End Sub
 
         Private Sub LoadAllObjects()
-            For Each obj As Wellalor.RevitAddin.Tables.Data.ConnectedObject In CustomDataFunctions.GetCustomData(sscMain.Document).ConnectedObjects
+            For Each obj As Wellalor.RevitAddin.Tables.Data.ConnectedObject In WorkbookData.WorkbookDataStore.GetCustomData(sscMain.Document).ConnectedObjects
                 obj.LoadData()
             Next
         End Sub

@@ -47,7 +47,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             ' Only objects found on the active worksheet are written; objects on other sheets keep
             ' their model values. An exception from one WriteData stops the loop, so the objects
             ' after it are not written.
-            For Each objCO As ConnectedObject In GetDataStorage(scMain).GetAllObjectsFromSheet(scMain.ActiveWorksheet)
+            For Each objCO As ConnectedObject In WorkbookData.WorkbookDataStore.GetCustomData(sscMain.Document).GetAllObjectsFromSheet(sscMain.ActiveWorksheet)
                 objCO.WriteData()
             Next objCO
 
@@ -60,7 +60,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
             ' Covers every connected object in the storage, whatever sheet it is on. A failing
             ' WriteData stops the loop, leaving later objects unwritten.
-            For Each objCO As ConnectedObject In GetDataStorage(scMain).ConnectedObjects
+            For Each objCO As ConnectedObject In WorkbookData.WorkbookDataStore.GetCustomData(sscMain.Document).ConnectedObjects
                 objCO.WriteData()
             Next objCO
 

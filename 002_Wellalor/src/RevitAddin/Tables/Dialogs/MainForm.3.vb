@@ -18,16 +18,11 @@ Partial Public Class MainForm
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
 #Region "Class Member Variables"
-    Private _uiDocument As Autodesk.Revit.UI.UIDocument
-    Private _document As Autodesk.Revit.DB.Document
 
 #End Region ' Class Member Variables
 
 #Region "Main Form - MRU, Tooltip, Context Menu"
 
-    Private _mMRUList As MRUArrayList
-    Private _mcmShortcuts As ShortCutDevExpressUI.ShortcutContextMenu
-    Private _scmgr As ShortCutFramework.ShortcutManager
 
 #End Region ' Main Form - MRU, Tooltip, Context Menu
 
@@ -38,15 +33,15 @@ Partial Public Class MainForm
             e.Cancel = True
             Return
         End If
-        If Not ConfirmSaveChanges() Then
+        If Not CanClose() Then
             e.Cancel = True
             Return
         End If
-        My.Settings.GlobalSettings.TablePresetsXmlString = _scmgr.GetXmlString()
-        If _mMRUList IsNot Nothing Then
-            _mMRUList.Save()
+        My.Settings.GlobalSettings.TablePresetsXmlString = m_shortcutManager.ShortcutsToXMLString()
+        If m_MRU IsNot Nothing Then
+            m_MRU.Save()
         End If
-        My.Settings.LastGUILayout.FormLocation = Me.Location
+        My.Settings.LastGUILayout.StartPosition = Me.Location
         My.Settings.LastGUILayout.FormSize = Me.Size
         My.Settings.LastGUILayout.Maximized = (Me.WindowState = FormWindowState.Maximized)
         My.Settings.Save()
@@ -56,16 +51,16 @@ Partial Public Class MainForm
         ' Any exception stops the rest of loading. A failed start-file load leaves presets, the
         ' shortcut menu, formatting and the tooltip handler unset.
         Try
-            _mMRUList = New MRUArrayList(pcRecentFiles, My.Resources.PinOff, My.Resources.PinOn)
-            AddHandler _mMRUList.LabelClicked, AddressOf MRUList_LabelClicked
-            _mMRUList.Init()
+            m_MRU = New MRUArrayList(pcAppMenuFileLabels, My.Resources.PinOff, My.Resources.PinOn)
+            AddHandler m_MRU.LabelClicked, AddressOf MRUList_LabelClicked
+            m_MRU.Init()
             ' On first run the designer size and position are kept. A new layout is created so
             ' that closing the form can store values in it.
             If My.Settings.LastGUILayout Is Nothing Then
                 My.Settings.LastGUILayout = New GUILayout()
             Else
                 Me.Size = My.Settings.LastGUILayout.FormSize
-                Me.Location = My.Settings.LastGUILayout.FormLocation
+                Me.Location = My.Settings.LastGUILayout.StartPosition
                 Dim formLocation As Point = Me.Location
                 ' If either saved coordinate is negative, both are reset and the form goes to the
                 ' top-left corner.
@@ -99,25 +94,25 @@ Partial Public Class MainForm
             End Select
 
             If Not String.IsNullOrEmpty(My.Settings.GlobalSettings.TablePresetsXmlString) Then
-                _scmgr.LoadXmlString(My.Settings.GlobalSettings.TablePresetsXmlString)
+                m_shortcutManager.XMLStringToShortcuts(My.Settings.GlobalSettings.TablePresetsXmlString)
             End If
 
             ' These names are registered under the same type key that is passed to the context
             ' menu below.
-            _scmgr.TypeNamesSingular.Add("", My.Resources.ShortcutTypeSingular)
-            _scmgr.TypeNamesPlural.Add("", My.Resources.ShortcutTypePlural)
-            _mcmShortcuts = New ShortCutDevExpressUI.ShortcutContextMenu(_scmgr, "", GetType(ShortcutTable), AddressOf ShortcutMenu_ApplyClick, AddressOf ShortcutMenu_ManageClick, Me, AddressOf ShortcutMenu_Opening, Nothing, Nothing, 0, 5, 5, Nothing, Nothing, Nothing, Nothing, True)
-            bbiShortcuts.DropDownControl = _mcmShortcuts
+            m_shortcutManager.TypeNamesSingular.Add("", My.Resources.ShortcutTypeSingular)
+            m_shortcutManager.TypeNamesPlural.Add("", My.Resources.ShortcutTypePlural)
+            m_shortcutContextMenu = New ShortCutDevExpressUI.ShortcutContextMenu(m_shortcutManager, "", GetType(ShortcutTable), AddressOf ApplyShortcut, AddressOf SaveShortcut, Me, AddressOf ShortcutMenuOpening, Nothing, Nothing, 0, 5, 5, Nothing, Nothing, Nothing, Nothing, True)
+            bbiShortcuts.DropDownControl = m_shortcutContextMenu
 
-            WorkbookFormatter.ApplyDefaults(sscMain.Document)
+            WorkbookData.WorkbookDataStore.LoadFromCustomXml(sscMain.Document, m_uiDoc)
 
             Dim toolTip As ToolTipController = ToolTipController.DefaultController
             toolTip.KeepWhileHovered = True
-            AddHandler toolTip.HyperlinkClick, AddressOf ToolTipController_HyperlinkClick
+            AddHandler toolTip.HyperlinkClick, AddressOf ribbonControl_HyperlinkClick
 
-            Ribbon.SelectedPage = rpHome
+            Ribbon.SelectedPage = rpRevit
         Catch ex As Exception
-            ErrorHandler.ShowError(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
     End Sub
 
@@ -125,20 +120,20 @@ Partial Public Class MainForm
         ' The workbook is marked unmodified when export starts, so an exported workbook counts as
         ' saved.
         sscMain.Document.Modified = False
-        WorkbookFormatter.PrepareForExport(sscMain.Document)
+        WorkbookData.WorkbookDataStore.SaveToCustomXml(sscMain.Document)
     End Sub
 
     Private Sub OnApply(sender As Object, e As EventArgs)
-        RevitSync.CommitEdits(sscMain.Document)
-        RefreshTables()
+        WriteConnectedItems()
+        LoadAllObjects()
     End Sub
 
     Private Sub sscMain_ContentChanged(sender As Object, e As EventArgs)
     End Sub
 
     Private Sub OnApplyAndClose(sender As Object, e As EventArgs)
-        RevitSync.CommitEdits(sscMain.Document)
-        RevitSync.ApplyToModel(sscMain.Document, _uiDocument)
+        WriteConnectedItems()
+        m_uiDoc.RefreshActiveView()
         ' Close can still be cancelled by FormClosing. The form then stays open, although the
         ' edits were already applied to the model.
         Me.Close()
@@ -165,15 +160,15 @@ Partial Public Class MainForm
             ' shows the error.
             e.Menu.Items.First().BeginGroup = True
 
-            Dim col As Data.TableColumn = TableUtils.GetTableColumn(sscMain.ActiveWorksheet)
+            Dim col As Data.TableColumn = WorkbookData.WorkbookDataStore.GetTableColumn(sscMain.ActiveWorksheet)
             ' A worksheet without a table column offers only "New table".
             If col Is Nothing Then
-                Dim itemNewTable As New SpreadsheetMenuItem(bbiNewTable.Caption, AddressOf NewTable_Click, bbiNewTable.Glyph)
+                Dim itemNewTable As New SpreadsheetMenuItem(bbiNewInstanceSchedule.Caption, AddressOf NewTable_Click, bbiNewInstanceSchedule.Glyph)
                 e.Menu.Items.Insert(0, itemNewTable)
                 Return
             End If
 
-            Dim itemEdit As New SpreadsheetMenuItem(bbiEditSchedule.Caption, AddressOf EditSchedule_Click, bbiEditSchedule.Glyph)
+            Dim itemEdit As New SpreadsheetMenuItem(bbiEditSchedule.Caption, AddressOf EditScheduleMenuItem_Click, bbiEditSchedule.Glyph)
             ' Each item is inserted at index 0, so the last one added sits on top. The order is
             ' Select, Open view, Preview, Edit, then the default items.
             e.Menu.Items.Insert(0, itemEdit)
@@ -195,28 +190,28 @@ Partial Public Class MainForm
             If targetView Is Nothing Then
                 Dim viewId As Object = WorksheetTags.GetViewId(sscMain.ActiveWorksheet)
                 If viewId IsNot Nothing AndAlso TypeOf viewId Is Autodesk.Revit.DB.ElementId Then
-                    targetView = TryCast(_document.GetElement(CType(viewId, Autodesk.Revit.DB.ElementId)), Autodesk.Revit.DB.View)
+                    targetView = TryCast(m_Doc.GetElement(CType(viewId, Autodesk.Revit.DB.ElementId)), Autodesk.Revit.DB.View)
                 End If
             End If
             If targetView IsNot Nothing Then
                 Dim caption As String = String.Format(My.Resources.OpenViewFormat, targetView.Name)
                 Dim img As System.Drawing.Image = My.Resources.View16
-                Dim itemView As New SpreadsheetMenuItem(caption, AddressOf OpenView_Click, img)
+                Dim itemView As New SpreadsheetMenuItem(caption, AddressOf navigateToMRUView, img)
                 itemView.Tag = targetView
                 e.Menu.Items.Insert(0, itemView)
             End If
 
-            Dim elements As List(Of Autodesk.Revit.DB.Element) = col.GetSelectionDatasource(_document)
+            Dim elements As List(Of Autodesk.Revit.DB.Element) = col.GetSelectionDatasource(m_Doc)
             If elements IsNot Nothing AndAlso elements.Count > 0 Then
-                Dim selectCaption As String = My.Resources.SelectElementsText & col.Parameter.Name
+                Dim selectCaption As String = My.Resources.SelectElementsText & col.BoundAttribute.Name
                 Dim selectImage As System.Drawing.Image = My.Resources.Select16
-                Dim itemSelect As New SpreadsheetMenuItem(selectCaption, AddressOf SelectElements_Click, selectImage)
+                Dim itemSelect As New SpreadsheetMenuItem(selectCaption, AddressOf ElementMenuItem_Click, selectImage)
                 itemSelect.Tag = elements
                 e.Menu.Items.Insert(0, itemSelect)
                 Return
             End If
         Catch ex As Exception
-            ErrorHandler.ShowError(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
     End Sub
 

@@ -6,12 +6,6 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
     Partial Public Class MainForm
         Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
-        ''' <summary>
-        ''' Every Revit-facing handler reads through this field, so it must be assigned before any
-        ''' ribbon item is used. A missing document surfaces as an exception passed to
-        ''' ExceptionHandler.
-        ''' </summary>
-        Private m_revitDocument As Autodesk.Revit.DB.Document
 
         Private Sub appMenu_CloseUp(ByVal sender As Object, ByVal e As EventArgs)
             ribbonControl.Refresh()
@@ -55,16 +49,16 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 Dim activeWorksheet = sscMain.ActiveWorksheet
                 ' This runs before any dialog opens, so it happens even if the user then cancels.
                 Data.GenericType.UpdateElementIds(activeWorksheet)
-                Dim scheduleNames = GetElementsOfClass(
-                    m_revitDocument,
-                    GetType(ViewSchedule)).Where(AddressOf IsImportableSchedule).ToList()
+                Dim scheduleNames = New FilteredElementCollector(
+                    m_Doc).OfClass(
+                    GetType(ViewSchedule)).ToElements().Where(AddressOf IsImportableSchedule).ToList()
 
                 ' If no schedule is importable, the handler ends without showing anything. The
                 ' check also keeps the scheduleNames(0) access below from reading an empty list.
                 If scheduleNames.Count > 0 Then
                     Using DlgTag As New SimpleElementDialog(
                         scheduleNames,
-                        GetCategoryName(scheduleNames(0)),
+                        GetObjectAttributes(scheduleNames(0)),
                         False,
                         False,
                         Nothing)
@@ -86,16 +80,16 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                                     scheduleElement,
                                     scheduleName)
                             If Not String.IsNullOrEmpty(scheduleName) Then
-                                ShowMessage(scheduleName)
+                                Utils.Helpers.ShowWarning(scheduleName)
                             End If
-                            Data.GenericType.CreateTable(sscMain.ActiveWorksheet, table)
+                            WorkbookData.WorkbookDataStore.AddTable(sscMain.ActiveWorksheet, table)
                         End If
                     End Using
                 End If
             Catch ex As Exception
                 ' Exceptions from the dialogs and from table creation end here and do not
                 ' propagate out of the ribbon click event.
-                ExceptionHandler(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
@@ -106,7 +100,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 Data.GenericType.UpdateElementIds(activeWorksheet)
                 Dim bics As New List(Of BuiltInCategory)
                 Using CatDlg As New CategoriesDialog(
-                    m_revitDocument.Settings.Categories,
+                    m_Doc.Settings.Categories,
                     True,
                     Nothing)
                     If CatDlg.ShowDialog(Me) = DialogResult.OK Then
@@ -130,11 +124,11 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                     Me.sscMain.Document)
 
                     If EditDlg.ShowDialog(Me) = DialogResult.OK Then
-                        Data.GenericType.CreateTable(sscMain.ActiveWorksheet, table)
+                        WorkbookData.WorkbookDataStore.AddTable(sscMain.ActiveWorksheet, table)
                     End If
                 End Using
             Catch ex As Exception
-                ExceptionHandler(ex)
+                Utils.Helpers.HandleException(ex)
                 Return
             End Try
         End Sub
@@ -145,7 +139,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 Data.GenericType.UpdateElementIds(activeWorksheet)
                 Dim bics As New List(Of BuiltInCategory)
                 Using CatDlg As New CategoriesDialog(
-                    m_revitDocument.Settings.Categories,
+                    m_Doc.Settings.Categories,
                     True,
                     Nothing)
                     If CatDlg.ShowDialog(Me) = DialogResult.OK Then
@@ -166,14 +160,14 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                     Me.sscMain.Document)
 
                     If TblEditDlg.ShowDialog(Me) = DialogResult.OK Then
-                        Data.GenericType.CreateTable(sscMain.ActiveWorksheet, table)
+                        WorkbookData.WorkbookDataStore.AddTable(sscMain.ActiveWorksheet, table)
                         ' The table is placed on the worksheet first, and only then is the
                         ' follow-up task queued. The lambda captures this same table instance.
-                        InvokeAction(New Action(Sub() PerformBeginInvokeTask(table)), Me)
+                        Utils.Helpers.RunWithProgress(New Action(Sub() table.UpdateStyle()), Me)
                     End If
                 End Using
             Catch ex As Exception
-                ExceptionHandler(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
@@ -185,7 +179,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
                 Dim bics As New List(Of BuiltInCategory)
                 Using CatDlg As New CategoriesDialog(
-                    m_revitDocument.Settings.Categories,
+                    m_Doc.Settings.Categories,
                     True,
                     Nothing)
                     If CatDlg.ShowDialog(Me) = DialogResult.OK Then
@@ -205,12 +199,12 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                         Me.sscMain.Document)
 
                         If TblEditDlg.ShowDialog(Me) = DialogResult.OK Then
-                            Data.GenericType.CreateTable(sscMain.ActiveWorksheet, table)
+                            WorkbookData.WorkbookDataStore.AddTable(sscMain.ActiveWorksheet, table)
                         End If
                     End Using
                 End If
             Catch ex As Exception
-                ExceptionHandler(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
@@ -228,14 +222,14 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                     Data.SingleField.GetAvailableAttributes())
 
                     If AttributeDlg.ShowDialog(Me) = DialogResult.OK Then
-                        SetAttribute(sscMain.ActiveWorksheet,
+                        WorkbookData.WorkbookDataStore.AddSingleField(sscMain.ActiveWorksheet,
                             New Data.SingleField(
-                            m_revitDocument,
+                            m_Doc,
                             AttributeDlg.SelectedAttribute))
                     End If
                 End Using
             Catch ex As Exception
-                ExceptionHandler(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
 
         End Sub
@@ -243,82 +237,82 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
         Private Sub bbiRefreshAll_ItemClick(sender As Object, e As ItemClickEventArgs)
             Try
-                InvokeAction(New Action(AddressOf PerformInvokeTaskAll), Me)
+                Utils.Helpers.RunWithProgress(New Action(AddressOf LoadSheetObjects), Me)
             Catch exp As Exception
-                ExceptionHandler(exp)
+                Utils.Helpers.HandleException(exp)
             End Try
         End Sub
 
 
         Private Sub bbiRefreshSelectedColumns_ItemClick(sender As Object, e As ItemClickEventArgs)
             Try
-                Dim columns = Data.GenericType.GetSelectedColumns(sscMain.ActiveWorksheet, True)
+                Dim columns = WorkbookData.WorkbookDataStore.GetSelectedColumns(sscMain.ActiveWorksheet, True)
                 ' An empty column selection returns before anything is queued. Otherwise the list
                 ' is captured by the lambda and passed to the task.
                 If columns.Count = 0 Then Return
-                InvokeAction(New Action(Sub() PerformInvokeTaskSelectedColumns(columns)), Me)
+                Utils.Helpers.RunWithProgress(New Action(Sub() WorkbookData.WorkbookDataStore.GetTable(sscMain.ActiveWorksheet).RefreshData(True, Nothing, columns)), Me)
             Catch exp As Exception
-                ExceptionHandler(exp)
+                Utils.Helpers.HandleException(exp)
             End Try
         End Sub
 
 
         Private Sub bbiPMRefreshSelectedColumns_ItemClick(sender As Object, e As ItemClickEventArgs) Handles bbiPMRefreshSelectedColumns.ItemClick
             Try
-                Dim columns = Data.GenericType.GetSelectedPMColumns(sscMain.ActiveWorksheet, True)
+                Dim columns = WorkbookData.WorkbookDataStore.GetSelectedColumns(sscMain.ActiveWorksheet, True)
                 If columns.Count = 0 Then Return
-                InvokeAction(New Action(Sub() PerformInvokeTaskPMSelectedColumns(columns)), Me)
+                Utils.Helpers.RunWithProgress(New Action(Sub() WorkbookData.WorkbookDataStore.GetTable(sscMain.ActiveWorksheet).RefreshData(True, Nothing, columns)), Me)
             Catch exp As Exception
-                ExceptionHandler(exp)
+                Utils.Helpers.HandleException(exp)
             End Try
         End Sub
 
 
         Private Sub bbiPMRefreshAll_ItemClick(sender As Object, e As ItemClickEventArgs)
             Try
-                InvokeAction(New Action(AddressOf PerformInvokeTaskPMAll), Me)
+                Utils.Helpers.RunWithProgress(New Action(AddressOf LoadAllObjects), Me)
             Catch exp As Exception
-                ExceptionHandler(exp)
+                Utils.Helpers.HandleException(exp)
             End Try
         End Sub
 
 
         Private Sub bbiUpdateAll_ItemClick(sender As Object, e As ItemClickEventArgs)
             Try
-                InvokeAction(New Action(AddressOf PerformUpdateTaskAll), Me)
+                Utils.Helpers.RunWithProgress(New Action(AddressOf WriteCurrentSheetItems), Me)
             Catch exp As Exception
-                ExceptionHandler(exp)
+                Utils.Helpers.HandleException(exp)
             End Try
         End Sub
 
 
         Private Sub bbiUpdateSelectedColumns_ItemClick(sender As Object, e As ItemClickEventArgs)
             Try
-                Dim columns = Data.GenericType.GetSelectedColumns(sscMain.ActiveWorksheet, True)
+                Dim columns = WorkbookData.WorkbookDataStore.GetSelectedColumns(sscMain.ActiveWorksheet, True)
                 If columns.Count = 0 Then Return
-                InvokeAction(New Action(Sub() PerformUpdateTaskSelectedColumns(columns)), Me)
+                Utils.Helpers.RunWithProgress(New Action(Sub() WorkbookData.WorkbookDataStore.GetTable(sscMain.ActiveWorksheet).WriteData(True, Nothing, columns)), Me)
             Catch exp As Exception
-                ExceptionHandler(exp)
+                Utils.Helpers.HandleException(exp)
             End Try
         End Sub
 
 
         Private Sub bbiPMUpdateSelectedColumns_ItemClick(sender As Object, e As ItemClickEventArgs)
             Try
-                Dim columns = Data.GenericType.GetSelectedPMColumns(sscMain.ActiveWorksheet, True)
+                Dim columns = WorkbookData.WorkbookDataStore.GetSelectedColumns(sscMain.ActiveWorksheet, True)
                 If columns.Count = 0 Then Return
-                InvokeAction(New Action(Sub() PerformUpdateTaskPMSelectedColumns(columns)), Me)
+                Utils.Helpers.RunWithProgress(New Action(Sub() WorkbookData.WorkbookDataStore.GetTable(sscMain.ActiveWorksheet).WriteData(True, Nothing, columns)), Me)
             Catch exp As Exception
-                ExceptionHandler(exp)
+                Utils.Helpers.HandleException(exp)
             End Try
         End Sub
 
 
         Private Sub bbiPMUpdateAll_ItemClick(sender As Object, e As ItemClickEventArgs)
             Try
-                InvokeAction(New Action(AddressOf PerformUpdateTaskPMAll), Me)
+                Utils.Helpers.RunWithProgress(New Action(AddressOf WriteConnectedItems), Me)
             Catch exp As Exception
-                ExceptionHandler(exp)
+                Utils.Helpers.HandleException(exp)
             End Try
         End Sub
 
@@ -327,7 +321,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Try
                 ' Only the first selected cell decides which linked object is targeted, however
                 ' large the selection is.
-                Dim connectedObject As Data.ConnectedObject = GetConnectedObject(
+                Dim connectedObject As Data.ConnectedObject = WorkbookData.WorkbookDataStore.FindConnectedObject(
                     sscMain.Document,
                     sscMain.ActiveWorksheet.SelectedCell(0))
 
@@ -339,26 +333,38 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                             My.Resources.DeleteFieldQuestion,
                             My.Application.Info.Title,
                             MessageBoxButtons.YesNo) = DialogResult.Yes Then
-                            Data.GenericType.DeleteSingleField(sscMain.ActiveWorksheet, connectedObject)
+                            WorkbookData.WorkbookDataStore.RemoveObject(sscMain.ActiveWorksheet, connectedObject)
                         End If
                     ElseIf TypeOf connectedObject Is Data.Table AndAlso
                         DevExpress.XtraEditors.XtraMessageBox.Show(
                             My.Resources.DeleteTableQuestion,
                             My.Application.Info.Title,
                             MessageBoxButtons.YesNo) = DialogResult.Yes Then
-                        DeleteTable(sscMain.ActiveWorksheet, connectedObject)
+                        WorkbookData.WorkbookDataStore.RemoveObject(sscMain.ActiveWorksheet, connectedObject)
                     End If
                 End If
             Catch exp As Exception
-                ExceptionHandler(exp)
+                Utils.Helpers.HandleException(exp)
             End Try
         End Sub
 
 
+        ''' <summary> A single field goes into one cell, so exactly one cell must be selected. </summary>
+        Private Shared Function HasValidSelection(sheet As DevExpress.Spreadsheet.Worksheet) As Boolean
+            Return sheet.Selection.RowCount = 1 AndAlso sheet.Selection.ColumnCount = 1
+        End Function
+
+        ''' <summary> Schedules that list elements; templates, revision and keynote schedules are left out. </summary>
+        Private Shared Function IsImportableSchedule(element As Element) As Boolean
+            Dim schedule As ViewSchedule = TryCast(element, ViewSchedule)
+            Return schedule IsNot Nothing AndAlso Not schedule.IsTemplate AndAlso
+                Not schedule.IsTitleblockRevisionSchedule AndAlso Not schedule.IsInternalKeynoteSchedule
+        End Function
+
         Private Sub bbiTableProperty_ItemClick(sender As Object, e As ItemClickEventArgs)
             Try
 
-                Dim table = Data.GenericType.FindTable(
+                Dim table = WorkbookData.WorkbookDataStore.GetTable(
                     sscMain.ActiveWorksheet)
                 If Not table Is Nothing Then
                     ' Repainting of the spreadsheet control is suspended from here until the
@@ -368,16 +374,16 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
                     ' The table is brought up to date before the edit dialog opens, so the dialog
                     ' starts from current values.
-                    UpdateTable(table)
+                    table.UpdateFormatFromSheet()
                     Using EditDlg As New TableEditDialog(
                         table,
                         Nothing)
                         If EditDlg.ShowDialog(Me) = DialogResult.OK Then
-                            InvokeAction(
-                                New Action(Sub() PerformInvokeTaskEdtTbl(table)), Me)
+                            Utils.Helpers.RunWithProgress(
+                                New Action(Sub() table.LoadData()), Me)
                             ' The workbook is refreshed only after the edit action has been
                             ' queued, and only when the dialog was confirmed.
-                            RefreshWorkbook(sscMain.Document)
+                            sscMain.Document.Calculate()
                         Else
                             ' Cancelling the dialog is routed through the Catch path on purpose.
                             ' Either way, the Finally still releases the update lock taken above.
@@ -387,7 +393,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 End If
 
             Catch ex As Exception
-                ExceptionHandler(ex)
+                Utils.Helpers.HandleException(ex)
                 Return
             Finally
                 If sscMain.IsUpdateLocked Then sscMain.EndUpdate()

@@ -13,15 +13,14 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
   Partial Public Class MainForm
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
-    Dim _doc As Document
 
     Private Sub bbiColumnInfo_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
-      Dim column As TableColumn = WorksheetUtils.GetSelectedTableColumn(sscMain.ActiveWorksheet)
+      Dim column As TableColumn = WorkbookData.WorkbookDataStore.GetTableColumn(sscMain.ActiveWorksheet)
       If column Is Nothing Then Return
       Dim boundAttribute As ObjectAttribute = column.BoundAttribute
       ' Columns without a bound attribute have no description, so no flyout is shown.
       If boundAttribute Is Nothing Then Return
-      LabelControl1.Text = boundAttribute.Description
+      LabelControl2.Text = boundAttribute.Text
       FlyoutPanel1.ShowBeakForm()
     End Sub
 
@@ -32,13 +31,13 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
     ''' </summary>
     Private Sub bbiSelectElements_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
       Try
-        Dim column As TableColumn = WorksheetUtils.GetSelectedTableColumn(sscMain.ActiveWorksheet)
+        Dim column As TableColumn = WorkbookData.WorkbookDataStore.GetTableColumn(sscMain.ActiveWorksheet)
         If column Is Nothing Then Return
-        Dim elements As List(Of Element) = column.GetSelectionDatasource(_doc)
+        Dim elements As List(Of Element) = column.GetSelectionDatasource(m_Doc)
         ' An empty or missing data source returns before the dialog opens. The dialog's category
         ' caption comes from the first element only.
         If elements Is Nothing OrElse elements.Count = 0 Then Return
-        Using dialog As New SimpleElementDialog(elements, ElementUtils.GetCategoryName(elements.First()), True, False, Nothing)
+        Using dialog As New SimpleElementDialog(elements, GetObjectAttributes(elements.First()), True, False, Nothing)
           If dialog.ShowDialog(Me) = DialogResult.OK Then
             sscMain.BeginUpdate()
             Dim ws As DevExpress.Spreadsheet.Worksheet = sscMain.ActiveWorksheet
@@ -49,19 +48,19 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
               Dim columnIndex As Integer = ws.Selection.LeftColumnIndex
               Dim rowIndex As Integer = ws.SelectedCell.TopRowIndex
               For Each elem As Element In dialog.SelectedElements
-                ws(rowIndex, columnIndex).SetValue(ElementFormatter.GetCellValue(elem))
-                rowIndex = GetNextVisibleRowIndex(rowIndex, ws)
+                ws(rowIndex, columnIndex).SetValue(Utils.Helpers.GetDisplayValue(elem))
+                rowIndex = Utils.Helpers.NextVisibleRowIndex(rowIndex, ws)
               Next
-            ElseIf column.BoundAttribute.IsMultiValue Then
+            ElseIf column.BoundAttribute.AllowList Then
               Dim targetColumnIndex As Integer = ws.SelectedCell.LeftColumnIndex
               Dim targetRowIndex As Integer = ws.Selection.TopRowIndex
-              ws(targetRowIndex, targetColumnIndex).SetValue(ElementUtils.JoinElementNames(dialog.SelectedElements))
+              ws(targetRowIndex, targetColumnIndex).SetValue(JoinElementsWithSeparator(dialog.SelectedElements))
             Else
               ' Writes the same single element to every selected cell, leaving cells in hidden
               ' rows unchanged.
               For Each cell As DevExpress.Spreadsheet.Cell In ws.Selection
                 If ws.Rows(cell.RowIndex).Visible Then
-                  cell.SetValue(ElementFormatter.GetCellValue(dialog.SelectedElement))
+                  cell.SetValue(Utils.Helpers.GetDisplayValue(dialog.SelectedElement))
                 End If
               Next
             End If
@@ -109,7 +108,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
       Catch ex As Exception
         ' Errors are reported to the user instead of propagating into the host. Finally still
         ' releases the update lock.
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       Finally
         ' Returns taken inside the Try, and exceptions, both reach this point. The check keeps
         ' BeginUpdate and EndUpdate balanced when BeginUpdate was never called.
@@ -124,7 +123,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
       Try
         CreationFactory.CreateSheets(sscMain.ActiveWorksheet)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
 
     End Sub
@@ -134,7 +133,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         CreationFactory.CreateLevels(sscMain.ActiveWorksheet)
 
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
 
     End Sub
@@ -144,7 +143,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         CreationFactory.CreateGrids(sscMain.ActiveWorksheet)
 
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
 
     End Sub
@@ -154,57 +153,57 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         CreationFactory.CreateViews(sscMain.ActiveWorksheet)
 
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 
     Private Sub bbiAllInstanceElements_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiAllInstanceElements.ItemClick
       Try
-        SpecialListFactory.CreateSpecialListAllInstanceElements(sscMain, _doc, False)
+        SpecialListFactory.CreateSpecialListAllInstanceElements(sscMain, m_Doc, False)
 
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 
     Private Sub bbiAllInstanceElementsOfAllModels_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiAllInstanceElementsOfActiveView.ItemClick
       Try
-        SpecialListFactory.CreateSpecialListAllInstanceElements(sscMain, _doc, True)
+        SpecialListFactory.CreateSpecialListAllInstanceElements(sscMain, m_Doc, True)
 
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 
     Private Sub bbiModelElementsOfAllModels_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
       Try
-        SpecialListFactory.CreateSpecialistModelelements(sscMain, _doc, True)
+        SpecialListFactory.CreateSpecialistModelelements(sscMain, m_Doc, True)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 
     Private Sub bbiModelElements_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
       Try
-        SpecialListFactory.CreateSpecialistModelelements(sscMain, _doc, False)
+        SpecialListFactory.CreateSpecialistModelelements(sscMain, m_Doc, False)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 
     Private Sub bbiAllInstanceElementsOfActiveView_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
       Try
-        SpecialListFactory.CreateSpecialistModelelements(sscMain, _doc, False)
+        SpecialListFactory.CreateSpecialistModelelements(sscMain, m_Doc, False)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 
     Private Sub bbiSLDetailGroupTypes_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiSLDetailGroupTypes.ItemClick
       Try
-        SpecialListFactory.CreateSpecialListDetailGroupTypes(sscMain)
+        SpecialListFactory.CreateSLDetailGroupTypes(sscMain)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 
@@ -212,7 +211,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
       Try
         SpecialListFactory.CreateSpecialListTextNoteTypes(sscMain)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 
@@ -220,7 +219,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
       Try
         SpecialListFactory.CreateSpecialistViews(sscMain)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 
@@ -228,7 +227,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
       Try
         SpecialListFactory.CreateSLModelGroupInstances(sscMain)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 
@@ -236,43 +235,43 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
       Try
         SpecialListFactory.CreateSpecialistViewTemplates(sscMain)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 
     Private Sub bbiSLCADLayers_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
       Try
-        SpecialListFactory.CreateSpecialListCadLayers(sscMain)
+        SpecialListFactory.CreateSpecialListGraphicsStyle(sscMain)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
     Private Sub bbiSLFillPatterns_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
       Try
         SpecialListFactory.CreateSpecialListFillPatterns(sscMain)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
     Private Sub bbiSLFilters_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiSLFilters.ItemClick
       Try
         SpecialListFactory.CreateSpecialListViewFilters(sscMain)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
     Private Sub bbiSLLinePatterns_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
       Try
         SpecialListFactory.CreateSpecialListLinePatterns(sscMain)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
     Private Sub bbiSLMaterials_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiSLMaterials.ItemClick
       Try
         SpecialListFactory.CreateSpecialListMaterials(sscMain)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
     Private Sub bbiSharedParameterCategoryMatrix_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
@@ -281,7 +280,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         Dim categories As New List(Of Autodesk.Revit.DB.Category)
         ' Cancelling the dialog leaves the list empty, which ends the command below without
         ' writing a report.
-        Using dialog As New CategoriesDialog(_doc.Settings.Categories, True, Nothing)
+        Using dialog As New CategoriesDialog(m_Doc.Settings.Categories, True, Nothing)
           If dialog.ShowDialog(Me) = DialogResult.OK Then
             categories = dialog.SelectedCategories
           End If
@@ -289,10 +288,10 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         ' No categories, whether cancelled or none chosen, means no report. The active worksheet
         ' is left unchanged in that case.
         If categories.Count = 0 Then Return
-        ReportFactory.CreateSharedParameterCategoryMatrixReport(ws, _doc, categories, True)
+        ReportFactory.CreateSharedParameterCategoryMatrixReport(ws, m_Doc, categories, True)
 
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 
@@ -300,14 +299,14 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
       Try
         ' The active sheet is cleared before import, so its previous contents are lost even if the
         ' import then fails.
-        WorksheetUtils.ClearWorksheet(sscMain.ActiveWorksheet)
+        WorkbookData.WorkbookDataStore.ClearWorksheet(sscMain.ActiveWorksheet)
         Dim tmpCatCol As New CategoryCollection
 
         ' The table exposes every attribute the category collection offers as its columns.
         Dim t As New Table(tmpCatCol.GetAvailableAttributes, tmpCatCol, False)
-        sscMain.ActiveWorksheet.Import(t)
+        WorkbookData.WorkbookDataStore.AddTable(sscMain.ActiveWorksheet, t)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
 
       End Try
     End Sub
@@ -315,9 +314,9 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
     Private Sub bbiSLGroupTypes_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
       Try
         ' Shares its factory method with bbiSLModelGroupTypes. Only the final argument differs.
-        SpecialListFactory.CreateSpecialListGroupTypes(sscMain, _doc, False)
+        SpecialListFactory.CreateSpecialListGroups(sscMain)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 
@@ -325,15 +324,15 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
       Try
         SpecialListFactory.CreateSpecialListIndependentTags(sscMain)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 
     Private Sub bbiSLModelGroupTypes_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
       Try
-        SpecialListFactory.CreateSpecialListGroupTypes(sscMain, _doc, True)
+        SpecialListFactory.CreateSLModelGroupTypes(sscMain)
       Catch ex As Exception
-        UIUtils.ShowErrorDialog(ex)
+        Utils.Helpers.HandleException(ex)
       End Try
     End Sub
 

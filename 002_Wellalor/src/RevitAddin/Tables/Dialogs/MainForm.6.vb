@@ -22,8 +22,6 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 Partial Public Class MainForm
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
-    Private eRevitUIDocument As Autodesk.Revit.UI.UIDocument
-    Private eRevitDocument As Autodesk.Revit.DB.Document
 
     ''' <summary>
     ''' Handles Ribbon's Special Lists -> Worksheets button click.
@@ -33,7 +31,7 @@ Partial Public Class MainForm
             SpecialListFactory.CreateSpecialListSheets(sscMain)
 
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
     End Sub
 
@@ -45,7 +43,7 @@ Partial Public Class MainForm
             SpecialListFactory.CreateSpecialListParameters(Me.sscMain)
 
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
     End Sub
 
@@ -59,16 +57,16 @@ Partial Public Class MainForm
 
             ' The specialized area is cleared before the new table is written into the same
             ' worksheet.
-            RevitTypeCommandCore.CleanupSpecializedWorksheetArea(sheet)
+            WorkbookData.WorkbookDataStore.ClearWorksheet(sheet)
 
             worksetCollection = New Data.WorksetCollection
 
             table = New Data.Table(worksetCollection.GetAvailableAttributes(), worksetCollection, False)
 
-            Data.TableFactory.CreateTable(Me.sscMain.ActiveWorksheet, table)
+            WorkbookData.WorkbookDataStore.AddTable(Me.sscMain.ActiveWorksheet, table)
 
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
             HideWorksheet()
         End Try
     End Sub
@@ -81,7 +79,7 @@ Partial Public Class MainForm
             SpecialListFactory.CreateSpecialListFamilies(Me.sscMain)
 
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
     End Sub
 
@@ -89,7 +87,7 @@ Partial Public Class MainForm
         Try
             SpecialListFactory.CreateSpecialListDimensionTypes(Me.sscMain)
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
     End Sub
 
@@ -113,7 +111,7 @@ Partial Public Class MainForm
                 Me.ePreview.Show(Me)
             End If
 
-            table = CType(Me.sscMain.ActiveWorksheet(), Data.Table)
+            table = WorkbookData.WorkbookDataStore.GetTable(sscMain.ActiveWorksheet)
 
             If (table Is Nothing) = False Then
                 ' Only the first selected element is previewed.
@@ -144,7 +142,7 @@ Partial Public Class MainForm
             End If
 
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
             HideWorksheet()
         End Try
     End Sub
@@ -154,16 +152,16 @@ Partial Public Class MainForm
     Private Sub ElementTypes_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Try
             Dim sheet As DevExpress.Spreadsheet.Worksheet = Me.sscMain.ActiveWorksheet
-            Dim table As Data.Table = CType(sheet, Data.Table)
+            Dim table As Data.Table = WorkbookData.WorkbookDataStore.GetTable(sheet)
 
             If table Is Nothing Then
                 Exit Sub
             End If
 
-            RevitTypeCommandCore.ShowElementTypesDialog(sheet, Me.eRevitDocument)
+            RevitTypeCommandCore.ShowElementTypesDialog(sheet, Me.m_Doc)
 
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
             HideWorksheet()
         End Try
     End Sub
@@ -171,7 +169,7 @@ Partial Public Class MainForm
     Private Sub SelectFamily_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Try
             Dim sheet As DevExpress.Spreadsheet.Worksheet = sscMain.ActiveWorksheet
-            Dim table As Data.Table = CType(sheet, Data.Table)
+            Dim table As Data.Table = WorkbookData.WorkbookDataStore.GetTable(sheet)
 
             If table Is Nothing Then
                 Exit Sub
@@ -193,20 +191,20 @@ Partial Public Class MainForm
             Next
 
             ' An empty id list clears the Revit selection.
-            Me.eRevitUIDocument.Selection.SetElementIds(objIds)
-            Me.eRevitUIDocument.ShowElements(objIds)
+            Me.m_uiDoc.Selection.SetElementIds(objIds)
+            Me.m_uiDoc.ShowElements(objIds)
 
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
     End Sub
 
     Private Sub DeleteElement_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Try
-            DeleteElementCommands.DeleteElementsInWorksheet(sscMain)
+            DeleteMultipleElements_ItemClick(sender, e)
 
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
     End Sub
 
@@ -218,7 +216,7 @@ Partial Public Class MainForm
     Private Sub DeleteMultipleElements_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Try
             Dim sheet As DevExpress.Spreadsheet.Worksheet = Me.sscMain.ActiveWorksheet
-            Dim table As Data.Table = CType(sheet, Data.Table)
+            Dim table As Data.Table = WorkbookData.WorkbookDataStore.GetTable(sheet)
 
             If table Is Nothing Then
                 Exit Sub
@@ -236,7 +234,7 @@ Partial Public Class MainForm
 
             ' One outer transaction covers every deletion, so the confirmation dialog can commit
             ' or discard all of them as a unit.
-            Using trans As New Transaction(Me.eRevitDocument, String.Format(ResourceHelper.GetResourceString("CMD.Information.DeleteElement.Action"), My.Application.Info.Title))
+            Using trans As New Transaction(Me.m_Doc, String.Format(ResourceHelper.GetResourceString("CMD.Information.DeleteElement.Action"), My.Application.Info.Title))
                 trans.Start()
 
                 Dim elementIdList As New List(Of ElementId)
@@ -255,7 +253,7 @@ Partial Public Class MainForm
                         Else
                             ' A category with a non-negative id is deleted through its backing
                             ' element. If it has none, the category is skipped.
-                            revitElement = eRevitDocument.GetElement(catgr.Id)
+                            revitElement = m_Doc.GetElement(catgr.Id)
                             If revitElement Is Nothing Then
                                 Continue For
                             End If
@@ -274,11 +272,11 @@ Partial Public Class MainForm
                     ' Delete the element inside a sub-transaction and roll it back at once. This
                     ' returns every id Revit would remove along with it, dependents included,
                     ' while the model stays unchanged, so the log can list them.
-                    Dim subTrans As New SubTransaction(Me.eRevitDocument)
+                    Dim subTrans As New SubTransaction(Me.m_Doc)
                     Try
                         subTrans.Start()
 
-                        deletedIdsList = CType(eRevitDocument.Delete(revitElement.Id), List(Of ElementId))
+                        deletedIdsList = CType(m_Doc.Delete(revitElement.Id), List(Of ElementId))
 
                         subTrans.RollBack()
                     Finally
@@ -301,7 +299,7 @@ Partial Public Class MainForm
                             Else
                                 ' This lookup works only because the sub-transaction was rolled
                                 ' back, so the dependent element still exists.
-                                Dim element As Element = eRevitDocument.GetElement(id)
+                                Dim element As Element = m_Doc.GetElement(id)
 
                                 If element Is Nothing Then
                                     Continue For
@@ -329,7 +327,7 @@ Partial Public Class MainForm
                 If (elementIdList.Count() > 0) Then
                     ' Every element is deleted in one call. The returned list also holds
                     ' dependents, so it can be longer than elementIdList.
-                    Dim deletedList As List(Of ElementId) = CType(eRevitDocument.Delete(elementIdList), List(Of ElementId))
+                    Dim deletedList As List(Of ElementId) = CType(m_Doc.Delete(elementIdList), List(Of ElementId))
                     Dim delMessage As String = String.Format(ResourceHelper.GetResourceString("TABLE.DeleteItem.DeleteSelected"), CInt((deletedList.Count())))
 
                     ' More ids deleted than selected means dependents went too. For example, 3
@@ -341,7 +339,7 @@ Partial Public Class MainForm
 
                     Dim form As New FormLogging(lstDeleteLog)
                     Try
-                        form.lblMessage.Text = delMessage
+                        form.LabelControl1.Text = delMessage
 
                         ' Only Yes commits. Any other answer falls through to the rollback below,
                         ' and the Using block disposes the transaction either way.
@@ -350,7 +348,7 @@ Partial Public Class MainForm
 
                             ' The refresh is queued to run after this handler returns, once the
                             ' committed changes are in place.
-                            UIHelper.BeginInvoke(New Action(Sub() RevitTypeCommandCore.RefreshWorksheet(table)), Me)
+                            Me.BeginInvoke(New Action(Sub() table.RefreshData(False)))
                             Exit Sub
                         End If
 
@@ -365,7 +363,7 @@ Partial Public Class MainForm
             End Using
 
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
             HideWorksheet()
         End Try
     End Sub
@@ -373,7 +371,7 @@ Partial Public Class MainForm
     Private Sub saveElementName_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Try
             Dim sheet As DevExpress.Spreadsheet.Worksheet = Me.sscMain.ActiveWorksheet
-            Dim table As Data.Table = CType(sheet, Data.Table)
+            Dim table As Data.Table = WorkbookData.WorkbookDataStore.GetTable(sheet)
 
             If table Is Nothing Then
                 Exit Sub
@@ -387,15 +385,15 @@ Partial Public Class MainForm
             ' column.
             Dim nameColIdx As Integer = sheet.SelectedCell.LeftColumnIndex
 
-            Dim nameColumn As Data.TableColumn = RevitTypeCommandCore.GetNameColumn(sscMain.ActiveWorksheet)
+            Dim nameColumn As Data.TableColumn = table.Columns.FirstOrDefault(Function(c) c.Visible AndAlso c.BoundAttribute IsNot Nothing AndAlso c.BoundAttribute.Name = "Name")
             If (nameColumn Is Nothing) = False Then
-                nameColIdx = nameColumn.ColumnIndex
+                nameColIdx = nameColumn.GetColumnIndex()
             End If
 
             Dim transCount As Boolean = False
             Dim failCount As Boolean = False
 
-            Dim trans As New Transaction(Me.eRevitDocument, String.Format(CStr(ResourceHelper.GetResourceString("TABLE.Edit.ChangeProperty.Description")), My.Application.Info.Title))
+            Dim trans As New Transaction(Me.m_Doc, String.Format(CStr(ResourceHelper.GetResourceString("TABLE.Edit.ChangeProperty.Description")), My.Application.Info.Title))
             Try
                 trans.Start()
 
@@ -435,7 +433,7 @@ Partial Public Class MainForm
                 If transCount Then
                     trans.Commit()
 
-                    UIHelper.BeginInvoke(New Action(Sub() RevitTypeCommandCore.RefreshWorksheet(table)), Me)
+                    Me.BeginInvoke(New Action(Sub() table.RefreshData(False)))
                 Else
                     trans.RollBack()
                 End If
@@ -451,36 +449,36 @@ Partial Public Class MainForm
             End If
 
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
     End Sub
 
     Private Sub TypeReportwithID_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Try
-            ReportFactory.CreateTypeReportByNumber(Me.sscMain.ActiveWorksheet, Me.eRevitDocument)
+            ReportFactory.CreateTypeReportByNumber(Me.sscMain.ActiveWorksheet, Me.m_Doc)
 
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
             HideWorksheet()
         End Try
     End Sub
 
     Private Sub TypeReport_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Try
-            ReportFactory.CreateModelBasedElementsReport(CType(Me.sscMain.ActiveWorksheet, DevExpress.Spreadsheet.Worksheet), Me.eRevitDocument)
+            ReportFactory.CreateModelBasedElementsReport(CType(Me.sscMain.ActiveWorksheet, DevExpress.Spreadsheet.Worksheet), Me.m_Doc)
 
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
             HideWorksheet()
         End Try
     End Sub
 
     Private Sub LoadedFamily_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Try
-            RevitTypeCommandCore.ShowLoadedFamiliesDialog(Me.sscMain.ActiveWorksheet, Me.eRevitDocument)
+            RevitTypeCommandCore.ShowLoadedFamiliesDialog(Me.sscMain.ActiveWorksheet, Me.m_Doc)
 
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
 
     End Sub
@@ -488,9 +486,9 @@ Partial Public Class MainForm
     Private Sub PreviewTypeProperty_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Try
 
-            RevitTypeCommandCore.PreviewTypePropertiesDialog(sscMain.ActiveWorksheet, Me.eRevitDocument)
+            RevitTypeCommandCore.PreviewTypePropertiesDialog(sscMain.ActiveWorksheet, Me.m_Doc)
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
             HideWorksheet()
         End Try
 
@@ -498,10 +496,10 @@ Partial Public Class MainForm
 
     Private Sub TypeCatalog_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Try
-            RevitTypeCommandCore.ShowTypeCatalogDialog(Me.sscMain.ActiveWorksheet, Me.eRevitDocument)
+            RevitTypeCommandCore.ShowTypeCatalogDialog(Me.sscMain.ActiveWorksheet, Me.m_Doc)
 
         Catch ex As Exception
-            UIErrorHandler.HandleException(ex)
+            Utils.Helpers.HandleException(ex)
             HideWorksheet()
         End Try
     End Sub

@@ -12,16 +12,15 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
     Partial Public Class MainForm
         Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
-        Private revitDoc As Autodesk.Revit.DB.Document
 
         Private Sub bbiRefreshTable_ItemClick(ByVal a As Object, ByVal c As ItemClickEventArgs)
 
             Try
                 ' Errors from reloading the sheet out of the Revit document are shown to the user,
                 ' not passed on.
-                TableUtils.RefreshWorksheet(Me.sscMain.ActiveWorksheet, revitDoc)
+                LoadSheetObjects()
             Catch ex As Exception
-                Util.ErrorMsg(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
 
         End Sub
@@ -36,7 +35,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 Dim sheet As Worksheet = Me.sscMain.ActiveWorksheet
                 ' Numbers are written into the leftmost column of the selection.
                 Dim colIdx As Integer = sheet.SelectedCell.LeftColumnIndex
-                Dim selRows As List(Of Integer) = SheetUtils.GetSelectedRows(sheet, True)
+                Dim selRows As List(Of Integer) = Utils.Helpers.GetSelectedRows(sheet, True)
 
                 Using dlgNumbering As New DialogNumbering(selRows, Nothing)
 
@@ -50,7 +49,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
                 End Using
             Catch ex As Exception
-                Util.ErrorMsg(ex)
+                Utils.Helpers.HandleException(ex)
             Finally
                 Me.sscMain.EndUpdate()
             End Try
@@ -70,7 +69,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
                 Using dlgNewStyle As New NewStyleDialog()
 
-                    dlgNewStyle.txtStyleName.Text = styleName
+                    dlgNewStyle.teStyleName.Text = styleName
 
                     ' Cancelling returns before any style is looked up or created.
                     If (dlgNewStyle.ShowDialog(Me) <> DialogResult.OK) Then
@@ -183,7 +182,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 End Try
 
             Catch ex As Exception
-                Util.ErrorMsg(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
 
         End Sub
@@ -194,7 +193,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
                 Dim tbl As Wellalor.RevitAddin.Tables.Data.Table
                 Dim sheet As Worksheet = Me.sscMain.ActiveWorksheet
-                tbl = sheet.GetTable()
+                tbl = WorkbookData.WorkbookDataStore.GetTable(sheet)
 
                 ' A sheet without a table does nothing and shows no dialog.
                 If (tbl IsNot Nothing) Then
@@ -208,7 +207,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                             ' The leftmost column of the selection is the source. The target
                             ' column comes from the dialog.
                             Dim srcColIdx As Integer = sheet.SelectedCell.LeftColumnIndex
-                            Dim targetColIdx As Integer = dlgCopy.ColumnIndex
+                            Dim targetColIdx As Integer = dlgCopy.SelectedColumIndex
                             Dim prefix As String = dlgCopy.Prefix
                             Dim suffix As String = dlgCopy.Suffix
                             ' True when either text is non-empty, e.g. prefix "A" with an empty
@@ -216,7 +215,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                             Dim addText As Boolean = Not (String.IsNullOrEmpty(prefix) And String.IsNullOrEmpty(suffix))
                             Dim copyFormat As Boolean = dlgCopy.CopyFormat
                             Dim copyNumberFormat As Boolean = dlgCopy.CopyNumberFormat
-                            Dim selRows As List(Of Integer) = SheetUtils.GetSelectedRows(sheet, True)
+                            Dim selRows As List(Of Integer) = Utils.Helpers.GetSelectedRows(sheet, True)
 
                             For Each rowIdx As Integer In selRows
 
@@ -253,7 +252,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 End If
 
             Catch ex As Exception
-                Util.ErrorMsg(ex)
+                Utils.Helpers.HandleException(ex)
             Finally
                 ' BeginUpdate runs only once the dialog is confirmed, so EndUpdate is called only
                 ' while the control is locked. An early return or a cancelled dialog therefore
@@ -271,7 +270,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
                 Dim tbl As Wellalor.RevitAddin.Tables.Data.Table
                 Dim sheet As Worksheet = Me.sscMain.ActiveWorksheet
-                tbl = sheet.GetTable()
+                tbl = WorkbookData.WorkbookDataStore.GetTable(sheet)
 
                 If (tbl Is Nothing) Then
                     Return
@@ -312,7 +311,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
                 End Using
             Catch ex As Exception
-                Util.ErrorMsg(ex)
+                Utils.Helpers.HandleException(ex)
             Finally
                 ' The lock is taken only after a colour is confirmed. Returning with no table or
                 ' no selection must not call EndUpdate.

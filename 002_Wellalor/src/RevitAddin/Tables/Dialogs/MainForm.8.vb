@@ -12,11 +12,6 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
     Partial Public Class MainForm
         Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
-        ''' <summary> The ui document. </summary>
-        Private uidoc As UIDocument
-        ''' <summary> The document. </summary>
-        Private doc As Autodesk.Revit.DB.Document
-        Private mru As MRUArrayList
 
 #Region "Spread Sheet Events"
 
@@ -53,7 +48,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                     End If
                 Next cell
             Catch ex As Exception
-                ExceptionHandler.log(ex)
+                Utils.Helpers.HandleException(ex)
             Finally
                 sscMain.EndUpdate()
             End Try
@@ -85,7 +80,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                     End If
                 Next cell
             Catch ex As Exception
-                ExceptionHandler.log(ex)
+                Utils.Helpers.HandleException(ex)
             Finally
                 sscMain.EndUpdate()
             End Try
@@ -97,7 +92,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Try
 
                 Dim ws As Worksheet = sscMain.ActiveWorksheet
-                Dim table As Wellalor.RevitAddin.Tables.Data.Table = SheetLinks.GetTable(ws)
+                Dim table As Wellalor.RevitAddin.Tables.Data.Table = WorkbookData.WorkbookDataStore.GetTable(ws)
 
                 If table Is Nothing Then Return
 
@@ -107,11 +102,11 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
                 ' Apply graphic override
 
-                Dim v As Autodesk.Revit.DB.View = uidoc.ActiveView
+                Dim v As Autodesk.Revit.DB.View = m_uiDoc.ActiveView
                 If v Is Nothing Then Return
                 ' Changing view overrides requires an open transaction. Leaving the Using block
                 ' without Commit discards the changes.
-                Using tx As New Transaction(doc, String.Format("{0} - SpreadSheet Publish",
+                Using tx As New Transaction(m_Doc, String.Format("{0} - SpreadSheet Publish",
                                                                My.Application.Info.Title))
 
                     tx.Start()
@@ -136,10 +131,10 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 End Using
 
                 ' The style update is deferred until after the transaction has closed.
-                ExceptionHandler.runAsDelayedAction(Sub() table.UpdateStyle(), Me)
+                Me.BeginInvoke(New Action(Sub() table.UpdateStyle()))
 
             Catch ex As Exception
-                ExceptionHandler.log(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
@@ -148,7 +143,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Try
                 UpdateTableStyles()
             Catch ex As Exception
-                ExceptionHandler.log(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
@@ -177,13 +172,13 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         ''' <summary> Creates a new spreadsheet document. </summary>
         Private Sub sscMain_NewClick()
             Try
-                If Not AllowDataToBeLost() Then
+                If Not CanClose() Then
                     Return
                 End If
 
                 sscMain.CreateNewDocument()
             Catch ex As Exception
-                ExceptionHandler.log(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
@@ -206,18 +201,31 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                     If ofd.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                         ' The data-loss prompt appears only after a file is chosen, so cancelling
                         ' the dialog never asks.
-                        If Not AllowDataToBeLost() Then
+                        If Not CanClose() Then
                             Return
                         End If
                         sscMain.LoadDocument(ofd.FileName, DocumentFormat.Xlsx)
 
                         ' The file is added to the recent list only after LoadDocument succeeds. A
                         ' failed load throws past this line.
-                        mru.InsertElement(ofd.FileName)
+                        m_MRU.InsertElement(ofd.FileName)
                     End If
                 End Using
             Catch ex As Exception
-                ExceptionHandler.log(ex)
+                Utils.Helpers.HandleException(ex)
+            End Try
+        End Sub
+
+        ''' <summary> Opens the recent file whose path the clicked label passes as sender. </summary>
+        Private Sub MRUList_LabelClicked(ByVal sender As Object, ByVal e As EventArgs)
+            Try
+                If Not CanClose() Then
+                    Return
+                End If
+                sscMain.LoadDocument(CStr(sender), DocumentFormat.Xlsx)
+                setStatusString()
+            Catch ex As Exception
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
@@ -235,7 +243,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
                 sscMain.Document.SaveDocument(sscMain.Document.Path)
             Catch ex As Exception
-                ExceptionHandler.log(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
@@ -258,20 +266,20 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
                     sscMain.SaveDocument(sf.FileName, DocumentFormat.Xlsx)
 
-                    mru.InsertElement(sf.FileName)
+                    m_MRU.InsertElement(sf.FileName)
 
                     ' The caption is refreshed so it shows the new file name.
                     setStatusString()
                 End If
             Catch ex As Exception
-                ExceptionHandler.log(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
         ''' <summary> Updates the style of the tables on the active worksheet. </summary>
         Private Sub UpdateTableStyles()
             'Apply style to data
-            For Each c As ConnectedObject In SheetLinks.GetRevitObjects(sscMain.Document).ConnectedObjects
+            For Each c As ConnectedObject In WorkbookData.WorkbookDataStore.GetCustomData(sscMain.Document).ConnectedObjects
                 ' Only tables whose defined range lies on the active worksheet are restyled.
                 If c.DefinedName.Range.Worksheet Is sscMain.ActiveWorksheet And TypeOf c Is Wellalor.RevitAddin.Tables.Data.Table Then
                     CType(c, Wellalor.RevitAddin.Tables.Data.Table).UpdateStyle()
@@ -306,9 +314,9 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
             ' The view is activated first so that its UIView exists among the open views when it
             ' is looked up for zooming.
-            uidoc.ActiveView = selView
+            m_uiDoc.ActiveView = selView
 
-            Dim u As UIView = uidoc.GetOpenUIViews().FirstOrDefault(Function(uiv) uiv.ViewId = selView.Id)
+            Dim u As UIView = m_uiDoc.GetOpenUIViews().FirstOrDefault(Function(uiv) uiv.ViewId = selView.Id)
             If u IsNot Nothing Then
                 u.ZoomToFit()
             End If

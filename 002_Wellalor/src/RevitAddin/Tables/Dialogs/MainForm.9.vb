@@ -17,7 +17,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         Private Sub ElementMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
             Dim mi As SpreadsheetMenuItem = CType(sender, SpreadsheetMenuItem)
             Dim tag As List(Of Element) = CType(mi.Tag, List(Of Element))
-            Using uceDialog As New SimpleElementDialog(tag, tag.First().GetCategory(), False, False, Nothing)
+            Using uceDialog As New SimpleElementDialog(tag, GetObjectAttributes(tag.First()), False, False, Nothing)
                 If (uceDialog.ShowDialog(Me) = DialogResult.OK) Then
                     Dim ws As Worksheet = sscMain.ActiveWorksheet
                     sscMain.BeginUpdate()
@@ -28,7 +28,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                         End If
                     Next
 
-                    Dim tc As Data.TableColumn = sscMain.ActiveWorksheet.GetActiveTableColumn()
+                    Dim tc As Data.TableColumn = WorkbookData.WorkbookDataStore.GetTableColumn(sscMain.ActiveWorksheet)
                     If tc IsNot Nothing AndAlso TypeOf tc.BoundAttribute Is InternParameter Then
                         Dim par As InternParameter = CType(tc.BoundAttribute, InternParameter)
                         Dim bip As BuiltInParameter = par.BuiltinParameter
@@ -38,7 +38,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                             For Each column As Data.TableColumn In tc.Table.Columns
                                 ' Columns with no bound attribute are skipped before the cast to
                                 ' ObjectAttribute.
-                                If Not column.IsBound Then Continue For
+                                If column.BoundAttribute Is Nothing Then Continue For
                                 Dim objAttr = CType(column.BoundAttribute, ObjectAttribute)
                                 If objAttr.Source = AttributeSource.TypeElement Then
                                     Dim schedparam As Parameter = uceDialog.SelectedElement.LookupParameter(CType(column.BoundAttribute, ObjectAttribute).Name)
@@ -81,13 +81,21 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             bbiEditSchedule.PerformClick()
         End Sub
 
+        Private Sub NewTable_Click(ByVal sender As Object, ByVal e As EventArgs)
+            bbiNewInstanceSchedule.PerformClick()
+        End Sub
+
+        Private Sub Preview_Click(ByVal sender As Object, ByVal e As EventArgs)
+            bbiPreview.PerformClick()
+        End Sub
+
         Private Sub ribbonControl_HyperlinkClick(ByVal sender As Object, ByVal e As HyperlinkClickEventArgs)
             Try
                 ' The shell opens the link with its default handler. A failure is only logged and
                 ' the user sees no message.
                 Process.Start(e.Link)
             Catch ex As System.Exception
-                ExceptionHandler.LogError(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
@@ -98,7 +106,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 If (updateCPLifecycle) Then sscMain.BeginUpdate()
 
                 If (updateUI) Then
-                    ScheduleUIBase.SafeExec(operation, Me)
+                    Utils.Helpers.RunWithProgress(operation, Me)
                 Else
                     operation()
                 End If
@@ -107,7 +115,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Catch ex As OperationCanceledException
                 If (updateCPLifecycle) Then sscMain.CancelUpdate()
             Catch ex As System.Exception
-                ExceptionHandler.LogError(ex)
+                Utils.Helpers.HandleException(ex)
                 If (updateCPLifecycle) Then sscMain.CancelUpdate()
             End Try
         End Sub
@@ -124,7 +132,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
                 ' Yes saves and then closes, and No closes without saving.
                 If (dr = DialogResult.Yes) Then
-                    Me.SaveScheduleAs()
+                    sscMain_SaveClick()
                 End If
 
                 If (dr = DialogResult.Cancel) Then
@@ -147,7 +155,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 n = ws.DefinedNames.Add("LegendName", String.Format(My.Resources.TableLegendName, ws.Name))
                 def = ws.Range(n.RefersTo)
             Catch ex As System.Exception
-                LogHandler.InfoFormat(ex.Message)
+                Trace.TraceInformation(ex.Message)
             End Try
         End Sub
 
@@ -157,18 +165,18 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Dim selectedCell As Range = ws.Selection
 
             Dim refA = selectedCell.GetReferenceA1(ReferenceElement.IncludeSheetName)
-            LogHandler.InfoFormat(refA)
+            Trace.TraceInformation(refA)
         End Sub
 
         Private Sub NewSchedule(ByVal sender As Object, ByVal e As ItemClickEventArgs)
             Dim n As String
 
             Dim elements As List(Of Element)
-            elements = ElementUtils.GetElements(m_Doc, GetType(ViewSchedule))
+            elements = New FilteredElementCollector(m_Doc).OfClass(GetType(ViewSchedule)).ToElements().ToList()
 
             ' The picker opens only when the model contains at least one schedule.
             If (elements.Count > 0) Then
-                Dim dialog As SimpleElementDialog = New SimpleElementDialog(elements, elements(0).GetCategory(), False, False, Nothing)
+                Dim dialog As SimpleElementDialog = New SimpleElementDialog(elements, GetObjectAttributes(elements(0)), False, False, Nothing)
 
                 Try
                     If (dialog.ShowDialog(Me) = DialogResult.OK) Then
@@ -183,7 +191,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                         table1.FormatOptions.OddRowStyle.StyleName = "AddToAlternateRowStyle"
                         table1.FormatOptions.EvenRowStyle.StyleName = "AddToAlternateRowStyle"
 
-                        ThisAddIn.InsertSimpleTable(sscMain.ActiveWorksheet, table1)
+                        WorkbookData.WorkbookDataStore.AddTable(sscMain.ActiveWorksheet, table1)
                     End If
                 Finally
                     ' Finally disposes the dialog whether it was confirmed, cancelled or failed.
@@ -198,7 +206,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Dim selectedCell As Range = ws.Selection
             Dim activeRange As Range = sscMain.SelectedCell
             Dim selectedCellAddress As String = selectedCell.GetReferenceA1(ReferenceElement.IncludeSheetName)
-            LogHandler.InfoFormat(selectedCellAddress)
+            Trace.TraceInformation(selectedCellAddress)
             Dim c As Cell = CType(selectedCell, Cell)
             Dim rowIndex As Integer = c.RowIndex
             Dim column As Integer = c.ColumnIndex
@@ -207,10 +215,10 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
         Private Sub CalculatedValueString(ByVal sender As Object, ByVal e As ItemClickEventArgs)
             Dim cat As BuiltInCategory = BuiltInCategory.OST_Levels
-            Dim elemColl = New ElementCollection(cat, False)
+            Dim elemColl = ElementCollection.Create(cat, False)
 
             Dim attributes As List(Of ObjectAttribute) = New List(Of ObjectAttribute)
-            attributes.Add(New BuiltinAttrSymbolCount())
+            attributes.Add(SpecialParameter.Create(SpecialParameterType.CountOfInstance))
             attributes.Add(InternParameter.Create(CType(-1007102, BuiltInParameter), ParameterType.Length, AttributeSource.Element, False))
             attributes.Add(CalculationAttribute.Create("ROUND(", ",2)", AttributeSource.Element))
 
@@ -218,7 +226,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             ' The table is built and inserted inside one update, so the sheet redraws once.
             sscMain.BeginUpdate()
             Dim table1 = New Data.Table(internalAttributes, elemColl, False)
-            ThisAddIn.InsertSimpleTable(sscMain.ActiveWorksheet, table1)
+            WorkbookData.WorkbookDataStore.AddTable(sscMain.ActiveWorksheet, table1)
             sscMain.EndUpdate()
         End Sub
     End Class

@@ -28,6 +28,14 @@ Public NotInheritable Class ProgressDialog
         MinimizeBox = False
     End Sub
 
+    ''' <summary> Runs the work once the dialog shows; the cancel button is offered only when allowCancel. </summary>
+    Public Sub New(work As Action, allowCancel As Boolean)
+        Me.New()
+        _backgroundWork = work
+        _progressMonitor = ProgressMonitor.Instance()
+        sbtCancel.Visible = allowCancel
+    End Sub
+
     Private Sub CancelWork(a As Object, c As EventArgs) Handles sbtCancel.Click
         Try
             _progressMonitor.CancelWork()
@@ -62,7 +70,7 @@ Public NotInheritable Class ProgressDialog
         pbMain.EditValue = progress
         ' DoEvents lets the form repaint and handle the cancel click while the work runs on this
         ' same thread.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
 End Class

@@ -173,7 +173,7 @@ Partial Public Class SimpleElementDialog
     Private Sub configureGrid(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         ' Index 1 skips the checkbox column in multi-select; with no attribute columns it falls
         ' back to 0.
-        GridHelper.FocusAutoFilterCell(GridView1, If(m_bIsMultSelect, If(GridView1.Columns.Count > 1, 1, 0), 0))
+        GridTools.GridKeySearch.FocusCellForEdit(GridView1, If(m_bIsMultSelect, If(GridView1.Columns.Count > 1, 1, 0), 0))
     End Sub
     Private Sub configureClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         ' Cancel and the close box skip validation and leave the selection properties untouched.
@@ -318,7 +318,7 @@ Partial Public Class SimpleElementDialog
             End If
         Catch ex As Exception
             ' A failing attribute is logged and leaves that cell empty.
-            ErrorLogger.LogError(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
     End Sub
 
@@ -351,12 +351,12 @@ Partial Public Class SimpleElementDialog
         If oView Is Nothing Then Return
         If e.KeyCode <> System.Windows.Forms.Keys.F Then Return
         ' Ctrl+F jumps to the filter cell at column index 0.
-        GridHelper.FocusAutoFilterCell(oView, 0)
+        GridTools.GridKeySearch.FocusCellForEdit(oView, 0)
         e.Handled = True
     End Sub
 
     Private Sub GridView1_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles GridView1.KeyUp
-        GridHelper.ProcessKeyUp(GridView1, If(m_bIsMultSelect, 1, 0), e, Not m_bIsMultSelect)
+        GridTools.GridKeySearch.SearchRowOnKeyPress(GridView1, If(m_bIsMultSelect, 1, 0), e, Not m_bIsMultSelect)
     End Sub
 
     Private Sub GridView1_PopupMenuShowing(ByVal sender As Object, ByVal e As PopupMenuShowingEventArgs) Handles GridView1.PopupMenuShowing

@@ -104,7 +104,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
         Private Sub SingleAttributeDialog_Shown(sender As Object, e As EventArgs) Handles Me.Shown
             ' Runs after Load has bound the data source, so there are rows to select.
-            GridHelper.SelectRow(GridViewAvailableFields, 0)
+            GridTools.GridKeySearch.FocusCellForEdit(GridViewAvailableFields, 0)
         End Sub
 
         Private Sub SingleAttributeDialog_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
@@ -129,7 +129,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                     End If
                 End If
             Catch ex As Exception
-                _ApplicationLogger.LogError(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
@@ -155,7 +155,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                     e.Handled = Not e.Visible
                 End If
             Catch ex As Exception
-                _ApplicationLogger.LogError(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 
@@ -194,7 +194,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 Dim view As GridView = TryCast(GridControlAvailableFields.FocusedView, GridView)
                 If view IsNot Nothing Then
                     If e.KeyCode = Keys.F Then
-                        GridHelper.SelectRow(GridViewAvailableFields, 0)
+                        GridTools.GridKeySearch.FocusCellForEdit(GridViewAvailableFields, 0)
                         ' Marked handled so the grid does not also process Ctrl+F.
                         e.Handled = True
                     End If
@@ -203,7 +203,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         End Sub
 
         Private Sub GridViewAvailableFields_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles GridViewAvailableFields.KeyUp
-            GridHelper.ProcessKeyUp(GridViewAvailableFields, 0, e, True)
+            GridTools.GridKeySearch.SearchRowOnKeyPress(GridViewAvailableFields, 0, e, True)
         End Sub
 
         Private Sub GridViewAvailableFields_PopupMenuShowing(ByVal sender As Object, ByVal e As PopupMenuShowingEventArgs) Handles GridViewAvailableFields.PopupMenuShowing
@@ -251,7 +251,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                     End If
                 End If
             Catch ex As Exception
-                _ApplicationLogger.LogError(ex)
+                Utils.Helpers.HandleException(ex)
             End Try
         End Sub
 

@@ -7,103 +7,102 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
     Partial Public Class TableEditDialog
         Inherits XtraForm
 
-        Private YRm6AuEBDe As String = ""
-        Private DQp6zU61C8 As String = ""
-        Private kkBx39IRwv As String = ""
-        Private I23xWQGUim As String = ""
-        Private TrdxLn1BQv As String = ""
-        Private QXNxig2jeY As String = ""
-        Private M11xjOcW0I As String = ""
-        Private fW3xq8AP0m As String = ""
-        Private DJ3xM3hdd0 As String = ""
-        Private Mgjx2Cs5NZ As String = ""
-        Private E5yxdS0njm As String = ""
-        Private geVxNBTRGK As Data.Table
-        Private e5mxG9mTYe As Data.TableColumnCollection
-        Private OKHx7a0FIQ As SortedBindingList(Of Data.TableColumn)
-        Private XSxxIFnDMH As ElementCollection
-        Private DEHxT14Z5o As IWorkbook
-        Private SuMxt56UKB As StyleCollection
-        Private GGlxV20tuk As SortedBindingList(Of ObjectAttribute)
-        Private zmqxDCm9uv As SortedBindingList(Of ObjectAttribute)
-        Private QvdxuxHoXd As SortedBindingList(Of ObjectAttribute)
-        Private M1fx4F2nZQ As New List(Of u8c84Ph8NwE92501JZ)
+        Private UNMAPSTR As String = ""
+        Private DEFAULT_WORKSHEET_NAME As String = ""
+        Private GRANDTOTAL_TITLE As String = ""
+        Private HEADERDEFAULT As String = ""
+        Private TABLEDATASOURCEDEFAULT As String = ""
+        Private SHEETNAMEDEFAULT As String = ""
+        Private CATEGORYDEFAULT As String = ""
+        Private GRANDTOTALTITLEDEFAULT As String = ""
+        Private HORIZON_ALIGN As String = ""
+        Private VERTICLE_ALIGN As String = ""
+        Private _Hint As String = ""
+        Private table As Data.Table
+        Private tableColumns As Data.TableColumnCollection
+        Private sortedTableColumns As SortedBindingList(Of Data.TableColumn)
+        Private elements As ElementCollection
+        Private _workbook As IWorkbook
+        Private _styles As StyleCollection
+        Private listFilterAttributes As SortedBindingList(Of ObjectAttribute)
+        Private listAvailableAttributes As SortedBindingList(Of ObjectAttribute)
+        Private listSortGroupAttributes As SortedBindingList(Of ObjectAttribute)
+        Private listLinks As New List(Of AttributeItem)
         Private vQVx9GPL0h As Boolean
-        Private wtRxCOrtYD As SortedBindingList(Of AttributeFilter)
-        Private hZbxRmh7cG As SortedBindingList(Of SortGroupColumn)
+        Private listFilters As SortedBindingList(Of AttributeFilter)
+        Private listSortGroupColumns As SortedBindingList(Of SortGroupColumn)
         Private dqwxgVakAj As Boolean = False
-        Private hUZxfvyNr1 As GridLookUpEdit() = Nothing
+        Private _buttonEditCalculations As GridLookUpEdit() = Nothing
 
         ''' <summary>
         ''' Constructor
         ''' </summary>
         Public Sub New(ByVal t As Data.Table, Optional ByVal wb As IWorkbook = Nothing)
-            xkGQuOsyQo()
+            InitializeComponent()
             vQVx9GPL0h = t.DefinedName IsNot Nothing
-            geVxNBTRGK = t
-            XSxxIFnDMH = TryCast(geVxNBTRGK.Elements, ElementCollection)
+            table = t
+            elements = TryCast(table.Datasource, ElementCollection)
             ' wb is used only when the table has no defined name. Otherwise the workbook of the
             ' table's own worksheet is used.
-            DEHxT14Z5o = If(t.DefinedName Is Nothing, wb, t.Worksheet.Workbook)
-            SuMxt56UKB = DEHxT14Z5o.Styles
+            _workbook = If(t.DefinedName Is Nothing, wb, t.Worksheet.Workbook)
+            _styles = _workbook.Styles
             Try
-                wtRxCOrtYD = New SortedBindingList(Of AttributeFilter)(New List(Of AttributeFilter))
-                For Each af As Data.AttributeFilter In geVxNBTRGK.Datasource.AttributeFilters
-                    wtRxCOrtYD.Add(DirectCast(af.Clone(), Data.AttributeFilter))
+                listFilters = New SortedBindingList(Of AttributeFilter)(New List(Of AttributeFilter))
+                For Each af As Data.AttributeFilter In table.Datasource.AttributeFilters
+                    listFilters.Add(DirectCast(af.Clone(), Data.AttributeFilter))
                 Next
-                zmqxDCm9uv = New SortedBindingList(Of ObjectAttribute)(geVxNBTRGK.Datasource.GetAvailableAttributes().OrderBy(Function(oa) oa.Key))
-                ' Built before the chosen attributes are removed from zmqxDCm9uv further down.
-                GGlxV20tuk = New SortedBindingList(Of ObjectAttribute)(zmqxDCm9uv)
-                e5mxG9mTYe = geVxNBTRGK.Columns.Clone()
-                QvdxuxHoXd = New SortedBindingList(Of ObjectAttribute)((From a In e5mxG9mTYe Where TypeOf a Is Data.AttributeColumn Select DirectCast(a, Data.StaticColumn).Attribute).ToList())
+                listAvailableAttributes = New SortedBindingList(Of ObjectAttribute)(table.Datasource.GetAvailableAttributes().OrderBy(Function(oa) oa.ToString()))
+                ' Built before the chosen attributes are removed from listAvailableAttributes further down.
+                listFilterAttributes = New SortedBindingList(Of ObjectAttribute)(listAvailableAttributes)
+                tableColumns = table.Columns.Clone()
+                listSortGroupAttributes = New SortedBindingList(Of ObjectAttribute)((From a In tableColumns Where a.BoundAttribute IsNot Nothing Select a.BoundAttribute).ToList())
                 ' One source entry for each distinct Source, taken from the first attribute in
                 ' that group.
-                For Each oa As ObjectAttribute In (From a In zmqxDCm9uv Group By a.Source Into Grouped = Group Select Grouped.First())
-                    M1fx4F2nZQ.Add(New u8c84Ph8NwE92501JZ(oa.Source.ToString(), oa.Source, aP4ZdJvp5CkoGFrr9x.Source))
+                For Each oa As ObjectAttribute In (From a In listAvailableAttributes Group By a.Source Into Grouped = Group Select Grouped.First())
+                    listLinks.Add(New AttributeItem(oa.Source.ToString(), oa.Source, AttributeCategory.Source))
                 Next
-                ' Counts SystemDoc attributes whose second taxonomy element is
-                ' SystemInfoNameString, in both the available and the chosen list. Any match adds
-                ' a Document source entry.
-                Dim nmbrDocAttribsInListWithCats = zmqxDCm9uv.Where(Function(oa) oa.Source = AttributeSource.SystemDoc AndAlso oa.NameToTaxonomyPath(1) = ObjectAttribute.SystemInfoNameString).Count() + QvdxuxHoXd.Where(Function(oa) oa.Source = AttributeSource.SystemDoc AndAlso oa.NameToTaxonomyPath(1) = ObjectAttribute.SystemInfoNameString).Count()
+                ' Counts project information attributes in both the available and the chosen
+                ' list. Any match adds a Document source entry.
+                Dim nmbrDocAttribsInListWithCats = listAvailableAttributes.Where(Function(oa) oa.Source = AttributeSource.ProjectInfo).Count() + listSortGroupAttributes.Where(Function(oa) oa.Source = AttributeSource.ProjectInfo).Count()
                 If nmbrDocAttribsInListWithCats > 0 Then
                     ' Inserted before the entry below, which also goes to index 0, so the final
                     ' order is the All entry first, then the Document entry.
-                    M1fx4F2nZQ.Insert(0, New u8c84Ph8NwE92501JZ(DQp6zU61C8, AttributeSource.Element, aP4ZdJvp5CkoGFrr9x.Document))
+                    listLinks.Insert(0, New AttributeItem(DEFAULT_WORKSHEET_NAME, AttributeSource.Element, AttributeCategory.Document))
                 End If
 
-                M1fx4F2nZQ.Insert(0, New u8c84Ph8NwE92501JZ(YRm6AuEBDe, AttributeSource.Element, aP4ZdJvp5CkoGFrr9x.All))
+                listLinks.Insert(0, New AttributeItem(UNMAPSTR, AttributeSource.Element, AttributeCategory.All))
 
                 ' Required attributes always end up in the chosen list, and never twice.
-                For Each oa In zmqxDCm9uv
+                For Each oa In listAvailableAttributes
                     If oa.IsRequired Then
-                        If Not QvdxuxHoXd.Contains(oa) Then
-                            QvdxuxHoXd.Add(oa)
+                        If Not listSortGroupAttributes.Contains(oa) Then
+                            listSortGroupAttributes.Add(oa)
                         End If
                     End If
                 Next
 
                 ' Removes chosen attributes from the available list, so an attribute never shows
                 ' in both.
-                For Each oa As ObjectAttribute In QvdxuxHoXd
-                    zmqxDCm9uv.Remove(oa)
+                For Each oa As ObjectAttribute In listSortGroupAttributes
+                    listAvailableAttributes.Remove(oa)
                 Next
 
-                hZbxRmh7cG = New SortedBindingList(Of SortGroupColumn)(New List(Of SortGroupColumn))
-                For Each sgc As SortGroupColumn In geVxNBTRGK.SortGroupColumns
-                    hZbxRmh7cG.Add(DirectCast(sgc.Clone(), SortGroupColumn))
+                listSortGroupColumns = New SortedBindingList(Of SortGroupColumn)(New List(Of SortGroupColumn))
+                For Each sgc As SortGroupColumn In table.SortGroupColumns
+                    listSortGroupColumns.Add(DirectCast(sgc.Clone(), SortGroupColumn))
                 Next
 
                 ' Only tables without a defined name get their chosen attributes reordered by the
                 ' first taxonomy element.
                 If Not vQVx9GPL0h Then
-                    QvdxuxHoXd = New SortedBindingList(Of ObjectAttribute)(QvdxuxHoXd.OrderBy(Function(oa) oa.NameToTaxonomyPath()(0)))
+                    listSortGroupAttributes = New SortedBindingList(Of ObjectAttribute)(listSortGroupAttributes.OrderBy(Function(oa) oa.ToString().Split("."c)(0)))
                 End If
                 Try
-                    OKHx7a0FIQ = New SortedBindingList(Of Data.TableColumn)((From a In e5mxG9mTYe Where TypeOf a Is LayoutColumn))
+                    sortedTableColumns = New SortedBindingList(Of Data.TableColumn)(tableColumns)
                 Catch ex As Exception
                     ' If building the layout column list fails, the dialog starts with an empty
                     ' list.
-                    OKHx7a0FIQ = New SortedBindingList(Of Data.TableColumn)(New List(Of Data.TableColumn)())
+                    sortedTableColumns = New SortedBindingList(Of Data.TableColumn)(New List(Of Data.TableColumn)())
                 End Try
 
             Catch ex As Exception

@@ -16,7 +16,6 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
 #Region " Declarations "
 
-        Private _selectAFBindingList As SortedBindingList(Of ObjectAttribute)
 
         ''' <summary>
         ''' When set, the next KeyPress on that grid is swallowed and the flag cleared, so one key
@@ -38,23 +37,23 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Try
                 ' An error while filtering shows the exception box rather than escaping the grid's
                 ' filter loop.
-                Dim _cmbTmpFilterSource = CType(LookUpEditSourceFilter.GetSelectedDataRow(), CmbSourceFilter)
+                Dim _cmbTmpFilterSource = CType(LookUpEditSourceFilter.GetSelectedDataRow(), AttributeItem)
                 _afElem = TryCast(GridViewAvailableFields.GetRow(e.ListSourceRow), ObjectAttribute)
                 ' With no source picked or no row object, the row keeps the grid's default
                 ' visibility, the same as the All filter.
                 If _cmbTmpFilterSource Is Nothing Then Exit Sub
                 If _afElem Is Nothing Then Exit Sub
-                Select Case _cmbTmpFilterSource.FilterEnum
-                    Case SourceFilterEnum.All
+                Select Case _cmbTmpFilterSource.Category
+                    Case AttributeCategory.All
                         Exit Sub
-                    Case SourceFilterEnum.Features
-                        e.Visible = _afElem.AttributeFilter.HasFlag(AttributeFilterTag.IsFeature)
-                    Case SourceFilterEnum.SourceString
+                    Case AttributeCategory.Document
+                        e.Visible = _afElem.FilterTag.HasFlag(AttributeFilterTag.IsFeature)
+                    Case AttributeCategory.Source
                         e.Visible = _cmbTmpFilterSource.Source = _afElem.Source
                 End Select
                 e.Handled = Not e.Visible
             Catch _ex As Exception
-                Wellalor.RevitAddin.Tables.Forms.ExceptionBox.Show(_ex)
+                Utils.Helpers.HandleException(_ex)
             End Try
         End Sub
 
@@ -77,7 +76,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             If _hitInfo.Column Is Nothing Then Exit Sub
             If _hitInfo.Column.VisibleIndex < 0 OrElse _hitInfo.RowHandle < 0 Then Exit Sub
             _afElem = TryCast(GridViewAvailableFields.GetRow(_hitInfo.RowHandle), ObjectAttribute)
-            AddSelectedAttribute(_afElem)
+            AddSelectedField(_afElem)
         End Sub
 
         Private Sub GridControlAvailableFields_KeyPress(sender As Object, e As KeyPressEventArgs)
@@ -96,7 +95,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             If _gv Is Nothing Then Exit Sub
             Select Case e.KeyCode
                 Case Keys.F '<== CTRL + F
-                    ShowFindPanel(GridViewAvailableFields, 0)
+                    GridTools.GridKeySearch.FocusCellForEdit(GridViewAvailableFields, 0)
                     e.Handled = True
             End Select
         End Sub
@@ -119,12 +118,12 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                             _nextRowNbr = GridViewAvailableFields.GetPrevVisibleRow(_selRowIdx)
                         End If
                         GridViewAvailableFields.SelectRow(_nextRowNbr)
-                        AddSelectedAttribute(_afElem)
+                        AddSelectedField(_afElem)
                     Catch ex As Exception
                     End Try
                 Case Else
                     ' All other keys go to the shared row-navigation handler.
-                    ComboBoxRowNavkeyUp(GridViewAvailableFields, 0, e, True)
+                    GridTools.GridKeySearch.SearchRowOnKeyPress(GridViewAvailableFields, 0, e, True)
             End Select
         End Sub
 
@@ -147,9 +146,9 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
         Private Sub OnGridViewSelectedFieldsCustomRowFilter(sender As Object, e As RowFilterEventArgs)
             Try
-                ' The row index goes straight into _selectAFBindingList, so that list must be the
+                ' The row index goes straight into listSortGroupAttributes, so that list must be the
                 ' grid's data source in the same order.
-                Dim _afElem As ObjectAttribute = _selectAFBindingList(e.ListSourceRow)
+                Dim _afElem As ObjectAttribute = listSortGroupAttributes(e.ListSourceRow)
                 ' Attributes with an empty Name never show in the selected grid.
                 If _afElem.Name.ToLowerInvariant() = "" Then
                     e.Visible = False
@@ -173,7 +172,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             If _hitInfo.Column Is Nothing Then Exit Sub
             If _hitInfo.Column.VisibleIndex < 0 OrElse _hitInfo.RowHandle < 0 Then Exit Sub
             Dim _afElem = TryCast(GridViewSelectedFields.GetRow(_hitInfo.RowHandle), ObjectAttribute)
-            RemoveSelectedAttribute(_afElem)
+            RemoveSelectedField(_afElem)
         End Sub
 
         Private Sub GridControlSelectedFields_KeyPress(sender As Object, e As KeyPressEventArgs) Handles GridControlSelectedFields.KeyPress
@@ -190,7 +189,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             If _gv Is Nothing Then Exit Sub
             Select Case e.KeyCode
                 Case Keys.F '<== CTRL + F
-                    ShowFindPanel(GridViewSelectedFields, 0)
+                    GridTools.GridKeySearch.FocusCellForEdit(GridViewSelectedFields, 0)
                     e.Handled = True
             End Select
         End Sub
@@ -211,11 +210,11 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                             _nextRowNbr = GridViewSelectedFields.GetPrevVisibleRow(_selRowIdx)
                         End If
                         GridViewSelectedFields.SelectRow(_nextRowNbr)
-                        RemoveSelectedAttribute(_afElem)
+                        RemoveSelectedField(_afElem)
                     Catch ex As Exception
                     End Try
                 Case Else
-                    ComboBoxRowNavkeyUp(GridViewSelectedFields, 0, e, True)
+                    GridTools.GridKeySearch.SearchRowOnKeyPress(GridViewSelectedFields, 0, e, True)
             End Select
         End Sub
 
@@ -241,7 +240,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             If GridViewSelectedFields.SelectedRowsCount <> 1 Then Exit Sub
             _afElem = TryCast(GridViewSelectedFields.GetRow(GridViewSelectedFields.GetSelectedRows()(0)), ObjectAttribute)
             If _afElem Is Nothing Then Exit Sub
-            If (Not _afElem.IsValueFormula) Or TypeOf _afElem Is CalculationAttribute Then
+            If String.IsNullOrEmpty(_afElem.CalcFunction) Or TypeOf _afElem Is CalculationAttribute Then
                 bbiEditCalculationAttribute.Enabled = True
             End If
         End Sub

@@ -16,7 +16,7 @@ Partial Class TableEditDialog
     Private WithEvents GridView_SortGroup As DevExpress.XtraGrid.Views.Grid.GridView
     Private WithEvents RepositoryItemCheckEdit6 As DevExpress.XtraEditors.Repository.RepositoryItemCheckEdit
     Private WithEvents XtraTabPageFormat As DevExpress.XtraTab.XtraTabPage
-    Private WithEvents GridViewFormat As TableGridView
+    Private WithEvents GridViewFormat As DevExpress.XtraGrid.Views.Grid.GridView
     Friend WithEvents ceFixHeader As DevExpress.XtraEditors.CheckEdit
     Private WithEvents GridLookUpEdit_Appearence_EvenRowStyle As DevExpress.XtraEditors.GridLookUpEdit
     Private WithEvents GridLookUpEdit_GridView_Appearance_GroupFooterStyle As DevExpress.XtraEditors.Repository.RepositoryItemGridLookUpEdit

@@ -10,8 +10,6 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
     Inherits DevExpress.XtraEditors.XtraForm
 
 #Region "Member Variables"
-    Private _sortedAvailableFields As SortedBindingList(Of ObjectAttribute)
-    Private _sortedSelectedFields As SortedBindingList(Of ObjectAttribute)
     Private _includeElementsInLinks As Boolean
 #End Region
 
@@ -46,10 +44,10 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             If obj IsNot Nothing Then
                 ' The tooltip text is the attribute's full definition name; rows that are not
                 ' ObjectAttribute get no tooltip.
-                e.Info = New ToolTipControlInfo(CObj(infoText), obj.DefinitionFullName)
+                e.Info = New ToolTipControlInfo(CObj(infoText), obj.ToString())
             End If
         Catch ex As Exception
-            Log.AppendException(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
     End Sub
     ''' <summary>
@@ -60,9 +58,9 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
     Private Sub bbiAddCalculationAttribute_ItemClick(sender As Object, e As ItemClickEventArgs) Handles bbiAddCalculationAttribute.ItemClick
         ' The dialog gets a separate list of the currently selected attributes, not the bound list
         ' itself.
-        Using dlg = New CalculationAttributeEditDialog(Nothing, _sortedSelectedFields.ToList())
+        Using dlg = New CalculationAttributeEditDialog(Nothing, listSortGroupAttributes.ToList())
             If dlg.ShowDialog(CType(Me, IWin32Window)) = DialogResult.OK Then
-                AddCalculationAttribute(dlg.GetCalculationAttribute())
+                AddSelectedField(dlg.Attribute)
             End If
         End Using
     End Sub
@@ -72,13 +70,13 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             ' catch logs it.
             Dim calcAttribute = TryCast(Me.GridViewSelectedFields.GetRow(Me.GridViewSelectedFields.GetSelectedRows()(0)), ObjectAttribute)
             If calcAttribute IsNot Nothing Then
-                Using dlg = New CalculationAttributeEditDialog(calcAttribute, _sortedSelectedFields.ToList())
+                Using dlg = New CalculationAttributeEditDialog(calcAttribute, listSortGroupAttributes.ToList())
                     If dlg.ShowDialog(CType(Me, IWin32Window)) = DialogResult.OK Then
                     End If
                 End Using
             End If
         Catch ex As Exception
-            Log.AppendException(ex)
+            Utils.Helpers.HandleException(ex)
         End Try
 
     End Sub
@@ -123,8 +121,8 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             ' matched by an EndUpdate, or the grid stops repainting.
             Me.GridViewAvailableFields.BeginUpdate()
             Me.GridViewSelectedFields.BeginUpdate()
-            _sortedSelectedFields.Add(objAttrib)
-            _sortedAvailableFields.Remove(objAttrib)
+            listSortGroupAttributes.Add(objAttrib)
+            listAvailableAttributes.Remove(objAttrib)
             Me.GridViewAvailableFields.EndUpdate()
             Me.GridViewSelectedFields.EndUpdate()
         End If
@@ -142,8 +140,8 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         End If
         Me.GridViewAvailableFields.BeginUpdate()
         Me.GridViewSelectedFields.BeginUpdate()
-        _sortedAvailableFields.Add(objAttrib)
-        _sortedSelectedFields.Remove(objAttrib)
+        listAvailableAttributes.Add(objAttrib)
+        listSortGroupAttributes.Remove(objAttrib)
         Me.GridViewAvailableFields.EndUpdate()
         Me.GridViewSelectedFields.EndUpdate()
     End Sub
@@ -171,10 +169,10 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             ' the top. With A B C D and B, D selected, D moves first (D A B C), then B (B D A C).
             For n As Integer = objAttribsToMove.Count - 1 To 0 Step -1
                 Dim objAttribToMove As ObjectAttribute = objAttribsToMove(n)
-                MoveSelectedDefinedAttributeRow(MoveDirection.MoveToTop, objAttribToMove)
+                MoveSelectedDefinedAttributeRow(MoveDirection.Top, objAttribToMove)
                 ' Map the attribute's new list index back to a grid row handle so the moved row
                 ' stays selected and focused.
-                rowHandle = Me.GridViewSelectedFields.GetRowHandle(_sortedSelectedFields.IndexOf(objAttribToMove))
+                rowHandle = Me.GridViewSelectedFields.GetRowHandle(listSortGroupAttributes.IndexOf(objAttribToMove))
                 Me.GridViewSelectedFields.SelectRow(rowHandle)
                 Me.GridViewSelectedFields.FocusedRowHandle = rowHandle
             Next
@@ -197,8 +195,8 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             ' C D and B, D selected, B moves first (A C D B), then D (A C B D).
             For n As Integer = 0 To objAttribsToMove.Count - 1
                 Dim objAttribToMove As ObjectAttribute = objAttribsToMove(n)
-                MoveSelectedDefinedAttributeRow(MoveDirection.MoveToBottom, objAttribToMove)
-                rowHandle = Me.GridViewSelectedFields.GetRowHandle(_sortedSelectedFields.IndexOf(objAttribToMove))
+                MoveSelectedDefinedAttributeRow(MoveDirection.Bottom, objAttribToMove)
+                rowHandle = Me.GridViewSelectedFields.GetRowHandle(listSortGroupAttributes.IndexOf(objAttribToMove))
                 Me.GridViewSelectedFields.SelectRow(rowHandle)
                 Me.GridViewSelectedFields.FocusedRowHandle = rowHandle
             Next
@@ -221,15 +219,15 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             ' selected in A B C D, B then C give B C A D.
             For n As Integer = 0 To Me.GridViewSelectedFields.GetSelectedRows().Count() - 1
                 objAttribToMove = TryCast(Me.GridViewSelectedFields.GetRow(Me.GridViewSelectedFields.GetSelectedRows()(n)), ObjectAttribute)
-                rowHandle = Me.GridViewSelectedFields.GetRowHandle(_sortedSelectedFields.IndexOf(objAttribToMove))
+                rowHandle = Me.GridViewSelectedFields.GetRowHandle(listSortGroupAttributes.IndexOf(objAttribToMove))
                 ' Once a selected row is already at the top, the whole move stops, and later rows
                 ' in the loop stay in place.
                 If rowHandle = 0 Then
                     Return
                 End If
                 If objAttribToMove IsNot Nothing Then
-                    MoveSelectedDefinedAttributeRow(MoveDirection.MoveUp, objAttribToMove)
-                    rowHandle = Me.GridViewSelectedFields.GetRowHandle(_sortedSelectedFields.IndexOf(objAttribToMove))
+                    MoveSelectedDefinedAttributeRow(MoveDirection.Up, objAttribToMove)
+                    rowHandle = Me.GridViewSelectedFields.GetRowHandle(listSortGroupAttributes.IndexOf(objAttribToMove))
                     Me.GridViewSelectedFields.SelectRow(rowHandle)
                     Me.GridViewSelectedFields.FocusedRowHandle = rowHandle
                 End If
@@ -250,14 +248,14 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             ' places with each other.
             For n As Integer = Me.GridViewSelectedFields.GetSelectedRows().Count() - 1 To 0 Step -1
                 objAttribToMove = TryCast(Me.GridViewSelectedFields.GetRow(Me.GridViewSelectedFields.GetSelectedRows()(n)), ObjectAttribute)
-                rowHandle = Me.GridViewSelectedFields.GetRowHandle(_sortedSelectedFields.IndexOf(objAttribToMove))
+                rowHandle = Me.GridViewSelectedFields.GetRowHandle(listSortGroupAttributes.IndexOf(objAttribToMove))
                 ' Once a selected row is already last, the whole move stops.
                 If rowHandle = Me.GridViewSelectedFields.RowCount - 1 Then
                     Return
                 End If
                 If objAttribToMove IsNot Nothing Then
-                    MoveSelectedDefinedAttributeRow(MoveDirection.MoveDown, objAttribToMove)
-                    rowHandle = Me.GridViewSelectedFields.GetRowHandle(_sortedSelectedFields.IndexOf(objAttribToMove))
+                    MoveSelectedDefinedAttributeRow(MoveDirection.Down, objAttribToMove)
+                    rowHandle = Me.GridViewSelectedFields.GetRowHandle(listSortGroupAttributes.IndexOf(objAttribToMove))
                     Me.GridViewSelectedFields.SelectRow(rowHandle)
                     Me.GridViewSelectedFields.FocusedRowHandle = rowHandle
                 End If
@@ -271,29 +269,29 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
     ''' shortened list.
     ''' </summary>
     Private Sub MoveSelectedDefinedAttributeRow(direction As MoveDirection, objAttrib As ObjectAttribute)
-        Dim currentIndex As Integer = _sortedSelectedFields.IndexOf(objAttrib)
+        Dim currentIndex As Integer = listSortGroupAttributes.IndexOf(objAttrib)
         Dim newIndex As Integer = -1
         Select Case direction
-            Case MoveDirection.MoveToTop
+            Case MoveDirection.Top
                 newIndex = 0
-            Case MoveDirection.MoveUp
+            Case MoveDirection.Up
                 If currentIndex > 0 Then
                     newIndex = currentIndex - 1
                 End If
-            Case MoveDirection.MoveDown
-                If currentIndex < _sortedSelectedFields.Count - 1 Then
+            Case MoveDirection.Down
+                If currentIndex < listSortGroupAttributes.Count - 1 Then
                     newIndex = currentIndex + 1
                 End If
-            Case MoveDirection.MoveToBottom
+            Case MoveDirection.Bottom
                 ' Count - 1 is taken before the removal, so after the Remove it equals the new
                 ' Count and the Insert appends. With 4 items, newIndex is 3, Count drops to 3, and
                 ' the item lands last.
-                newIndex = _sortedSelectedFields.Count - 1
+                newIndex = listSortGroupAttributes.Count - 1
         End Select
         ' Up at index 0 or down at the last index leaves newIndex at -1, so the list is untouched.
         If newIndex >= 0 Then
-            _sortedSelectedFields.Remove(objAttrib)
-            _sortedSelectedFields.Insert(newIndex, objAttrib)
+            listSortGroupAttributes.Remove(objAttrib)
+            listSortGroupAttributes.Insert(newIndex, objAttrib)
         End If
     End Sub
 

@@ -35,12 +35,12 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         Return
       End If
 
-      MoveFilter(UpDown.Up, filter)
+      MoveFilter(MoveDirection.Up, filter)
 
       ' Row handles follow list positions, so the handle must be looked up again after the move;
       ' reusing the old one would select the row that took the filter's old place.
       rowHandle =
-            Me.GridView_Filters.GetRowHandle(wtRxCOrtYD.IndexOf(filter))
+            Me.GridView_Filters.GetRowHandle(listFilters.IndexOf(filter))
       Me.GridView_Filters.SelectRow(rowHandle)
       Me.GridView_Filters.FocusedRowHandle = rowHandle
 
@@ -67,11 +67,11 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         Return
       End If
 
-      MoveFilter(UpDown.Down, filter)
+      MoveFilter(MoveDirection.Down, filter)
 
       rowHandle =
             Me.GridView_Filters.GetRowHandle(
-                  wtRxCOrtYD.IndexOf(filter))
+                  listFilters.IndexOf(filter))
       Me.GridView_Filters.SelectRow(rowHandle)
       Me.GridView_Filters.FocusedRowHandle = rowHandle
 
@@ -87,27 +87,27 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
     End Sub
 
     Private Sub MoveFilter(
-        ByVal direction As UpDown, ByVal filter As AttributeFilter)
-      Dim index As Integer = wtRxCOrtYD.IndexOf(filter)
+        ByVal direction As MoveDirection, ByVal filter As AttributeFilter)
+      Dim index As Integer = listFilters.IndexOf(filter)
       Dim targetIndex As Integer = -1
       Select Case direction
-        Case UpDown.Top
+        Case MoveDirection.Top
           targetIndex = 0
-        Case UpDown.Up
+        Case MoveDirection.Up
           ' The first row cannot move up; an index of -1 also stops here.
           If index <= 0 Then
             Return
           End If
 
           targetIndex = index - 1
-        Case UpDown.Down
-          If index >= wtRxCOrtYD.Count - 1 Then
+        Case MoveDirection.Down
+          If index >= listFilters.Count - 1 Then
             Return
           End If
 
           targetIndex = index + 1
-        Case UpDown.Bottom
-          targetIndex = wtRxCOrtYD.Count - 1
+        Case MoveDirection.Bottom
+          targetIndex = listFilters.Count - 1
       End Select
 
       ' Bottom on an empty list yields -1; this guard stops the Insert.
@@ -117,8 +117,8 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
       ' targetIndex is taken before the removal and still lands right: with 5 filters, Down from 2
       ' inserts at 3 into the remaining 4, and Bottom inserts at 4, which appends.
-      wtRxCOrtYD.Remove(filter)
-      wtRxCOrtYD.Insert(targetIndex, filter)
+      listFilters.Remove(filter)
+      listFilters.Insert(targetIndex, filter)
 
     End Sub
 
@@ -135,11 +135,11 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         Return
       End If
 
-      If filter.Attribute Is Nothing Then
+      If filter.ObjAttribute Is Nothing Then
         Return
       End If
 
-      Dim attributeType As Type = filter.Attribute.GetAttributeType()
+      Dim attributeType As Type = filter.ObjAttribute.GetAttributeType()
       If attributeType Is Nothing Then
         Return
       End If
@@ -190,7 +190,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
     Private Sub GridView_Filters_CustomRowCellEdit(
         ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventArgs)
 
-      If (Not e.Column.FieldName = ClnFilterType.
+      If (Not e.Column.FieldName = columnFilterType.
           FieldName) Then
         Return
       End If
@@ -201,14 +201,14 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                       AttributeFilter)
         If filter Is Nothing Then
           ' skip
-        ElseIf filter.Attribute.GetAttributeType() Is
+        ElseIf filter.ObjAttribute.GetAttributeType() Is
                 GetType(String) Then
 
           e.RepositoryItem = riLookUpEdit_FilterType_String
         Else
 
           ' Every non-string type, including a Nothing type, gets the number editor.
-          e.RepositoryItem = riLookUpEdit_FilterNumber
+          e.RepositoryItem = riLookUpEdit_FilterType_Numbers
         End If
       Catch ex As Exception
       End Try
@@ -238,8 +238,8 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
             ' The gray shading here marks the same cells that ShowingEditor refuses to open; keep
             ' the two rules in step.
-            Case (ClnFilterType.FieldName)
-              If (filter.Attribute Is Nothing) Then
+            Case (columnFilterType.FieldName)
+              If (filter.ObjAttribute Is Nothing) Then
                 e.Appearance.BackColor = System.Drawing.Color.LightGray
               End If
 
@@ -279,11 +279,11 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         Dim fieldName As String = CStr(Me.GridView_Filters.FocusedColumn.FieldName)
         Select Case fieldName
           ' The filter type cannot be chosen until an attribute is set.
-          Case (ClnFilterType.FieldName)
+          Case (columnFilterType.FieldName)
             ' disable the filter type editor
             ' while no attribute is chosen
             e.Cancel =
-            (filter.Attribute Is Nothing)
+            (filter.ObjAttribute Is Nothing)
           Case (ClnFilterCheckValue.FieldName)
             ' disable editing check value when
             ' filter type is "has attribute"

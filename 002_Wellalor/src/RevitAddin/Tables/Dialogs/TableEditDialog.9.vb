@@ -156,7 +156,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             ' Only reads are served. Values written back to this unbound column are ignored.
             If e.Column.FieldName = "" And e.IsGetData Then
                 Dim column As TableColumn = DirectCast(e.Row, TableColumn)
-                e.Value = column.Attribute.Name
+                e.Value = column.BoundAttribute.Name
             End If
         End Sub
 
@@ -195,7 +195,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         End Sub
 
         Private Sub ceUseStyles_CheckedChanged(sender As Object, e As EventArgs) Handles ceUseStyles.CheckedChanged
-            GroupControlStyles.Enabled = ceUseStyles.Checked
+            gcStyles.Enabled = ceUseStyles.Checked
         End Sub
 
 #Region "Appearance--SortGroup "
@@ -225,7 +225,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 #End Region
 
         Private Sub CheckEdit_UseDiagram_CheckedChanged(sender As Object, e As EventArgs)
-            LookUpEdit_Diagram.Enabled = CheckEdit_UseDiagram.Checked
+            LookUpEdit_DiagramType.Enabled = CheckEdit_UseDiagram.Checked
         End Sub
 
     End Class

@@ -1,7 +1,6 @@
 Imports Wellalor.RevitAddin.Tables.Licensing
 Imports Wellalor.RevitAddin.Tables.Utils
 Imports Wellalor.RevitAddin.Tables.Localization
-Imports Ms = System.Windows.Forms
 
 Namespace Wellalor.RevitAddin.Tables.Dialogs
 Public Class UpdateDialog
@@ -30,12 +29,12 @@ Public Class UpdateDialog
     Private Sub wcMain_NextClick(sender As Object, e As DevExpress.XtraWizard.WizardCommandButtonClickEventArgs) Handles wcMain.NextClick
         If e.Page Is WelcomeWizardPage Then
             Try
-                Dim filedialog As New Ms.SaveFileDialog
+                Dim filedialog As New System.Windows.Forms.SaveFileDialog
                 'Filter saving extension
                 filedialog.Filter = Localizer.FileDialogSaveFilter()
                 filedialog.FileName = IO.Path.GetFileName(latestversion.DownloadUrl)
                 'If user selects any path otherwise cancel wizard
-                If filedialog.ShowDialog(Me) = Ms.DialogResult.OK Then
+                If filedialog.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                     downloadPath = filedialog.FileName
                     'start download
                     Using client As New ExtendedWebClient
@@ -48,11 +47,11 @@ Public Class UpdateDialog
                         AddHandler client.DownloadProgressChanged, New Net.DownloadProgressChangedEventHandler(AddressOf client_DownloadProgressChanged)
                     End Using
                 Else
-                    DialogResult = Ms.DialogResult.Cancel
+                    DialogResult = System.Windows.Forms.DialogResult.Cancel
                     Close()
                 End If
             Catch ex As Exception
-                ErrorLogger.Log(ex)
+                Utils.Helpers.HandleException(ex)
                 e.Handled = False
             End Try
         End If
@@ -80,7 +79,7 @@ Public Class UpdateDialog
 #End Region
 
     Private Sub wcMain_FinishClick(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles wcMain.FinishClick
-        DialogResult = Ms.DialogResult.OK
+        DialogResult = System.Windows.Forms.DialogResult.OK
         Close()
     End Sub
 

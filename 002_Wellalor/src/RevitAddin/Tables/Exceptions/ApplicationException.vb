@@ -14,14 +14,19 @@ Namespace Wellalor.RevitAddin.Tables.Exceptions
     Public Class AttributeException
         Inherits ApplicationException
         Public ReadOnly Property Attribute As Wellalor.RevitAddin.Tables.Data.ObjectAttributeData
+
+        Public Sub New(message As String, attribute As Wellalor.RevitAddin.Tables.Data.ObjectAttributeData)
+            MyBase.New(message)
+            _Attribute = attribute
+        End Sub
     End Class
 
-    ''' <summary>
-    ''' Has only the implicit parameterless constructor, so no message or inner exception can be
-    ''' passed.
-    ''' </summary>
     Public Class InvalidDefinedNameException
         Inherits ApplicationException
+
+        Public Sub New(name As String)
+            MyBase.New(name)
+        End Sub
     End Class
 
     Public Class InvalidArgumentException

@@ -15,6 +15,16 @@ Public Class Constants
     Public Shared SeperatorInObjectList As String = "; "
 
     ''' <summary>
+    ''' Defined names of connected objects are the class name and a number, e.g. Table_3;
+    ''' the pattern takes the class name and captures the number.
+    ''' </summary>
+    Public Const UniqueNameNumPattern As String = "^{0}_(\d+)$"
+    Public Const UniqueNameFormat As String = "{0}_{1}"
+
+    ''' <summary> Comment put on the defined names the add-in creates. </summary>
+    Public Const Name_Comment As String = "Tables"
+
+    ''' <summary>
     ''' Liste aller builtin parameter, die als ValueString ausgelesen werden sollen
     ''' </summary>
     ''' <remarks></remarks>

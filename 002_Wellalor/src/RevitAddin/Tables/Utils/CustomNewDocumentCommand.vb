@@ -6,6 +6,11 @@ Public Class CustomNewDocumentCommand
 
     Private _action As Action
 
+    Public Sub New(control As DevExpress.XtraSpreadsheet.ISpreadsheetControl, action As Action)
+        MyBase.New(control)
+        _action = action
+    End Sub
+
     ''' <summary>
     ''' Replaces the base behaviour: no empty document is created, only _action runs.
     ''' </summary>

@@ -9,6 +9,13 @@ Namespace Wellalor.RevitAddin.Tables.Utils
             MyBase.New(control)
         End Sub
 
+        Private executeAction As Action
+
+        Public Sub New(control As ISpreadsheetControl, action As Action)
+            MyBase.New(control)
+            executeAction = action
+        End Sub
+
         ''' <summary>
         ''' The base open logic is not called; only executeAction runs.
         ''' </summary>

@@ -15,5 +15,10 @@ Namespace Wellalor.RevitAddin.Tables.Utils
         End Sub
 
         Dim saveAction As Action
+
+        Public Sub New(control As DevExpress.XtraSpreadsheet.ISpreadsheetControl, action As Action)
+            MyBase.New(control)
+            saveAction = action
+        End Sub
     End Class
 End Namespace

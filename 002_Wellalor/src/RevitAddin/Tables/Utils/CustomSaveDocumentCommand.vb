@@ -11,14 +11,22 @@ Namespace Wellalor.RevitAddin.Tables.Utils
             MyBase.New(control)
         End Sub
 
+        Private saveAction As Action
+
+        Public Sub New(control As ISpreadsheetControl, action As Action)
+            MyBase.New(control)
+            saveAction = action
+        End Sub
+
         Protected Overrides Sub ExecuteCore()
-            ' Binding through MyBase makes the delegate run the base save, not this override.
-            Dim action As Action = AddressOf MyBase.ExecuteCore
-            ' Returns at once; the save runs about 200 ms later, invoked on MainThread.Control's
+            ' Binding through MyBase makes the delegate run the base save, not this override;
+            ' a stored action runs in its place.
+            Dim action As Action = If(saveAction, New Action(AddressOf MyBase.ExecuteCore))
+            ' Returns at once; the save runs about 200 ms later, invoked on the thread of the
             ' thread.
             Task.Run(New Action(Async Sub()
                                     Await Task.Delay(200)
-                                    MainThread.Control.Invoke(action)
+                                    CType(Control, System.Windows.Forms.Control).Invoke(action)
                                 End Sub))
         End Sub
     End Class

@@ -12,7 +12,11 @@ Namespace Wellalor.RevitAddin.Tables.Utils
     Public Class CustomService
         Inherits SpreadsheetCommandFactoryServiceWrapper
 
-        Dim dicCommandid As Dictionary(Of SpreadsheetCommandId, SpreadsheetCommand)
+        Dim dicCommandid As New Dictionary(Of SpreadsheetCommandId, SpreadsheetCommand)
+
+        Public Sub New(service As ISpreadsheetCommandFactoryService)
+            MyBase.New(service)
+        End Sub
         Private _control As SpreadsheetControl
         Public Property Control() As SpreadsheetControl
             Get

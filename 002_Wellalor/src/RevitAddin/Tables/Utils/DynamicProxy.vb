@@ -31,7 +31,7 @@ Namespace Wellalor.RevitAddin.Tables.Utils
                 Return New ReturnMessage(result, Nothing, 0, methodCall.LogicalCallContext, methodCall)
             Catch e As Exception
                 WriteToConsole(String.Format("", e, methodCall.MethodName), Nothing)
-                LogHelper.LogException(e)
+                Trace.TraceError(e.ToString())
                 Return New ReturnMessage(e, methodCall)
             End Try
         End Function

@@ -304,4 +304,20 @@ Namespace Wellalor.RevitAddin.Tables.Utils
          Return Tag
       End Function
    End Class
+
+   ''' <summary>
+   ''' One entry of the recent files list as kept in My.Settings.RecentFileList; Checked is its pin.
+   ''' </summary>
+   Public Class RecentFileItem
+      Public Property Filename As String
+      Public Property Checked As Boolean
+
+      Public Sub New()
+      End Sub
+
+      Public Sub New(filename As String, checked As Boolean)
+         Me.Filename = filename
+         Me.Checked = checked
+      End Sub
+   End Class
 End Namespace

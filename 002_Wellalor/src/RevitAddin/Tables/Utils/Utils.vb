@@ -42,6 +42,13 @@ Namespace Wellalor.RevitAddin.Tables.Utils
                               MessageBoxDefaultButton.Button1)
         End Sub
 
+        Public Sub ShowInformation(message As String)
+            XtraMessageBox.Show(message, My.Application.Info.ProductName,
+                              MessageBoxButtons.OK,
+                              MessageBoxIcon.Information,
+                              MessageBoxDefaultButton.Button1)
+        End Sub
+
         Public Function HasRequiredVersion() As Boolean
             Dim key = Registry.LocalMachine.OpenSubKey("")
             Dim val As Integer
@@ -125,6 +132,18 @@ Namespace Wellalor.RevitAddin.Tables.Utils
         End Function
 
         ''' <summary>
+        ''' Row indexes of the sheet's selection, top to bottom; with onlyVisible, hidden rows are
+        ''' left out.
+        ''' </summary>
+        Public Function GetSelectedRows(sheet As Worksheet, onlyVisible As Boolean) As List(Of Integer)
+            Dim rows As New List(Of Integer)
+            For rowIndex As Integer = sheet.Selection.TopRowIndex To sheet.Selection.BottomRowIndex
+                If Not onlyVisible OrElse sheet.Rows(rowIndex).Visible Then rows.Add(rowIndex)
+            Next
+            Return rows
+        End Function
+
+        ''' <summary>
         ''' Returns the first visible row after rowIndex, not rowIndex itself. If row 4 is hidden, 3
         ''' gives 5. Each hidden row in a run adds one level of recursion.
         ''' </summary>
@@ -168,13 +187,13 @@ Namespace Wellalor.RevitAddin.Tables.Utils
                         ' the unset string there yields Nothing.
                         Dim lsElement = MyRegistry.ActiveUIDocument.Document.GetElement(id)
                         If lsElement IsNot Nothing Then
-                            Return GetElementName(lsElement)
+                            Return lsElement.Name
                         End If
                     End If
                 Case Else
                     If TypeOf value Is Autodesk.Revit.DB.Element Then
                         Dim lsElement = DirectCast(value, Autodesk.Revit.DB.Element)
-                        Return GetElementName(lsElement)
+                        Return lsElement.Name
                     Else
                         If value.GetType.IsEnum Then
                             lsEnumString = value.ToString()

@@ -1,0 +1,49 @@
+' Strongly typed access to the StringResources strings of the add-in (the resx beside this file holds them).
+Namespace My.Resources
+
+    <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module StringResources
+
+        Private resourceMan As Global.System.Resources.ResourceManager
+
+        Private resourceCulture As Global.System.Globalization.CultureInfo
+
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    resourceMan = New Global.System.Resources.ResourceManager("My.Resources.StringResources", GetType(StringResources).Assembly)
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
+            Get
+                Return resourceCulture
+            End Get
+            Set
+                resourceCulture = value
+            End Set
+        End Property
+
+        Friend ReadOnly Property ExcelDataCorrupt() As String
+            Get
+                Return ResourceManager.GetString("ExcelDataCorrupt", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property UnknownType() As String
+            Get
+                Return ResourceManager.GetString("UnknownType", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property UnsupportedSpecialType() As String
+            Get
+                Return ResourceManager.GetString("UnsupportedSpecialType", resourceCulture)
+            End Get
+        End Property
+    End Module
+End Namespace
