@@ -112,7 +112,8 @@ namespace Autodesk.Revit.DB
             if (activeViewId >= 0) x.SetAttributeValue("activeView", activeViewId);
             if (activeWorksetId > 0) x.SetAttributeValue("activeWorkset", activeWorksetId);
             x.Add(units.ToXml());
-            foreach (Category c in Settings.Categories) x.Add(new XElement("category", new XAttribute("bic", c.bic), new XAttribute("name", c.Name), new XAttribute("type", c.CategoryType)));
+            foreach (Category c in Settings.Categories)
+                x.Add(new XElement("category", new XAttribute("bic", c.bic), new XAttribute("name", c.Name), new XAttribute("type", c.CategoryType), c.weights.Select(w => new XAttribute(w.Key.ToString(), w.Value))));
             foreach (var w in worksets) x.Add(new XElement("workset", new XAttribute("id", w.id), new XAttribute("name", w.Name), new XAttribute("kind", w.Kind)));
             foreach (var s in elems.Values.SelectMany(e => e.entities.Values).Select(e => e.Schema).Distinct()) x.Add(s.ToXml());
             foreach (var e in elems.Values) { var ex = new XElement("element"); e.Write(ex); x.Add(ex); }
@@ -125,10 +126,15 @@ namespace Autodesk.Revit.DB
             IsWorkshared = Xml.Bool(x, "workshared");
             activeViewId = Xml.Int(x, "activeView"); activeWorksetId = Math.Max(0, Xml.Int(x, "activeWorkset"));
             units = Units.FromXml(x.Element("units"));
-            foreach (var c in x.Elements("category")) Settings.Categories.Declare(Xml.Enum(c, "bic", BuiltInCategory.INVALID), (string)c.Attribute("name"), Xml.Enum(c, "type", CategoryType.Model));
+            foreach (var c in x.Elements("category"))
+            {
+                var cat = Settings.Categories.Declare(Xml.Enum(c, "bic", BuiltInCategory.INVALID), (string)c.Attribute("name"), Xml.Enum(c, "type", CategoryType.Model));
+                foreach (GraphicsStyleType t in Enum.GetValues(typeof(GraphicsStyleType))) if (c.Attribute(t.ToString()) != null) cat.weights[t] = Xml.Int(c, t.ToString());
+            }
             worksets.Clear();
             foreach (var w in x.Elements("workset")) worksets.Add(new Workset(this, Xml.Int(w, "id"), (string)w.Attribute("name"), Xml.Enum(w, "kind", WorksetKind.UserWorkset)));
             foreach (var s in x.Elements("schema")) Schema.FromXml(s);
+            var before = elems.Values.ToList();
             elems.Clear();
             foreach (var ex in x.Elements("element"))
             {
@@ -140,6 +146,7 @@ namespace Autodesk.Revit.DB
                 e.Read(ex);
                 elems[e.id] = e;
             }
+            foreach (var e in before) if (!elems.TryGetValue(e.id, out var now) || now != e) e.deleted = true; // made in a rolled-back transaction
             if (activeViewId < 0 || !elems.ContainsKey(activeViewId)) activeViewId = elems.Values.OfType<View>().FirstOrDefault(v => !v.IsTemplate && !(v is ViewSchedule))?.id ?? -1;
         }
 
@@ -304,14 +311,24 @@ namespace Autodesk.Revit.DB
         public static void RenameWorkset(Document d, WorksetId id, string n) { d.CheckModifiable(); d.worksets.First(w => w.id == id.IntegerValue).Name = n; }
     }
 
-    public class FilteredWorksetCollector : IEnumerable<Workset>
+    public abstract class WorksetFilter : IDisposable { internal abstract bool Passes(Workset w); public void Dispose() { } }
+    public class WorksetKindFilter : WorksetFilter
     {
-        readonly Document doc; WorksetKind? kind;
+        readonly WorksetKind k; readonly bool inverted;
+        public WorksetKindFilter(WorksetKind k, bool inverted = false) { this.k = k; this.inverted = inverted; }
+        internal override bool Passes(Workset w) => (w.Kind == k) != inverted;
+    }
+
+    public class FilteredWorksetCollector : IEnumerable<Workset>, IDisposable
+    {
+        readonly Document doc; WorksetKind? kind; readonly List<WorksetFilter> filters = new List<WorksetFilter>();
         public FilteredWorksetCollector(Document d) { doc = d; }
+        public void Dispose() { }
+        public FilteredWorksetCollector WherePasses(WorksetFilter f) { filters.Add(f); return this; }
         public FilteredWorksetCollector OfKind(WorksetKind k) { kind = k; return this; }
         public IList<Workset> ToWorksets() => this.ToList();
         public IList<WorksetId> ToWorksetIds() => this.Select(w => w.Id).ToList();
-        public IEnumerator<Workset> GetEnumerator() => doc.worksets.Where(w => kind == null || w.Kind == kind).ToList().GetEnumerator();
+        public IEnumerator<Workset> GetEnumerator() => doc.worksets.Where(w => (kind == null || w.Kind == kind) && filters.All(f => f.Passes(w))).ToList().GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
 
@@ -352,10 +369,19 @@ namespace Autodesk.Revit.DB
         public Phase this[int i] => items[i];
         public IEnumerator GetEnumerator() => items.GetEnumerator();
     }
+    public enum PhaseStatusPresentation { DontShow, ShowByCategory, ShowOverriden }
     public class PhaseFilter : Element
     {
-        public ElementOnPhaseStatus[] shown = { ElementOnPhaseStatus.New, ElementOnPhaseStatus.Existing, ElementOnPhaseStatus.Demolished, ElementOnPhaseStatus.Temporary };
+        readonly Dictionary<ElementOnPhaseStatus, PhaseStatusPresentation> shown = new Dictionary<ElementOnPhaseStatus, PhaseStatusPresentation>();
+        public PhaseStatusPresentation GetPhaseStatusPresentation(ElementOnPhaseStatus s) => shown.TryGetValue(s, out var p) ? p : PhaseStatusPresentation.ShowByCategory;
+        public void SetPhaseStatusPresentation(ElementOnPhaseStatus s, PhaseStatusPresentation p) { doc.CheckModifiable(); shown[s] = p; }
         public static PhaseFilter Create(Document d, string name) => d.Add(new PhaseFilter(), BuiltInCategory.OST_PhaseFilters, name);
+        internal override void Write(XElement x) { base.Write(x); foreach (var s in shown) x.SetAttributeValue(s.Key.ToString(), s.Value); }
+        internal override void Read(XElement x)
+        {
+            base.Read(x); shown.Clear();
+            foreach (ElementOnPhaseStatus s in Enum.GetValues(typeof(ElementOnPhaseStatus))) if (x.Attribute(s.ToString()) != null) shown[s] = Xml.Enum(x, s.ToString(), PhaseStatusPresentation.ShowByCategory);
+        }
     }
 
     // ---- parameter bindings ----

@@ -10,7 +10,7 @@ namespace Autodesk.Revit.DB
     /// <summary>Maps the class names of the model file to the element classes.</summary>
     internal static class ElementClasses
     {
-        static readonly string[] spaces = { "Autodesk.Revit.DB.", "Autodesk.Revit.DB.Architecture.", "Autodesk.Revit.DB.Mechanical.", "Autodesk.Revit.DB.ExtensibleStorage." };
+        static readonly string[] spaces = { "Autodesk.Revit.DB.", "Autodesk.Revit.DB.Architecture.", "Autodesk.Revit.DB.Mechanical.", "Autodesk.Revit.DB.ExtensibleStorage.", "Autodesk.Revit.DB.Structure." };
         public static Element New(string cls)
         {
             var t = cls == null ? null : spaces.Select(n => typeof(Element).Assembly.GetType(n + cls)).FirstOrDefault(x => x != null);
@@ -37,11 +37,11 @@ namespace Autodesk.Revit.DB
     public class ElementType : Element
     {
         internal override BuiltInParameter NameParam => BuiltInParameter.ALL_MODEL_TYPE_NAME;
-        public virtual string FamilyName => get_Parameter(BuiltInParameter.ALL_MODEL_FAMILY_NAME)?.AsString() ?? "";
+        public virtual string FamilyName => Stored(BuiltInParameter.ALL_MODEL_FAMILY_NAME)?.AsString() ?? "";
         public bool CanBeDeleted => true;
         public bool CanBeRenamed => true;
         internal override Parameter Derived(BuiltInParameter p) =>
-            p == BuiltInParameter.ALL_MODEL_FAMILY_NAME && parms.All(x => !(x.Definition is InternalDefinition d && d.BuiltInParameter == p)) ? Computed(p, FamilyName) : base.Derived(p);
+            p == BuiltInParameter.ALL_MODEL_FAMILY_NAME && FamilyName != "" ? Computed(p, FamilyName) : base.Derived(p);
         public virtual ElementType Duplicate(string name)
         {
             var x = new XElement("element"); Write(x);
@@ -53,7 +53,10 @@ namespace Autodesk.Revit.DB
 
     public class Family : Element
     {
-        public Category FamilyCategory => Category;
+        internal BuiltInCategory familyCategory = BuiltInCategory.INVALID;
+        public Category FamilyCategory => doc.Settings.Categories.get_Item(familyCategory);
+        internal override void Write(XElement x) { base.Write(x); x.SetAttributeValue("familyCategory", familyCategory); }
+        internal override void Read(XElement x) { base.Read(x); familyCategory = Xml.Enum(x, "familyCategory", BuiltInCategory.INVALID); }
         public ISet<ElementId> GetFamilySymbolIds() => new HashSet<ElementId>(doc.elems.Values.OfType<FamilySymbol>().Where(s => s.familyId == id).Select(s => s.Id));
         public bool IsEditable => true;
         public bool IsInPlace => false;
@@ -75,11 +78,25 @@ namespace Autodesk.Revit.DB
 
     public class FamilyInstance : Element
     {
+        internal bool facingFlipped, handFlipped;
         public FamilySymbol Symbol => doc.GetElement(GetTypeId()) as FamilySymbol;
-        public Room Room => RoomAt(Location is LocationPoint p ? p.Point : null);
-        public Room FromRoom => RoomAt(Location is LocationPoint p ? p.Point - new XYZ(0, 0.5, 0) : null);
-        public Room ToRoom => RoomAt(Location is LocationPoint p ? p.Point + new XYZ(0, 0.5, 0) : null);
-        Room RoomAt(XYZ p) => p == null ? null : doc.elems.Values.OfType<Room>().FirstOrDefault(r => r.IsPointInRoom(p));
+        public bool FacingFlipped => facingFlipped;
+        public bool HandFlipped => handFlipped;
+        public bool flipFacing() { doc.CheckModifiable(); facingFlipped = !facingFlipped; return true; }
+        public bool flipHand() { doc.CheckModifiable(); handFlipped = !handFlipped; return true; }
+        /// <summary>The room at the instance's point (Room), or half a foot before/behind it across its host (FromRoom/ToRoom; swapped when the facing is flipped), in the given phase.</summary>
+        public Architecture.Room Room(Phase phase = null) => RoomAt(0, phase);
+        public Architecture.Room FromRoom(Phase phase = null) => RoomAt(facingFlipped ? 0.5 : -0.5, phase);
+        public Architecture.Room ToRoom(Phase phase = null) => RoomAt(facingFlipped ? -0.5 : 0.5, phase);
+        Architecture.Room RoomAt(double side, Phase phase)
+        {
+            if (!(Location is LocationPoint lp)) return null;
+            var n = (Host?.location as LocationCurve)?.Curve is Line l ? new XYZ(-l.Direction.Y, l.Direction.X, 0) : XYZ.BasisY;
+            var p = lp.Point + n * side;
+            return doc.elems.Values.OfType<Architecture.Room>().FirstOrDefault(r => r.IsPointInRoom(p) && (phase == null || r.get_Parameter(BuiltInParameter.ROOM_PHASE)?.AsElementId().IntegerValue == phase.id));
+        }
+        internal override void Write(XElement x) { base.Write(x); if (facingFlipped) x.SetAttributeValue("facingFlipped", "1"); if (handFlipped) x.SetAttributeValue("handFlipped", "1"); }
+        internal override void Read(XElement x) { base.Read(x); facingFlipped = Xml.Bool(x, "facingFlipped"); handFlipped = Xml.Bool(x, "handFlipped"); }
         public static FamilyInstance Create(Document d, FamilySymbol s, XYZ at, Level l)
         {
             var f = d.Add(new FamilyInstance(), s.bic); f.typeId = s.id; f.levelId = l?.id ?? -1; f.location = new LocationPoint(f, at); return f;
@@ -169,7 +186,11 @@ namespace Autodesk.Revit.DB
         internal ViewType viewType = ViewType.FloorPlan;
         internal bool template;
         internal readonly Dictionary<int, OverrideGraphicSettings> overrides = new Dictionary<int, OverrideGraphicSettings>();
+        internal readonly HashSet<int> hidden = new HashSet<int>();
         internal override BuiltInParameter NameParam => BuiltInParameter.VIEW_NAME;
+        public void HideElements(ICollection<ElementId> ids) { doc.CheckModifiable(); foreach (var i in ids) hidden.Add(i.IntegerValue); }
+        public void UnhideElements(ICollection<ElementId> ids) { doc.CheckModifiable(); foreach (var i in ids) hidden.Remove(i.IntegerValue); }
+        public bool AreGraphicsOverridesAllowed() => !(this is ViewSchedule) && !(this is ViewSheet) && !template;
         public ViewType ViewType => viewType;
         public bool IsTemplate => template;
         public string Title => Name;
@@ -198,6 +219,11 @@ namespace Autodesk.Revit.DB
                 return Computed(p, (doc.GetElement(vp?.SheetId) as ViewSheet)?.SheetNumber ?? "");
             }
             if (p == BuiltInParameter.VIEW_FAMILY) return Computed(p, viewType.ToString());
+            // every view but a sheet has a phase and a phase filter: the last phase and no filter unless set
+            if (p == BuiltInParameter.VIEW_PHASE && !(this is ViewSheet))
+            { var x = Param(p, StorageType.ElementId, ParameterType.Invalid); x.value = doc.Phases.Cast<Phase>().LastOrDefault()?.id ?? -1; return x; }
+            if (p == BuiltInParameter.VIEW_PHASE_FILTER && !(this is ViewSheet))
+            { var x = Param(p, StorageType.ElementId, ParameterType.Invalid); x.value = -1; return x; }
             return base.Derived(p);
         }
         internal override void Write(XElement x)
@@ -205,12 +231,14 @@ namespace Autodesk.Revit.DB
             base.Write(x);
             x.SetAttributeValue("viewType", viewType);
             if (template) x.SetAttributeValue("template", "1");
+            if (hidden.Count > 0) x.SetAttributeValue("hidden", string.Join(" ", hidden));
             foreach (var o in overrides) x.Add(o.Value.ToXml(o.Key));
         }
         internal override void Read(XElement x)
         {
             base.Read(x);
             viewType = Xml.Enum(x, "viewType", viewType); template = Xml.Bool(x, "template");
+            hidden.Clear(); foreach (var h in ((string)x.Attribute("hidden") ?? "").Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries)) hidden.Add(int.Parse(h));
             overrides.Clear();
             foreach (var o in x.Elements("override")) overrides[Xml.Int(o, "element")] = OverrideGraphicSettings.FromXml(o);
         }
@@ -244,6 +272,15 @@ namespace Autodesk.Revit.DB
             set => Param(BuiltInParameter.SHEET_NUMBER, StorageType.String, ParameterType.Text).Set(value);
         }
         public bool IsPlaceholder => false;
+        /// <summary>The drawing area: the title block's box if it has one, else an A1 sheet (in feet).</summary>
+        public BoundingBoxUV Outline
+        {
+            get
+            {
+                var tb = doc.elems.Values.FirstOrDefault(e => e.ownerViewId == id && e.bic == BuiltInCategory.OST_TitleBlocks && e.boxMin != null);
+                return tb == null ? new BoundingBoxUV(0, 0, 841 / 304.8, 594 / 304.8) : new BoundingBoxUV(tb.boxMin.X, tb.boxMin.Y, tb.boxMax.X, tb.boxMax.Y);
+            }
+        }
         public ISet<ElementId> GetAllPlacedViews() => new HashSet<ElementId>(doc.elems.Values.OfType<Viewport>().Where(v => v.ownerViewId == id).Select(v => v.ViewId));
         public IList<ElementId> GetAllViewports() => doc.elems.Values.OfType<Viewport>().Where(v => v.ownerViewId == id).Select(v => v.Id).ToList();
         public bool DeleteViewport(Viewport v) { doc.Delete(v.Id); return true; }
@@ -307,13 +344,35 @@ namespace Autodesk.Revit.DB
     public class Group : Element { public GroupType GroupType => doc.GetElement(GetTypeId()) as GroupType; public IList<ElementId> GetMemberIds() => doc.elems.Values.Where(e => e.hostId == id).Select(e => e.Id).ToList(); }
     public class ImageType : ElementType { }
     public class IndependentTag : Element { public Element GetTaggedLocalElement() => Host; }
-    public class FillPatternElement : Element { }
+    public class SpatialElementTag : Element { }
+    public class FillPattern
+    {
+        internal FillPattern(string name, bool solid) { Name = name; IsSolidFill = solid; }
+        public string Name { get; }
+        public bool IsSolidFill { get; }
+    }
+    public class FillPatternElement : Element
+    {
+        public FillPattern GetFillPattern() => new FillPattern(Name, LookupParameter("Solid Fill")?.AsInteger() == 1);
+    }
     public class LinePatternElement : Element { }
     public class GraphicsStyle : Element { public Category GraphicsStyleCategory => Category; }
-    public class ParameterFilterElement : Element { }
+    public abstract class FilterElement : Element { }
+    public class ParameterFilterElement : FilterElement { }
+    public class SelectionFilterElement : FilterElement { }
     public class CurveElement : Element { }
     public class ImportInstance : Element { }
-    public class RevitLinkInstance : Element { }
+    /// <summary>A linked model: the model file named by its "Link Path" parameter (relative to the host file).</summary>
+    public class RevitLinkInstance : Element
+    {
+        public Document GetLinkDocument()
+        {
+            var p = LookupParameter("Link Path")?.AsString();
+            if (string.IsNullOrEmpty(p)) return null;
+            var full = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(doc.PathName) ?? "", p);
+            return System.IO.File.Exists(full) ? doc.Application.OpenDocumentFile(full) : null;
+        }
+    }
     public class SpatialElement : Element
     {
         public double Area => get_Parameter(BuiltInParameter.ROOM_AREA)?.AsDouble() ?? 0;
@@ -384,6 +443,11 @@ namespace Autodesk.Revit.DB.Architecture
         public bool IsPointInRoom(XYZ p) => boxMin != null && p.X >= boxMin.X && p.X <= boxMax.X && p.Y >= boxMin.Y && p.Y <= boxMax.Y && p.Z >= boxMin.Z && p.Z <= boxMax.Z;
     }
     public class Stairs : Element { }
+    public class RoomTag : SpatialElementTag
+    {
+        public Room Room => Host as Room;
+        public Room TaggedLocalRoom => Room;
+    }
 }
 
 namespace Autodesk.Revit.DB.Mechanical
@@ -396,5 +460,11 @@ namespace Autodesk.Revit.DB.Mechanical
 
 namespace Autodesk.Revit.DB.Structure
 {
+    /// <summary>The analytical model of a structural element (its host).</summary>
+    public class AnalyticalModel : Element
+    {
+        public Element GetElement() => Host;
+        public Curve GetCurve() => (Host?.Location as LocationCurve)?.Curve;
+    }
     public enum StructuralType { NonStructural, Beam, Brace, Column, Footing, UnknownFraming }
 }

@@ -54,6 +54,8 @@ namespace Autodesk.Revit.DB
         public static UV operator -(UV a, UV b) => new UV(a.U - b.U, a.V - b.V);
         public static UV operator *(UV a, double d) => new UV(a.U * d, a.V * d);
         public UV Add(UV b) => this + b;
+        public UV Multiply(double d) => this * d;
+        public UV Divide(double d) => this * (1 / d);
         public UV Subtract(UV b) => this - b;
         public double DistanceTo(UV b) => Math.Sqrt((U - b.U) * (U - b.U) + (V - b.V) * (V - b.V));
         public bool IsAlmostEqualTo(UV b) => DistanceTo(b) < 1e-9;
@@ -519,6 +521,8 @@ namespace Autodesk.Revit.DB
     {
         internal readonly FaceArray faces = new FaceArray();
         internal double volume;
+        internal XYZ centroid = XYZ.Zero;
+        public XYZ ComputeCentroid() => centroid;
         public FaceArray Faces => faces;
         public EdgeArray Edges { get { var a = new EdgeArray(); foreach (Face f in faces) foreach (EdgeArray l in f.EdgeLoops) a.items.AddRange(l.items); return a; } }
         public double Volume => volume;
@@ -530,7 +534,7 @@ namespace Autodesk.Revit.DB
         }
         internal Solid Transformed(Transform t)
         {
-            var s = new Solid { volume = volume * Math.Pow(t.Scale, 3) };
+            var s = new Solid { volume = volume * Math.Pow(t.Scale, 3), centroid = t.OfPoint(centroid) };
             foreach (PlanarFace f in faces.items.OfType<PlanarFace>())
                 s.faces.items.Add(new PlanarFace(f.EdgeLoops[0].items.Select(e => t.OfPoint(e.AsCurve().GetEndPoint(0))).ToList(), t.OfVector(f.FaceNormal), f.MaterialElementId));
             return s;
@@ -548,8 +552,11 @@ namespace Autodesk.Revit.DB
                 var n = (lo[j] - lo[i]).CrossProduct(XYZ.BasisZ);
                 s.faces.items.Add(new PlanarFace(new List<XYZ> { lo[i], lo[j], hi[j], hi[i] }, n, material));
             }
-            var area = Enumerable.Range(0, b.Count).Sum(i => b[i].X * b[(i + 1) % b.Count].Y - b[(i + 1) % b.Count].X * b[i].Y) / 2;
+            double Cr(int i) => b[i].X * b[(i + 1) % b.Count].Y - b[(i + 1) % b.Count].X * b[i].Y;
+            var area = Enumerable.Range(0, b.Count).Sum(Cr) / 2;
             s.volume = Math.Abs(area) * (z1 - z0);
+            s.centroid = new XYZ(Enumerable.Range(0, b.Count).Sum(i => (b[i].X + b[(i + 1) % b.Count].X) * Cr(i)) / (6 * area),
+                Enumerable.Range(0, b.Count).Sum(i => (b[i].Y + b[(i + 1) % b.Count].Y) * Cr(i)) / (6 * area), (z0 + z1) / 2);
             return s;
         }
         internal static Solid Box(XYZ min, XYZ max) =>

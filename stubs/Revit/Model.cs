@@ -69,7 +69,7 @@ namespace Autodesk.Revit.DB
         internal virtual BuiltInParameter NameParam => BuiltInParameter.INVALID;
         public virtual string Name
         {
-            get { var p = NameParam == BuiltInParameter.INVALID ? null : get_Parameter(NameParam); return p != null ? p.AsString() ?? "" : name; }
+            get { var p = NameParam == BuiltInParameter.INVALID ? null : Stored(NameParam); return p != null ? p.AsString() ?? "" : name; }
             set
             {
                 if (NameParam != BuiltInParameter.INVALID) { Param(NameParam, StorageType.String, ParameterType.Text).Set(value); return; }
@@ -86,7 +86,8 @@ namespace Autodesk.Revit.DB
 
         public ParameterSet Parameters { get { var s = new ParameterSet(); foreach (var p in parms) s.Insert(p); return s; } }
         public IList<Parameter> GetOrderedParameters() => parms.ToList();
-        public Parameter get_Parameter(BuiltInParameter p) => parms.FirstOrDefault(x => x.Definition is InternalDefinition d && d.BuiltInParameter == p) ?? Derived(p);
+        public Parameter get_Parameter(BuiltInParameter p) => Stored(p) ?? Derived(p);
+        internal Parameter Stored(BuiltInParameter p) => parms.FirstOrDefault(x => x.Definition is InternalDefinition d && d.BuiltInParameter == p);
         public Parameter get_Parameter(Guid g) => parms.FirstOrDefault(x => x.IsShared && x.GUID == g);
         public Parameter get_Parameter(Definition d) => d == null ? null : parms.FirstOrDefault(x => x.Definition.Key == d.Key);
         public Parameter Parameter(BuiltInParameter p) => get_Parameter(p);
@@ -118,7 +119,7 @@ namespace Autodesk.Revit.DB
         /// <summary>Finds or adds the built-in parameter p (used by creation calls and derived classes).</summary>
         internal Parameter Param(BuiltInParameter p, StorageType st, ParameterType pt)
         {
-            var x = parms.FirstOrDefault(q => q.Definition is InternalDefinition d && d.BuiltInParameter == p);
+            var x = Stored(p);
             if (x == null) { x = new Parameter(this, new InternalDefinition(p, pt, st), null); parms.Add(x); }
             return x;
         }
@@ -162,6 +163,18 @@ namespace Autodesk.Revit.DB
             if (d >= 0 && at == d) return at == c ? ElementOnPhaseStatus.Temporary : ElementOnPhaseStatus.Demolished;
             return at == c ? ElementOnPhaseStatus.New : ElementOnPhaseStatus.Existing;
         }
+
+        public bool HasPhases() => Stored(BuiltInParameter.PHASE_CREATED) != null;
+        public bool IsHidden(View v) => v != null && v.hidden.Contains(id);
+        public Structure.AnalyticalModel GetAnalyticalModel() => doc.elems.Values.OfType<Structure.AnalyticalModel>().FirstOrDefault(a => a.hostId == id);
+        /// <summary>Types this element may take: the element types of its type's class and category.</summary>
+        public ICollection<ElementId> GetValidTypes()
+        {
+            var t = doc.GetElement(GetTypeId());
+            return t == null ? new List<ElementId>() : doc.elems.Values.Where(e => e.GetType() == t.GetType() && e.bic == t.bic).Select(e => e.Id).ToList();
+        }
+        public static ICollection<ElementId> GetValidTypes(Document d, ICollection<ElementId> categoryIds) =>
+            d.elems.Values.OfType<ElementType>().Where(e => categoryIds.Any(c => c.IntegerValue == (int)e.bic)).Select(e => e.Id).ToList();
 
         public IList<ElementId> GetDependentElements(ElementFilter f) =>
             doc.Dependents(id).Where(i => f == null || f.PassesElement(doc.elems[i])).Select(i => new ElementId(i)).ToList();
@@ -209,7 +222,7 @@ namespace Autodesk.Revit.DB
             entities.Clear();
             foreach (var e in x.Elements("entity")) { var en = Entity.FromXml(e); if (en != null) entities[en.Schema.GUID] = en; }
             if (NameParam == BuiltInParameter.INVALID) name = (string)x.Attribute("name") ?? "";
-            else if (x.Attribute("name") != null && get_Parameter(NameParam) == null) Param(NameParam, StorageType.String, ParameterType.Text).value = (string)x.Attribute("name");
+            else if (x.Attribute("name") != null && Stored(NameParam) == null) Param(NameParam, StorageType.String, ParameterType.Text).value = (string)x.Attribute("name");
         }
 
         public override string ToString() => $"{GetType().Name} {id} '{Name}'";
@@ -374,35 +387,66 @@ namespace Autodesk.Revit.DB
         public bool IsCuttable => CategoryType == CategoryType.Model;
         public Color LineColor { get; set; } = new Color(0, 0, 0);
         public Material Material { get; set; }
+        internal readonly Dictionary<GraphicsStyleType, int> weights = new Dictionary<GraphicsStyleType, int>();
+        public int? GetLineWeight(GraphicsStyleType t) => weights.TryGetValue(t, out var w) ? w : (int?)null;
+        public void SetLineWeight(int w, GraphicsStyleType t)
+        {
+            if (w < 1 || w > 16) throw new Autodesk.Revit.Exceptions.ArgumentOutOfRangeException("lineWeight", "The line weight must be 1 to 16.");
+            doc.CheckModifiable(); weights[t] = w;
+        }
         public static Category GetCategory(Document d, BuiltInCategory b) => d.Settings.Categories.get_Item(b);
         public static Category GetCategory(Document d, ElementId id) => d.Settings.Categories.get_Item((BuiltInCategory)id.IntegerValue);
         public override string ToString() => Name;
     }
 
+    public enum GraphicsStyleType { Projection = 1, Cut = 2 }
+
+    public static class NamingUtils
+    {
+        const string Forbidden = "{}[]|;<>?`~\\:";
+        public static bool IsValidName(string n) => !string.IsNullOrWhiteSpace(n) && n.IndexOfAny(Forbidden.ToCharArray()) < 0;
+        public static int CompareNames(string a, string b) => string.Compare(a, b, StringComparison.CurrentCultureIgnoreCase);
+    }
+
     public class CategoryNameMap : IEnumerable
     {
         internal readonly SortedDictionary<string, Category> map = new SortedDictionary<string, Category>();
-        public int Size => map.Count;
-        public bool IsEmpty => map.Count == 0;
+        public virtual int Size => map.Count;
+        public bool IsEmpty => Size == 0;
         public bool Contains(string n) => map.ContainsKey(n);
         public Category get_Item(string n) => map.TryGetValue(n, out var c) ? c : null;
         public Category Item(string n) => get_Item(n);
-        public IEnumerator GetEnumerator() => map.Values.GetEnumerator();
+        public virtual IEnumerator GetEnumerator() => map.Values.ToList().GetEnumerator();
     }
 
     public class Categories : CategoryNameMap
     {
         internal Document doc;
         internal Categories(Document d) { doc = d; }
+        /// <summary>The host's categories: one for each built-in category, named and typed as the model file declares or by default.</summary>
         public Category get_Item(BuiltInCategory b)
         {
             if (b == BuiltInCategory.INVALID || !Enum.IsDefined(typeof(BuiltInCategory), b)) return null;
             var c = map.Values.FirstOrDefault(x => x.bic == b);
-            if (c == null) { c = new Category(doc, b, Xml.CategoryName(b), CategoryType.Model); map[c.Name] = c; }
+            if (c == null) { c = new Category(doc, b, Xml.CategoryName(b), DefaultType(b)); map[c.Name] = c; }
             return c;
         }
+        static CategoryType DefaultType(BuiltInCategory b)
+        {
+            switch (b)
+            {
+                case BuiltInCategory.OST_Dimensions: case BuiltInCategory.OST_TextNotes: case BuiltInCategory.OST_Levels: case BuiltInCategory.OST_Grids:
+                case BuiltInCategory.OST_Viewports: case BuiltInCategory.OST_TitleBlocks: case BuiltInCategory.OST_Viewers: return CategoryType.Annotation;
+                case BuiltInCategory.OST_Views: case BuiltInCategory.OST_Schedules: case BuiltInCategory.OST_Phases: case BuiltInCategory.OST_PhaseFilters:
+                case BuiltInCategory.OST_Materials: case BuiltInCategory.OST_ProjectInformation: case BuiltInCategory.OST_LinePatterns: case BuiltInCategory.OST_FillPatterns:
+                case BuiltInCategory.OST_RasterImages: case BuiltInCategory.OST_Families: return CategoryType.Internal;
+                default: return CategoryType.Model;
+            }
+        }
+        public override IEnumerator GetEnumerator() { foreach (BuiltInCategory b in Enum.GetValues(typeof(BuiltInCategory))) get_Item(b); return base.GetEnumerator(); }
+        public override int Size { get { GetEnumerator(); return map.Count; } }
         public Category Item(BuiltInCategory b) => get_Item(b);
-        internal void Declare(BuiltInCategory b, string name, CategoryType t) { map.Remove(map.FirstOrDefault(x => x.Value.bic == b).Key ?? "\0"); map[name] = new Category(doc, b, name, t); }
+        internal Category Declare(BuiltInCategory b, string name, CategoryType t) { map.Remove(map.FirstOrDefault(x => x.Value.bic == b).Key ?? "\0"); return map[name] = new Category(doc, b, name, t); }
     }
 
     public class Settings

@@ -61,16 +61,17 @@ namespace Autodesk.Revit.DB
         public ScheduleFilter(ScheduleFieldId f, ScheduleFilterType t, string v) : this(f, t) { value = v; }
         public ScheduleFilter(ScheduleFieldId f, ScheduleFilterType t, double v) : this(f, t) { value = v; }
         public ScheduleFilter(ScheduleFieldId f, ScheduleFilterType t, int v) : this(f, t) { value = v; }
-        public ScheduleFilter(ScheduleFieldId f, ScheduleFilterType t, ElementId v) : this(f, t) { value = v.IntegerValue; }
+        public ScheduleFilter(ScheduleFieldId f, ScheduleFilterType t, ElementId v) : this(f, t) { value = v; }
         public ScheduleFieldId FieldId { get; set; }
         public ScheduleFilterType FilterType { get; set; }
         public bool IsStringValue => value is string;
         public bool IsDoubleValue => value is double;
         public bool IsIntegerValue => value is int;
+        public bool IsElementIdValue => value is ElementId;
         public string GetStringValue() => value as string;
         public double GetDoubleValue() => value is double d ? d : 0;
         public int GetIntegerValue() => value is int i ? i : 0;
-        public ElementId GetElementIdValue() => new ElementId(value is int i ? i : -1);
+        public ElementId GetElementIdValue() => value as ElementId ?? ElementId.InvalidElementId;
         internal bool Passes(Parameter p)
         {
             if (FilterType == ScheduleFilterType.HasParameter) return p != null;
@@ -80,7 +81,7 @@ namespace Autodesk.Revit.DB
             int c; string s = p.StorageType == StorageType.String ? p.AsString() ?? "" : p.AsValueString() ?? "", v = Convert.ToString(value, CultureInfo.InvariantCulture) ?? "";
             if (value is string) c = string.Compare(s, v, StringComparison.CurrentCultureIgnoreCase);
             else if (p.StorageType == StorageType.Double) c = Math.Abs(p.AsDouble() - Convert.ToDouble(value)) < 1e-9 ? 0 : p.AsDouble().CompareTo(Convert.ToDouble(value));
-            else c = (p.StorageType == StorageType.ElementId ? p.AsElementId().IntegerValue : p.AsInteger()).CompareTo(Convert.ToInt32(value));
+            else c = (p.StorageType == StorageType.ElementId ? p.AsElementId().IntegerValue : p.AsInteger()).CompareTo(value is ElementId id ? id.IntegerValue : Convert.ToInt32(value));
             switch (FilterType)
             {
                 case ScheduleFilterType.Equal: return c == 0;
@@ -109,6 +110,8 @@ namespace Autodesk.Revit.DB
         public bool ShowHeader { get; set; }
         public bool ShowFooter { get; set; }
         public bool ShowBlankLine { get; set; }
+        public bool ShowFooterCount { get; set; }
+        public bool ShowFooterTitle { get; set; }
     }
 
     public class ScheduleDefinition
@@ -175,6 +178,7 @@ namespace Autodesk.Revit.DB
             var v = d.Add(new ViewSchedule(), BuiltInCategory.OST_Schedules, Category.GetCategory(d, categoryId)?.Name + " Schedule");
             v.def.CategoryId = categoryId; return v;
         }
+        public static ViewSchedule CreateSchedule(Document d, ElementId categoryId, ElementId areaSchemeId) => CreateSchedule(d, categoryId);
         public static ViewSchedule CreateKeySchedule(Document d, ElementId categoryId)
         {
             var v = CreateSchedule(d, categoryId); v.def.IsKeySchedule = true; v.keyParam = "Key"; v.Name = v.Category?.Name + " Key Schedule"; return v;
@@ -237,7 +241,7 @@ namespace Autodesk.Revit.DB
             {
                 var k = (string)f.Attribute("kind"); var v = (string)f.Attribute("value");
                 def.filters.Add(new ScheduleFilter(new ScheduleFieldId(Xml.Int(f, "field")), Xml.Enum(f, "type", ScheduleFilterType.Equal))
-                { value = k == "Double" ? double.Parse(v, CultureInfo.InvariantCulture) : k == "Int32" ? int.Parse(v) : k == "" ? null : (object)v });
+                { value = k == "Double" ? double.Parse(v, CultureInfo.InvariantCulture) : k == "Int32" ? int.Parse(v) : k == "ElementId" ? new ElementId(int.Parse(v)) : k == "" ? null : (object)v });
             }
             foreach (var s in x.Elements("sort")) def.sorts.Add(new ScheduleSortGroupField(new ScheduleFieldId(Xml.Int(s, "field")), Xml.Enum(s, "order", ScheduleSortOrder.Ascending)));
         }

@@ -172,6 +172,24 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property Grids() As String
+            Get
+                Return ResourceManager.GetString("Grids", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property LinePatterns() As String
+            Get
+                Return ResourceManager.GetString("LinePatterns", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Parameters() As String
+            Get
+                Return ResourceManager.GetString("Parameters", resourceCulture)
+            End Get
+        End Property
+
         Friend ReadOnly Property Views() As String
             Get
                 Return ResourceManager.GetString("Views", resourceCulture)

@@ -572,9 +572,9 @@ namespace Wellalor.RevitUtilities
                         {
                             return null;
                         }
-                        // UnitTypeId.Fixed keeps internal feet; any other unit id converts each
-                        // coordinate.
-                        if (unitType == UnitTypeId.Fixed)
+                        // No unit id (the default) or UnitTypeId.Fixed keeps internal feet; any other
+                        // unit id converts each coordinate.
+                        if (unitType == null || unitType == UnitTypeId.Fixed)
                             pointList.Add(new PointXY(uv.U, uv.V));
                         else
                         {
@@ -875,7 +875,7 @@ namespace Wellalor.RevitUtilities
             foreach (var xyz in xyzList)
             {
                 var uv = ProjectFromXYZToFace(xyz, projectionFace, false);
-                if (unitType == UnitTypeId.Fixed)
+                if (unitType == null || unitType == UnitTypeId.Fixed)
                 {
                     pointList.Add(new PointXY(uv.U, uv.V));
                 }

@@ -374,10 +374,10 @@ namespace Wellalor.RevitUtilities.Configuration
 
             }
 
-            _configuration = ConfigurationManager.OpenMappedExeConfiguration(map, ConfigurationUserLevel.None);
+            var configuration = ConfigurationManager.OpenMappedExeConfiguration(map, ConfigurationUserLevel.None);
             // Keys are read once here, so keys added by an import aren't scanned again. Imports
             // inside an imported file are followed by the recursive call.
-            var keys = _configuration.AppSettings.Settings.AllKeys;
+            var keys = configuration.AppSettings.Settings.AllKeys;
 
             var len = keys.Length - 1;
 
@@ -388,23 +388,24 @@ namespace Wellalor.RevitUtilities.Configuration
 
                 if (key.ToUpper().StartsWith("IMPORT:"))
                 {
-                    var import_path = GetAbsolutePath( _configuration.AppSettings.Settings[key].Value);
+                    var import_path = GetAbsolutePath( configuration.AppSettings.Settings[key].Value);
                     var import_keys = LoadSettings(import_path);
 
                     foreach (KeyValueConfigurationElement import_key in import_keys)
                     {
-                        if (!_configuration.AppSettings.Settings.AllKeys.Contains(import_key.Key))
+                        if (!configuration.AppSettings.Settings.AllKeys.Contains(import_key.Key))
                         {
-                            _configuration.AppSettings.Settings.Add(import_key);
+                            configuration.AppSettings.Settings.Add(import_key);
                         }
                         else
                         {
-                            _configuration.AppSettings.Settings[import_key.Key].Value = import_key.Value;
+                            configuration.AppSettings.Settings[import_key.Key].Value = import_key.Value;
                         }
                     }
                 }
             }
-            return _configuration.AppSettings.Settings;
+            _configuration = configuration;
+            return configuration.AppSettings.Settings;
         }
 
         // Obtiene la ruta de la dll

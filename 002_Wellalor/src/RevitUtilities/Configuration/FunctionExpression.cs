@@ -148,13 +148,14 @@ namespace Wellalor.RevitUtilities.Configuration
                 for (var i = 0; i <= sLen; i += 1)
                 {
 
-                    // Text in single quotes is copied without its quotes, so commas inside don't
-                    // split arguments: 'a,b', 2 gives a,b and 2. An unclosed quote is kept as a
-                    // plain character.
-                    if (sValue[i].ToString().CompareTo("'") == 0)
+                    // Text in single quotes, or in the double quotes around an inner function's
+                    // result, is copied without its quotes, so commas inside don't split
+                    // arguments: 'a,b', 2 gives a,b and 2. An unclosed quote is kept as a plain
+                    // character.
+                    if (sValue[i] == '\'' || sValue[i] == '"')
                     {
 
-                        var iEndString = sValue.IndexOf("'", i + 1);
+                        var iEndString = sValue.IndexOf(sValue[i], i + 1);
                         if (iEndString >= 0)
                         {
 

@@ -6,7 +6,7 @@ Imports Wellalor.RevitAddin.Tables.Dialogs
 Namespace Wellalor.RevitAddin.Tables.Data
 ''' <summary>
 ''' Each Create method runs the same steps and differs only in category and caption, so a change to
-''' one usually belongs in all four.
+''' one usually belongs in all five.
 ''' </summary>
 Public Class CreationFactory
 
@@ -35,6 +35,35 @@ Public Class CreationFactory
             Dim result As DialogResult = dialog.ShowDialog
 
             ' Any other result drops the table without touching the worksheet.
+            If result = DialogResult.OK Then
+                WorkbookData.WorkbookDataStore.AddTable(Worksheet, cd)
+
+            End If
+        Finally
+            If Not dialog Is Nothing Then
+                dialog.Dispose()
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Same steps as CreateLevels, for grids.
+    ''' </summary>
+    Public Shared Sub CreateGrids(Worksheet As Worksheet)
+        Dim cd As Table = Nothing
+
+        WorkbookData.WorkbookDataStore.ClearWorksheet(Worksheet)
+
+        Dim dialog As TableEditDialog = Nothing
+        Dim gridsElementCollection As ElementCollection = Nothing
+        gridsElementCollection = ElementCollection.CreateOnlyForNewElements(BuiltInCategory.OST_Grids)
+        cd = New Table(Nothing, gridsElementCollection, False)
+        cd.Caption = My.Resources.Labels.Grids
+        dialog = New TableEditDialog(cd, Worksheet.Workbook)
+
+        Try
+            Dim result As DialogResult = dialog.ShowDialog
+
             If result = DialogResult.OK Then
                 WorkbookData.WorkbookDataStore.AddTable(Worksheet, cd)
 

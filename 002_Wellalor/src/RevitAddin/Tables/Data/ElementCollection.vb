@@ -984,6 +984,8 @@ Namespace Wellalor.RevitAddin.Tables.Data
 
                         Case BuiltInCategory.OST_Levels
                             newElem = CreateLevels(document, elementlist)
+                        Case BuiltInCategory.OST_Grids
+                            newElem = CreateGrid(document)
                         Case BuiltInCategory.OST_Rooms
                             newElem = CreateRoom(document, elementlist)
                         Case BuiltInCategory.OST_Sheets
@@ -1022,6 +1024,14 @@ Namespace Wellalor.RevitAddin.Tables.Data
             Dim newLevel As Level = Level.Create(document, 0.0)
 
             Return newLevel
+        End Function
+
+        ''' <summary>
+        ''' A new grid is a straight line of unit length at the origin; the row's values (its name)
+        ''' are written to it afterwards like those of any new element.
+        ''' </summary>
+        Private Function CreateGrid(document As Document) As Grid
+            Return Grid.Create(document, Line.CreateBound(XYZ.Zero, XYZ.BasisY))
         End Function
 
         ''' <summary>

@@ -25,6 +25,13 @@ Namespace Wellalor.RevitAddin.Tables.Data
             BindProperties()
         End Sub
 
+        ''' <summary> A new format stands for plain black text in the reports' font until SaveFrom reads a cell's font. </summary>
+        Private Sub BindProperties()
+            Name = My.Resources.Labels.Font
+            Size = 10
+            Color = System.Drawing.Color.Black.ToArgb()
+        End Sub
+
         Public Sub SaveFrom(font As SpreadsheetFont)
             ' Copies every public property of this class by name, including any declared in other
             ' parts of this partial class. Each name must exist on SpreadsheetFont, or GetProperty

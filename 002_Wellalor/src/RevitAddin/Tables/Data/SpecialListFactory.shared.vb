@@ -63,6 +63,17 @@ Public Class SpecialListFactory
         SpecialListItems = ElementCollection.Create(GetType(FillPatternElement))
         CreateSpecialList(SpecialListItems, SpreadSheet, ElementListStrings.elementlistname_1731)
     End Sub
+    Public Shared Sub CreateSpecialListLinePatterns(ByVal SpreadSheet As SpreadsheetControl)
+        Dim SpecialListItems As ElementCollection
+        SpecialListItems = ElementCollection.Create(GetType(LinePatternElement))
+        CreateSpecialList(SpecialListItems, SpreadSheet, Labels.LinePatterns)
+    End Sub
+    ''' <summary> The project and shared parameters of the model. </summary>
+    Public Shared Sub CreateSpecialListParameters(ByVal SpreadSheet As SpreadsheetControl)
+        Dim SpecialListItems As ElementCollection
+        SpecialListItems = ElementCollection.Create(GetType(ParameterElement))
+        CreateSpecialList(SpecialListItems, SpreadSheet, Labels.Parameters)
+    End Sub
     Public Shared Sub CreateSpecialListViewFilters(ByVal SpreadSheet As SpreadsheetControl)
         Dim SpecialListItems As ElementCollection
         SpecialListItems = ElementCollection.Create(GetType(FilterElement))

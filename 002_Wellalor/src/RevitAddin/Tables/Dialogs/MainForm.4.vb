@@ -48,7 +48,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Try
                 Dim activeWorksheet = sscMain.ActiveWorksheet
                 ' This runs before any dialog opens, so it happens even if the user then cancels.
-                Data.GenericType.UpdateElementIds(activeWorksheet)
+                Utils.MyRegistry.SelectedElmenetIds = m_uiDoc.Selection.GetElementIds()
                 Dim scheduleNames = New FilteredElementCollector(
                     m_Doc).OfClass(
                     GetType(ViewSchedule)).ToElements().Where(AddressOf IsImportableSchedule).ToList()
@@ -97,7 +97,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Try
 
                 Dim activeWorksheet = sscMain.ActiveWorksheet
-                Data.GenericType.UpdateElementIds(activeWorksheet)
+                Utils.MyRegistry.SelectedElmenetIds = m_uiDoc.Selection.GetElementIds()
                 Dim bics As New List(Of BuiltInCategory)
                 Using CatDlg As New CategoriesDialog(
                     m_Doc.Settings.Categories,
@@ -136,7 +136,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         Private Sub bbiNewCategoryInstance_ItemClick(sender As Object, e As ItemClickEventArgs)
             Try
                 Dim activeWorksheet = sscMain.ActiveWorksheet
-                Data.GenericType.UpdateElementIds(activeWorksheet)
+                Utils.MyRegistry.SelectedElmenetIds = m_uiDoc.Selection.GetElementIds()
                 Dim bics As New List(Of BuiltInCategory)
                 Using CatDlg As New CategoriesDialog(
                     m_Doc.Settings.Categories,
@@ -175,7 +175,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         Private Sub bbiNewInstanceSchedule_ItemClick(sender As Object, e As ItemClickEventArgs) Handles bbiNewInstanceSchedule.ItemClick
             Try
                 Dim activeWorksheet = sscMain.ActiveWorksheet
-                Data.GenericType.UpdateElementIds(activeWorksheet)
+                Utils.MyRegistry.SelectedElmenetIds = m_uiDoc.Selection.GetElementIds()
 
                 Dim bics As New List(Of BuiltInCategory)
                 Using CatDlg As New CategoriesDialog(

@@ -504,5 +504,17 @@ Partial Public Class MainForm
         End Try
     End Sub
 
+    ''' <summary>
+    ''' After a failed list or command the active worksheet is hidden, as long as another worksheet
+    ''' stays visible to take its place.
+    ''' </summary>
+    Private Sub HideWorksheet()
+        Dim sheet As DevExpress.Spreadsheet.Worksheet = sscMain.ActiveWorksheet
+        Dim other As DevExpress.Spreadsheet.Worksheet = sscMain.Document.Worksheets.FirstOrDefault(Function(w) w IsNot sheet AndAlso w.Visible)
+        If other Is Nothing Then Return
+        sscMain.ActiveWorksheet = other
+        sheet.Visible = False
+    End Sub
+
 End Class
 End Namespace

@@ -1063,8 +1063,6 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Me.Controls.Add(Me.sscMain)
             Me.Controls.Add(Me.ribbonControl)
             Me.Ribbon = Me.ribbonControl
-            AddHandler Me.BarButtonItem5.ItemClick, AddressOf BarButtonItem5_ItemClick
-            AddHandler Me.BarButtonItem6.ItemClick, AddressOf BarButtonItem6_ItemClick
             AddHandler Me.FormClosing, AddressOf MainForm_FormClosing
             AddHandler Me.Load, AddressOf MainForm_Load
             AddHandler Me.sscMain.BeforeExport, AddressOf sscMain_BeforeExport

@@ -56,5 +56,13 @@ Partial Public Class TableEditDialog
         End Sub
     End Class
 
+    ''' <summary> Offers the sources of the dialog's attributes (listLinks) in the source filter, the first one chosen. </summary>
+    Private Shared Sub SetAvailableDefintionSources(dialog As TableEditDialog)
+        dialog.LookUpEditSourceFilter.Properties.DisplayMember = "Text"
+        dialog.LookUpEditSourceFilter.Properties.ValueMember = "Self"
+        dialog.LookUpEditSourceFilter.Properties.DataSource = dialog.listLinks
+        dialog.LookUpEditSourceFilter.ItemIndex = 0
+    End Sub
+
 End Class
 End Namespace

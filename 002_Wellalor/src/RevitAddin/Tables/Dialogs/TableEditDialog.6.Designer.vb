@@ -36,6 +36,7 @@ Partial Class TableEditDialog
         Me.RepositoryItemGridLookUpEdit_Filter_Attribute = New DevExpress.XtraEditors.Repository.RepositoryItemGridLookUpEdit()
         Me.columnFilterType = New DevExpress.XtraGrid.Columns.GridColumn()
         Me.columnInverted = New DevExpress.XtraGrid.Columns.GridColumn()
+        Me.columnCheckValue = New DevExpress.XtraGrid.Columns.GridColumn()
         Me.riLookUpEdit_FilterType_Numbers = New DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit()
         Me.XtraTabPageSortGroup = New DevExpress.XtraTab.XtraTabPage()
         Me.CheckEditItemize = New DevExpress.XtraEditors.CheckEdit()
@@ -361,7 +362,7 @@ Partial Class TableEditDialog
         '
         'GridView_Filters
         '
-        Me.GridView_Filters.Columns.AddRange(New DevExpress.XtraGrid.Columns.GridColumn() {Me.columnFilterType, Me.columnInverted})
+        Me.GridView_Filters.Columns.AddRange(New DevExpress.XtraGrid.Columns.GridColumn() {Me.columnFilterType, Me.columnInverted, Me.columnCheckValue})
         Me.GridView_Filters.Name = "GridView_Filters"
         Me.GridView_Filters.OptionsBehavior.AllowAddRows = DevExpress.Utils.DefaultBoolean.[False]
         Me.GridView_Filters.OptionsBehavior.AllowCopy = DevExpress.Utils.DefaultBoolean.[False]
@@ -408,6 +409,13 @@ Partial Class TableEditDialog
         Me.columnInverted.Visible = True
         Me.columnInverted.VisibleIndex = 2
         Me.columnInverted.Width = 82
+        '
+        'columnCheckValue
+        '
+        Me.columnCheckValue.FieldName = "CheckValue"
+        Me.columnCheckValue.Name = "columnCheckValue"
+        Me.columnCheckValue.Visible = True
+        Me.columnCheckValue.VisibleIndex = 3
         '
         'riLookUpEdit_FilterType_Numbers
         '

@@ -131,7 +131,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
       End If
 
       ' Only edits in the value column trigger the normalisation.
-      If Not e.Column.FieldName = ClnFilterValue.FieldName Then
+      If Not e.Column.FieldName = columnCheckValue.FieldName Then
         Return
       End If
 
@@ -243,7 +243,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 e.Appearance.BackColor = System.Drawing.Color.LightGray
               End If
 
-            Case (ClnFilterCheckValue.FieldName)
+            Case (columnCheckValue.FieldName)
               If filter.FilterType = AttributeFilterType.HasAttribute Then
                 e.Appearance.BackColor =
                 System.Drawing.Color.LightGray
@@ -284,7 +284,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             ' while no attribute is chosen
             e.Cancel =
             (filter.ObjAttribute Is Nothing)
-          Case (ClnFilterCheckValue.FieldName)
+          Case (columnCheckValue.FieldName)
             ' disable editing check value when
             ' filter type is "has attribute"
             e.Cancel =
