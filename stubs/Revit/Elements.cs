@@ -429,6 +429,27 @@ namespace Autodesk.Revit.DB
         internal XElement ToXml(int element) => new XElement("override", new XAttribute("element", element), v.Select(k => new XAttribute(k.Key, k.Value)));
         internal static OverrideGraphicSettings FromXml(XElement x) { var o = new OverrideGraphicSettings(); foreach (var a in x.Attributes().Where(a => a.Name != "element")) o.v[a.Name.LocalName] = a.Value; return o; }
     }
+    /// <summary>A browser organization of views: a view's folders are its values of the folder parameters (model file: folders="BIP ...").</summary>
+    public class BrowserOrganization : Element
+    {
+        internal List<BuiltInParameter> folders = new List<BuiltInParameter>();
+        public static BrowserOrganization GetCurrentBrowserOrganizationForViews(Document d) => d.elems.Values.OfType<BrowserOrganization>().FirstOrDefault() ?? new BrowserOrganization { doc = d };
+        public IList<FolderItemInfo> GetFolderItems(ElementId viewId)
+        {
+            var v = doc.GetElement(viewId);
+            return folders.Select(p => new FolderItemInfo(new ElementId(p), v.get_Parameter(p)?.AsValueString() ?? "")).ToList();
+        }
+        internal override void Write(XElement x) { base.Write(x); x.SetAttributeValue("folders", string.Join(" ", folders)); }
+        internal override void Read(XElement x) { base.Read(x); folders = ((string)x.Attribute("folders") ?? "").Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries).Select(s => (BuiltInParameter)Enum.Parse(typeof(BuiltInParameter), s)).ToList(); }
+    }
+    public class FolderItemInfo
+    {
+        public FolderItemInfo(ElementId elementId, string name) { ElementId = elementId; Name = name; }
+        public ElementId ElementId { get; }
+        public string Name { get; }
+    }
+    /// <summary>Insulation or lining on a duct or pipe (its host).</summary>
+    public class InsulationLiningBase : Element { public ElementId HostElementId => new ElementId(hostId); }
 }
 
 namespace Autodesk.Revit.DB.Architecture
@@ -467,4 +488,21 @@ namespace Autodesk.Revit.DB.Structure
         public Curve GetCurve() => (Host?.Location as LocationCurve)?.Curve;
     }
     public enum StructuralType { NonStructural, Beam, Brace, Column, Footing, UnknownFraming }
+    public class Rebar : Element { public ElementId GetHostId() => new ElementId(hostId); }
+    public class LoadBase : Element { public ElementId HostElementId => new ElementId(hostId); }
+    /// <summary>An analytical element; its host in the model file is the physical element it stands for.</summary>
+    public class AnalyticalElement : Element { }
+    public class AnalyticalToPhysicalAssociationManager
+    {
+        readonly Document doc;
+        AnalyticalToPhysicalAssociationManager(Document d) { doc = d; }
+        public static AnalyticalToPhysicalAssociationManager GetAnalyticalToPhysicalAssociationManager(Document d) => new AnalyticalToPhysicalAssociationManager(d);
+        /// <summary>The physical element of an analytical one, or the analytical element of a physical one; InvalidElementId when there is none.</summary>
+        public ElementId GetAssociatedElementId(ElementId id)
+        {
+            var e = doc.GetElement(id);
+            if (e is AnalyticalElement) return e.Host?.Id ?? ElementId.InvalidElementId;
+            return doc.elems.Values.OfType<AnalyticalElement>().FirstOrDefault(a => a.hostId == id.IntegerValue)?.Id ?? ElementId.InvalidElementId;
+        }
+    }
 }

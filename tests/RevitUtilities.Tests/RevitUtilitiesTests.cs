@@ -256,4 +256,56 @@ public class RevitUtilitiesTests : IDisposable
         Assert.Throws<ArgumentException>(() => GeomUtil.CalcDistanceBetweenCurve(loop[0], loop[1], 2));
         Assert.True(GeomUtil.AreCurveParallel(Line.CreateBound(P(0, 0), P(1, 1)), Line.CreateBound(P(3, 3), P(2, 2))));
     }
+
+    [Fact]
+    public void AppSettings_AdminFilePicksTheMainFile_AndImportsAreFoundFromTheProjectUpward()
+    {
+        // the admin file sits beside the assembly that calls LoadConfiguration
+        var test = typeof(RevitUtilitiesTests).Assembly.Location;
+        var admin = Path.Combine(Path.GetDirectoryName(test), Path.GetFileNameWithoutExtension(test) + AppSettings.AdminConfigExtension);
+        var project = Path.Combine(dir, "a", "b");
+        Directory.CreateDirectory(Path.Combine(project, "Support"));
+        Directory.CreateDirectory(Path.Combine(dir, "a", "Support"));
+        Directory.CreateDirectory(Path.Combine(dir, "cfg"));
+        File.Copy(SampleModel, Path.Combine(project, "model.xml"));
+        var model = new Application().OpenDocumentFile(Path.Combine(project, "model.xml"));
+
+        var main = Write("cfg/main.config", Config("IMPORT:1", "first.config", "import:2", "second.config", "Late", "main"));
+        Write("a/b/Support/first.config", Config("K", "first", "Late", "first"));
+        Write("cfg/first.config", Config("K", "beside the main file", "Late", "beside the main file"));
+        Write("a/Support/second.config", Config("K", "second", "IMPORT:3", "third.config"));
+        Write("cfg/third.config", Config("Deep", "third"));
+        var fallback = Write("cfg/fallback.config", Config("From", "admin"));
+        File.WriteAllText(admin, Config(AppSettings.ConfigKey_ProjectSupportDirectory, "Support", AppSettings.ConfigKey_ProjectParameterForMCP, "Client Name", AppSettings.ConfigKey_MCP, fallback));
+        try
+        {
+            Tx(model, () => model.ProjectInformation.LookupParameter("Client Name").Set(main));
+            AppSettings.LoadConfiguration(model);
+            Assert.Equal((main, "Support"), (AppSettings.MainPath, AppSettings.SupportPath));
+            // imports overwrite keys listed after them, a later import wins, imports nest
+            Assert.Equal(("second", "first", "third"), (AppSettings.GetConfigValue("K"), AppSettings.GetConfigValue("Late"), AppSettings.GetConfigValue("Deep")));
+
+            Tx(model, () => model.ProjectInformation.LookupParameter("Client Name").Set(""));
+            AppSettings.LoadConfiguration(model);
+            Assert.Equal((fallback, "admin", null), (AppSettings.MainPath, AppSettings.GetConfigValue("From"), AppSettings.GetConfigValue("K")));
+
+            File.WriteAllText(fallback, Config("IMPORT:x", "missing.config"));
+            Assert.Throws<ConfigurationErrorsException>(() => AppSettings.LoadConfiguration(model));
+        }
+        finally
+        {
+            File.Delete(admin);
+        }
+    }
+
+    [Fact]
+    public void ValueStrings_TokenPartsQuotedTextAndLoneBraces()
+    {
+        Assert.Equal("2026-001", ValueStringParser.Eval("[project:Number:x]", doc));
+        Assert.Throws<ConfigurationErrorsException>(() => ValueStringParser.Eval("[date:JJJJ:x]", doc));
+        Assert.Throws<ConfigurationErrorsException>(() => ValueStringParser.Eval("[project]", doc));
+        // double-quoted text is not scanned for functions; a } with no { stays as text
+        Assert.Equal("{x},", ValueStringParser.Eval("{LEFT(\"{x},y\",4)}", doc));
+        Assert.Equal("a}bA", ValueStringParser.Eval("a}b{LEFT(ABC,1)}", doc));
+    }
 }

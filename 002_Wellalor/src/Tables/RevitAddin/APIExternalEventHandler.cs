@@ -21,10 +21,10 @@ namespace Wellalor.Tables.RevitAddin
         public void Execute(UIApplication app)
         {
             ModelessCommandData data = MyRegistry.ModelessCommand.Take();
-            // Only Action commands are handled; other types do nothing.
+            // Only RunActionWithProgress commands are handled; other types do nothing.
             switch (data.CommandType)
             {
-                case ModelessCommandType.Action:
+                case ModelessCommandType.RunActionWithProgress:
                     try
                     {
                         MyRegistry.InExternalEventHandler = true;

@@ -4,7 +4,7 @@ namespace Wellalor.Tables.RevitAddin.Extensions
 {
     internal static class CategoryExtensions
     {
-        public static string GetFullName(Category cat)
+        public static string GetFullName(this Category cat)
         {
             // Prefixes the parent name unless it is already there, e.g. parent "Walls" and name
             // "Common Edges" give "Walls - Common Edges".
@@ -13,6 +13,6 @@ namespace Wellalor.Tables.RevitAddin.Extensions
             return cat.Name;
         }
 
-        public static BuiltInCategory GetBuiltinCategory(Category cat) => cat.BuiltInCategory;
+        public static BuiltInCategory GetBuiltinCategory(this Category cat) => cat.BuiltInCategory;
     }
 }

@@ -17,10 +17,10 @@ namespace Wellalor.Tables.RevitAddin.Extensions
         /// </summary>
         private static readonly Dictionary<long, int> _extensionFieldCountOfInstance = new Dictionary<long, int>();
 
-        public static bool ContainProperty(Element elem, string name)
+        public static bool ContainProperty(this Element elem, string name)
             => elem.GetType().GetProperties().Where(it => it.Name.Equals(name, StringComparison.InvariantCultureIgnoreCase)).Count() > 0;
 
-        public static string GetFullTypeName(Element elem)
+        public static string GetFullTypeName(this Element elem)
         {
             var elemTypeId = elem.GetTypeId();
             var elemType = elem.Document.GetElement(elemTypeId);
@@ -31,7 +31,7 @@ namespace Wellalor.Tables.RevitAddin.Extensions
                 return "";
         }
 
-        public static string GetFullName(Element elem)
+        public static string GetFullName(this Element elem)
         {
             // Types give "Family: Type". Non-template views give "ViewFamily:Name" without a
             // space.
@@ -46,10 +46,10 @@ namespace Wellalor.Tables.RevitAddin.Extensions
         /// <summary>
         /// Null means no count was ever set for this element.
         /// </summary>
-        public static int? GetCountOfInstance(Element elem)
+        public static int? GetCountOfInstance(this Element elem)
             => _extensionFieldCountOfInstance.TryGetValue(ElementIdExtensions.GetValue(elem.Id), out int result) ? result : (int?)null;
 
-        public static void SetCountOfInstance(Element elem, int value)
+        public static void SetCountOfInstance(this Element elem, int value)
         {
             if (!_extensionFieldCountOfInstance.ContainsKey(ElementIdExtensions.GetValue(elem.Id)))
                 _extensionFieldCountOfInstance.Add(ElementIdExtensions.GetValue(elem.Id), value);
@@ -57,7 +57,7 @@ namespace Wellalor.Tables.RevitAddin.Extensions
                 _extensionFieldCountOfInstance[ElementIdExtensions.GetValue(elem.Id)] = value;
         }
 
-        public static Element GetHost(Element elem)
+        public static Element GetHost(this Element elem)
         {
             // Specific host-bearing classes are checked first. Anything else falls back to its
             // "Host" property by reflection.
@@ -73,7 +73,7 @@ namespace Wellalor.Tables.RevitAddin.Extensions
                 return Helper.GetProperty<Element>(elem, "Host");
         }
 
-        public static Element GetAnayticalAssociatedElement(Element elem)
+        public static Element GetAnayticalAssociatedElement(this Element elem)
         {
             var m = Autodesk.Revit.DB.Structure.AnalyticalToPhysicalAssociationManager.GetAnalyticalToPhysicalAssociationManager(elem.Document);
             // A missing manager throws, but a missing association returns null.

@@ -7,6 +7,6 @@ namespace Wellalor.Tables.RevitAddin.Extensions
         /// <summary>
         /// Returns the raw id number so it can be used as a dictionary key.
         /// </summary>
-        public static long GetValue(ElementId elemid) => elemid.Value;
+        public static long GetValue(this ElementId elemid) => elemid.Value;
     }
 }

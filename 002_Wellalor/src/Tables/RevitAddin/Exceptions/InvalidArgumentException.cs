@@ -1,0 +1,9 @@
+namespace Wellalor.Tables.Exceptions
+{
+    public class InvalidArgumentException : System.ArgumentException
+    {
+        public InvalidArgumentException(string message) : base(message)
+        {
+        }
+    }
+}
