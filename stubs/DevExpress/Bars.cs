@@ -299,7 +299,7 @@ namespace DevExpress.XtraBars
     }
     public class BarDockControls : System.Collections.ObjectModel.Collection<BarDockControl>
     {
-        protected override void InsertItem(int index, BarDockControl item) { if (!Contains(item)) base.InsertItem(index, item); }
+        protected override void InsertItem(int index, BarDockControl item) { if (item != null && !Contains(item)) base.InsertItem(index, item); }
     }
 
     public class BarAndDockingController : Component

@@ -436,7 +436,6 @@ namespace DevExpress.XtraEditors
                 BeginUpdate(); Items.Clear(); foreach (var i in properties.Items) Items.Add(i); EndUpdate();
                 Sorted = properties.Sorted;
                 DropDownStyle = properties.TextEditStyle == TextEditStyles.Standard ? ComboBoxStyle.DropDown : ComboBoxStyle.DropDownList;
-                Enabled = Enabled && true;
                 if (v != null && Items.Contains(v)) SelectedItem = v;
             }
             finally { syncing = false; }
@@ -599,13 +598,17 @@ namespace DevExpress.XtraEditors
         public void Increment(int value) => Position = Value + value;
     }
 
-    public class ListBoxControl : ListBox
+    public class ListBoxControl : ListBox, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
     }
     /// <summary>A checked list box bound to DataSource; CheckMember names the row's boolean property.</summary>
-    public class CheckedListBoxControl : CheckedListBox
+    public class CheckedListBoxControl : CheckedListBox, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() => ApplyCheckMember();
         string checkMember;
         public SortOrder SortOrder { get; set; }
         public new object DataSource { get => base.DataSource; set { base.DataSource = value; ApplyCheckMember(); } }
