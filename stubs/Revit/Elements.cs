@@ -192,6 +192,7 @@ namespace Autodesk.Revit.DB
         public void UnhideElements(ICollection<ElementId> ids) { doc.CheckModifiable(); foreach (var i in ids) hidden.Remove(i.IntegerValue); }
         public bool AreGraphicsOverridesAllowed() => !(this is ViewSchedule) && !(this is ViewSheet) && !template;
         public ViewType ViewType => viewType;
+        public ElementId ViewTypeId => GetTypeId();
         public bool IsTemplate => template;
         public string Title => Name;
         public int Scale { get; set; } = 100;

@@ -52,6 +52,7 @@ namespace Autodesk.Revit.DB
 
         public Document Document => doc;
         public ElementId Id => new ElementId(id);
+        public ElementId ElementId => Id;
         public string UniqueId => uid;
         public bool IsValidObject => !deleted;
         public void Dispose() { }
@@ -107,8 +108,9 @@ namespace Autodesk.Revit.DB
                 case BuiltInParameter.ELEM_FAMILY_PARAM: return t == null ? null : Computed(p, t.Id);
                 case BuiltInParameter.ALL_MODEL_FAMILY_NAME: return this is ElementType et ? Computed(p, et.FamilyName) : null;
                 case BuiltInParameter.ALL_MODEL_TYPE_NAME: return this is ElementType ? Computed(p, Name) : null;
-                case BuiltInParameter.ELEM_CATEGORY_PARAM_MT: case BuiltInParameter.ALL_MODEL_FAMILY_CATEGORY: return bic == BuiltInCategory.INVALID ? null : Computed(p, new ElementId(bic));
+                case BuiltInParameter.ELEM_CATEGORY_PARAM_MT: case BuiltInParameter.ALL_MODEL_FAMILY_CATEGORY: case BuiltInParameter.PARAM_1140362: return bic == BuiltInCategory.INVALID ? null : Computed(p, new ElementId(bic));
                 case BuiltInParameter.ID_PARAM: return Computed(p, Id);
+                case BuiltInParameter.PARAM_1012109: return this is View && typeId >= 0 ? Computed(p, GetTypeId()) : null;
                 case BuiltInParameter.ELEM_PARTITION_PARAM: return doc != null && doc.IsWorkshared ? Computed(p, worksetId) : null;
                 case BuiltInParameter.ELEM_LEVEL_PARAM: return levelId < 0 ? null : Computed(p, LevelId);
             }
@@ -314,7 +316,8 @@ namespace Autodesk.Revit.DB
                     return Definition.ParameterType == ParameterType.YesNo ? (AsInteger() != 0 ? "Yes" : "No") : AsInteger().ToString(CultureInfo.CurrentCulture);
                 case StorageType.ElementId:
                     var e = owner.doc?.GetElement(AsElementId());
-                    return e == null ? (AsElementId().IntegerValue < 0 ? "<None>" : AsElementId().ToString()) : e.Name;
+                    var cat = e == null ? owner.doc?.Settings.Categories.get_Item((BuiltInCategory)AsElementId().IntegerValue) : null;
+                    return e == null ? (cat != null ? cat.Name : AsElementId().IntegerValue < 0 ? "<None>" : AsElementId().ToString()) : e.Name;
                 case StorageType.Double:
                     if (!HasValue) return null;
                     fo = fo ?? owner.doc.GetUnits().GetFormatOptions(Definition.UnitType);

@@ -207,7 +207,7 @@ Public Class DialogNumbering
 
         ' Any entry other than the first produces letters.
         If Me.LookUpEdit_Token.Text = _listPrefixes(0) Then
-            Return A1.ToString(format:="000" + digits.ToString)
+            Return A1.ToString(format:="D" + digits.ToString)
         Else
             Return Me.ToLetters(A1)
         End If

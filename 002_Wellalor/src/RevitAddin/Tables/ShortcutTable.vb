@@ -45,7 +45,7 @@ Public Class ShortcutTable
             column.BoundAttribute.Host = column
             column.Name = Nothing
         Next
-
+        Return True
     End Function
 End Class
 End Namespace

@@ -45,9 +45,9 @@ Namespace Wellalor.RevitAddin.Tables.Data
 
         Public Property AllowRemove As Boolean
 
-        Public Property AttributeFilters As List(Of AttributeFilter)
+        Public Property AttributeFilters As New List(Of AttributeFilter)
 
-        Public Property ExtraAvailableAttributes As List(Of ObjectAttribute)
+        Public Property ExtraAvailableAttributes As New List(Of ObjectAttribute)
 
     End Class
 End Namespace

@@ -11,13 +11,11 @@ Namespace Wellalor.RevitAddin.Tables.Data
         End Function
 
         Public Shared Function GetAllViewBasicPropertiesList() As List(Of ObjectAttribute)
-            Return Properties(GetType(View), "IsTemplate", "Title", "AreAnalyticalModelCategoriesHidden", "AreAnnotationCategoriesHidden",
-                              "AreImportCategoriesHidden", "AreModelCategoriesHidden", "ArePointCloudsHidden", "CropBoxActive", "CropBoxVisible",
-                              "IsAssemblyView", "RevealConstraintsMode", "ShadowIntensity", "SunlightIntensity")
+            Return Properties(GetType(View), "IsTemplate", "Title")
         End Function
 
         Public Shared Function GetAllMaterialPropertiesList() As List(Of ObjectAttribute)
-            Return Properties(GetType(Material), "MaterialCategory", "MaterialClass", "Shininess", "Smoothness", "Transparency")
+            Return Properties(GetType(Material), "MaterialClass", "Transparency")
         End Function
 
         Public Shared Function GetAllSheetPropertiesList() As List(Of ObjectAttribute)
@@ -26,13 +24,13 @@ Namespace Wellalor.RevitAddin.Tables.Data
         End Function
 
         Public Shared Function GetAllFamilyPropertiesList() As List(Of ObjectAttribute)
-            Dim result As List(Of ObjectAttribute) = Properties(GetType(Family), "FamilyCategory", "ShowSpatialElementCalculationPoint")
+            Dim result As List(Of ObjectAttribute) = Properties(GetType(Family), "FamilyCategory")
             result.Add(SpecialParameter.Create(SpecialParameterType.CountOfInstance))
             Return result
         End Function
 
         Public Shared Function GetAllGraphicsStylePropertiesList() As List(Of ObjectAttribute)
-            Return Properties(GetType(GraphicsStyle), "GraphicsStyleCategory", "GraphicsStyleType")
+            Return Properties(GetType(GraphicsStyle), "GraphicsStyleCategory")
         End Function
     End Class
 End Namespace

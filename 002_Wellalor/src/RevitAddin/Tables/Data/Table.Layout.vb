@@ -103,6 +103,9 @@ Namespace Wellalor.RevitAddin.Tables.Data
         ''' itemized gets one entry per distinct combination of the grouped columns' values.
         ''' </summary>
         Private Function GetRowObjects(objects As List(Of Object)) As List(Of List(Of Object))
+            For Each s As SortGroupColumn In SortGroupColumns.Where(Function(g) g.Column Is Nothing)
+                s.Column = Columns.FirstOrDefault(Function(c) c.ID = s.ColumnID)
+            Next
             Dim sortColumns As List(Of SortGroupColumn) = SortGroupColumns.Where(Function(s) s.Column IsNot Nothing).ToList()
             Dim rows As List(Of RowData) = objects.Select(
                 Function(o, i) New RowData(i, sortColumns.Select(Function(s) Utils.Helpers.GetDisplayValue(s.Column.BoundAttribute.GetValue(o), s.Column)).ToList())).ToList()
@@ -121,7 +124,10 @@ Namespace Wellalor.RevitAddin.Tables.Data
                     grouped.Add(New List(Of Object) From {objects(row.Index)})
                 End If
             Next
-            Return grouped
+            ' The groups are ordered by their combined values, so a count or sum column orders them by their totals.
+            Dim totals As List(Of RowData) = grouped.Select(Function(g, i) New RowData(i, sortColumns.Select(Function(s) Calculate(s.Column.CalculationType, g.Select(Function(o) Utils.Helpers.GetDisplayValue(s.Column.BoundAttribute.GetValue(o), s.Column)).ToList())).ToList())).ToList()
+            totals.Sort(Function(x, y) comparer.Compare(x, y))
+            Return totals.Select(Function(r) grouped(r.Index)).ToList()
         End Function
 
         Private Shared Function GroupKey(obj As Object, sortColumns As List(Of SortGroupColumn)) As String

@@ -199,6 +199,30 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
       End Try
     End Sub
 
+    Private Sub bbiSLDetailGroupInstances_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiSLDetailGroupInstances.ItemClick
+      Try
+        SpecialListFactory.CreateSLDetailGroupInstances(sscMain)
+      Catch ex As Exception
+        Utils.Helpers.HandleException(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiAllTypeElements_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiAllTypeElements.ItemClick, bbiAllTypesElementsOfActiveView.ItemClick
+      Try
+        SpecialListFactory.CreateSpecialListAllTypeElements(sscMain, m_Doc, e.Item Is bbiAllTypesElementsOfActiveView)
+      Catch ex As Exception
+        Utils.Helpers.HandleException(ex)
+      End Try
+    End Sub
+
+    Private Sub bbiCreateRooms_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiCreateRooms.ItemClick
+      Try
+        CreationFactory.CreateRooms(sscMain.ActiveWorksheet)
+      Catch ex As Exception
+        Utils.Helpers.HandleException(ex)
+      End Try
+    End Sub
+
     Private Sub bbiSLDetailGroupTypes_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiSLDetailGroupTypes.ItemClick
       Try
         SpecialListFactory.CreateSLDetailGroupTypes(sscMain)

@@ -473,6 +473,26 @@ Partial Public Class MainForm
         End Try
     End Sub
 
+    ''' <summary> The four view reports share this handler; the clicked item picks the report. </summary>
+    Private Sub ViewReport_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiBenchmarksPlacedRooms.ItemClick, bbiBenchmarksViewsOnSheets.ItemClick, bbiViewFamilyTypes.ItemClick, bbiElementsOnWorksetsReport.ItemClick
+        Try
+            Dim sheet As DevExpress.Spreadsheet.Worksheet = Me.sscMain.ActiveWorksheet
+            If e.Item Is bbiBenchmarksPlacedRooms Then
+                ReportFactory.CreatePlacedRoomsReport(sheet, Me.m_Doc)
+            ElseIf e.Item Is bbiBenchmarksViewsOnSheets Then
+                ReportFactory.CreateReportViewsOnSheets(sheet, Me.m_Doc)
+            ElseIf e.Item Is bbiViewFamilyTypes Then
+                ReportFactory.CreateViewFamilyReport(sheet, Me.m_Doc)
+            Else
+                ReportFactory.ElementsOfWorksetsReport(sheet, Me.m_Doc)
+            End If
+
+        Catch ex As Exception
+            Utils.Helpers.HandleException(ex)
+            HideWorksheet()
+        End Try
+    End Sub
+
     Private Sub LoadedFamily_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Try
             RevitTypeCommandCore.ShowLoadedFamiliesDialog(Me.sscMain.ActiveWorksheet, Me.m_Doc)

@@ -64,10 +64,10 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 For Each cell As Cell In ws.Selection
                     If ws.Rows(cell.RowIndex).Visible Then
                         Dim str As String = cell.Value.ToString
-                        ' Only text starting with "R:" is parsed. It is split on '-' and must give
-                        ' exactly three parts, so "R:10-20-30" becomes red 10, green 20, blue 30.
+                        ' Only text starting with "R:" is parsed. The code written by ColorToCode,
+                        ' "R:10 G:20 B:30", and "R:10-20-30" both give red 10, green 20, blue 30.
                         If str.StartsWith("R:") Then
-                            arr = str.Replace("R:", "").Split(New Char() {"-"c})
+                            arr = str.Replace("R:", "").Replace(" G:", "-").Replace(" B:", "-").Split(New Char() {"-"c})
                             If arr.Length <> 3 Then
                                 Continue For
                             End If
@@ -205,6 +205,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                             Return
                         End If
                         sscMain.LoadDocument(ofd.FileName, DocumentFormat.Xlsx)
+                        WorkbookData.WorkbookDataStore.LoadFromCustomXml(sscMain.Document, m_uiDoc)
 
                         ' The file is added to the recent list only after LoadDocument succeeds. A
                         ' failed load throws past this line.
@@ -223,6 +224,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                     Return
                 End If
                 sscMain.LoadDocument(CStr(sender), DocumentFormat.Xlsx)
+                WorkbookData.WorkbookDataStore.LoadFromCustomXml(sscMain.Document, m_uiDoc)
                 setStatusString()
             Catch ex As Exception
                 Utils.Helpers.HandleException(ex)

@@ -9,6 +9,9 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             InitializeComponent()
             m_uiDoc = uiDoc
             m_Doc = If(uiDoc Is Nothing, Nothing, uiDoc.Document)
+            m_shortcutManager = New ShortCutFramework.ShortcutManager()
+            InitSkins()
+            ConfigureCustomCommandFactory()
         End Sub
 
         Protected Overrides Sub Dispose(disposing As Boolean)
@@ -1073,17 +1076,39 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             AddHandler Me.bbiCreateSheets.ItemClick, AddressOf bbiCreateSheets_ItemClick
             AddHandler Me.bbiCreateViews.ItemClick, AddressOf bbiCreateViews_ItemClick
             AddHandler Me.bbiModelElements.ItemClick, AddressOf bbiModelElements_ItemClick
-            AddHandler Me.bbiAllInstanceElementsOfActiveView.ItemClick, AddressOf bbiAllInstanceElementsOfActiveView_ItemClick
             AddHandler Me.bbiSLViews.ItemClick, AddressOf bbiSLViews_ItemClick
             AddHandler Me.bbiSLViewTemplates.ItemClick, AddressOf bbiSLViewTemplates_ItemClick
             AddHandler Me.bbiSLFillPatterns.ItemClick, AddressOf bbiSLFillPatterns_ItemClick
             AddHandler Me.bbiSLIndependentTags.ItemClick, AddressOf bbiSLIndependentTags_ItemClick
             AddHandler Me.bbiSLModelGroupTypes.ItemClick, AddressOf bbiSLModelGroupTypes_ItemClick
+            AddHandler Me.bbiModelElementsAll.ItemClick, AddressOf bbiModelElements_ItemClick
+            AddHandler Me.bbiModelElementsView.ItemClick, AddressOf bbiModelElementsOfAllModels_ItemClick
+            AddHandler Me.bbiSLSheets.ItemClick, AddressOf SpecialListWorksheets_ItemClick
+            AddHandler Me.bbiSLSharedParameters.ItemClick, AddressOf paramSpecialList_ItemClick
+            AddHandler Me.bbiSLFamilies.ItemClick, AddressOf familySpecialList_ItemClick
+            AddHandler Me.bbiSLDimensionsTypes.ItemClick, AddressOf dimensionTypeSpecialList_ItemClick
+            AddHandler Me.bbiSLTextnotesTypes.ItemClick, AddressOf bbiSLTextNoteTypes_ItemClick
+            AddHandler Me.bbiSLObjectStyles.ItemClick, AddressOf bbiSLCADLayers_ItemClick
+            AddHandler Me.bbiSLWorksets.ItemClick, AddressOf Worksets_ItemClick
+            AddHandler Me.bbiModelBasedReport.ItemClick, AddressOf TypeReport_ItemClick
+            AddHandler Me.bbiTypeReports.ItemClick, AddressOf TypeReportwithID_ItemClick
             AddHandler Me.bbiNewStyle.ItemClick, AddressOf bbiNewStyle_ItemClick
             AddHandler Me.bbiCopyToColumn.ItemClick, AddressOf bbiCopyToColumn_ItemClick
             AddHandler Me.bbiColorToCode.ItemClick, AddressOf bbiColorToCode_ItemClick
             AddHandler Me.bbiRefresh.ItemClick, AddressOf bbiRefresh_ItemClick
             AddHandler Me.ribbonControl.HyperlinkClick, AddressOf ribbonControl_HyperlinkClick
+            AddHandler Me.bbiRevitColorDialog.ItemClick, AddressOf bbiPasteColors_Click
+            AddHandler Me.bbiUpdateTableStyles.ItemClick, AddressOf bbiRefresh_ItemClick
+            AddHandler Me.bbiColumnProperties.ItemClick, AddressOf bbiColumnInfo_ItemClick
+            Me.FlyoutPanel1.OwnerControl = Me.sscMain
+            Me.FlyoutPanel1.Controls.Add(Me.FlyoutPanelControl1)
+            Me.FlyoutPanelControl1.Controls.Add(Me.LabelControl2)
+            AddHandler Me.LabelControl2.Click, AddressOf CopyColumnAttribute
+            AddHandler Me.sbSettings.Click, AddressOf bbiSettings_ItemClick
+            AddHandler Me.rgbiSkins.ItemClick, AddressOf skinMenu_Gallery_ItemClick
+            AddHandler Me.iHelp.ItemClick, AddressOf OpenHelp
+            AddHandler Me.bbiHelp.ItemClick, AddressOf OpenHelp
+            AddHandler Me.bbiTesting_GetSelectedObjects.ItemClick, AddressOf ShowSelectedObjects
             Me.ResumeLayout(False)
             Me.PerformLayout()
         End Sub

@@ -305,7 +305,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         ''' Nothing until assigned. If it is built after the controls it serves, shortcuts pressed
         ''' in between have no manager to go to.
         ''' </summary>
-        Private m_shortcutManager As ShortCutFramework.ShortcutManager
+        Private m_shortcutManager As New ShortCutFramework.ShortcutManager
 #End Region
     End Class
 End Namespace

@@ -1,0 +1,240 @@
+Imports System.Configuration
+Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Autodesk.Revit.DB
+Imports Autodesk.Revit.UI
+Imports DevExpress.Spreadsheet
+Imports DevExpress.XtraEditors
+Imports Wellalor.RevitAddin.Tables
+Imports Wellalor.RevitAddin.Tables.Dialogs
+Imports Form = System.Windows.Forms.Form
+Imports Color = System.Drawing.Color
+
+''' <summary> MainForm opened on the sample model as MainCommand opens it once the licence is accepted, and driven as a user drives it. </summary>
+Friend Module MainFormDriver
+
+    Private Const Any As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public
+
+    ''' <summary> My.Settings of the add-in. </summary>
+    Public ReadOnly Property Settings As ApplicationSettingsBase
+        Get
+            Return CType(GetType(MainForm).Assembly.GetType("My.MySettings").GetProperty("Default", Any).GetValue(Nothing), ApplicationSettingsBase)
+        End Get
+    End Property
+
+    ''' <summary> What MainCommand does before the licence check, then the form it opens after it. </summary>
+    Public Function OpenMainForm() As MainForm
+        Dim revit As New Autodesk.Revit.ApplicationServices.Application()
+        revit.OpenDocumentFile(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sample.model.xml"))
+        Dim uiDoc As UIDocument = New UIApplication(revit).ActiveUIDocument
+        Utils.MyRegistry.Initialize(uiDoc)
+        If Settings("GlobalSettings") Is Nothing Then Settings("GlobalSettings") = New Wellalor.RevitAddin.Tables.Configuration.GlobalSettings()
+        Dim form As New MainForm(uiDoc)
+        form.Show()
+        System.Windows.Forms.Application.DoEvents()
+        Return form
+    End Function
+
+    Public Function Member(Of T)(o As Object, name As String) As T
+        Dim type As Type = o.GetType()
+        Do
+            Dim p As PropertyInfo = type.GetProperty(name, Any Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return CType(p.GetValue(o), T)
+            Dim f As FieldInfo = type.GetField(name, Any Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return CType(f.GetValue(o), T)
+            type = type.BaseType
+        Loop
+    End Function
+
+    Public Function Sheet(form As MainForm) As Worksheet
+        Return Member(Of DevExpress.XtraSpreadsheet.SpreadsheetControl)(form, "sscMain").ActiveWorksheet
+    End Function
+
+    ''' <summary> Clicks the ribbon item held in the form's designer field. </summary>
+    Public Sub Click(form As MainForm, item As String)
+        Member(Of DevExpress.XtraBars.BarItem)(form, item).PerformClick()
+    End Sub
+
+    ''' <summary> While it lives, each form of type T that opens is handed to answer (which closes it) and noted. </summary>
+    Public Function Answer(Of T As Form)(act As Action(Of T), Optional shown As List(Of String) = Nothing) As IDisposable
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   For Each open As T In System.Windows.Forms.Application.OpenForms.OfType(Of T)().ToList()
+                                       timer.Stop()
+                                       shown?.Add(Text(open))
+                                       act(open)
+                                       timer.Start()
+                                   Next
+                               End Sub
+        timer.Start()
+        Return timer
+    End Function
+
+    ''' <summary> The texts a form shows: a message box's message, else its caption and its controls' texts. </summary>
+    Public Function Text(form As Form) As String
+        Dim message As FieldInfo = form.GetType().GetField("msgbox_text", Any)
+        If message IsNot Nothing Then Return CStr(message.GetValue(form))
+        Dim texts As New List(Of String) From {form.Text}
+        Dim collect As Action(Of Control) = Sub(c)
+                                                texts.Add(c.Text)
+                                                For Each child As Control In c.Controls : collect(child) : Next
+                                            End Sub
+        For Each child As Control In form.Controls : collect(child) : Next
+        Return String.Join("|", texts)
+    End Function
+
+    ''' <summary> Presses the button of the form whose text is given (a message box's Yes, No, Cancel...). </summary>
+    Public Sub Press(form As Form, caption As String)
+        Dim find As Func(Of Control, Button) = Function(c)
+                                                   If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = caption Then Return CType(c, Button)
+                                                   Return c.Controls.Cast(Of Control)().Select(find).FirstOrDefault(Function(b) b IsNot Nothing)
+                                               End Function
+        find(form).PerformClick()
+    End Sub
+
+    ''' <summary> The sheet ⇄ table binding of the add-in (WorkbookData.WorkbookDataStore). </summary>
+    Public Function Store(method As String, ParamArray args As Object()) As Object
+        Return GetType(MainForm).Assembly.GetType("WorkbookData.WorkbookDataStore").GetMethod(method, Any).Invoke(Nothing, args)
+    End Function
+
+    ''' <summary> A table of the model's levels (name, elevation, id) at the active sheet's A1. </summary>
+    Public Function PutLevelsTable(form As MainForm) As Data.Table
+        Dim levels As New List(Of Data.ObjectAttribute) From {
+            Data.InternParameter.Create(BuiltInParameter.LEVEL_NAME, ParameterType.Text, Data.AttributeSource.Element, False),
+            Data.InternParameter.Create(BuiltInParameter.LEVEL_ELEV, ParameterType.Length, Data.AttributeSource.Element, False)}
+        Dim table As Data.Table = CType(Activator.CreateInstance(GetType(Data.Table), Any, Nothing, {levels, Data.ElementCollection.Create(BuiltInCategory.OST_Levels, False), False}, Nothing), Data.Table)
+        Sheet(form).Selection = Sheet(form)("A1")
+        Store("AddTable", Sheet(form), table)
+        Return table
+    End Function
+
+End Module
+
+''' <summary> Sheet tools of MainForm (issue 11, job 1). </summary>
+Public Class SheetToolsTests
+
+    <Fact>
+    Public Sub NumberingWritesTheNumbersOfTheSelectedRows()
+        Using form As MainForm = OpenMainForm()
+            Dim ws As Worksheet = Sheet(form)
+            ws.Selection = ws("B2:B4")
+            Using Answer(Of DialogNumbering)(Sub(d)
+                                                 Member(Of SpinEdit)(d, "SpinEdit_StartValue").Value = 5
+                                                 Member(Of SpinEdit)(d, "SpinEdit_Step").Value = 2
+                                                 Member(Of SpinEdit)(d, "SpinEdit_Format").Value = 3
+                                                 Member(Of Control)(d, "ComboBoxEdit_Prefix").Text = "P-"
+                                                 Member(Of SimpleButton)(d, "sbOK").PerformClick()
+                                             End Sub)
+                Click(form, "bbiNumberingDialog")
+            End Using
+            Assert.Equal({"P-005", "P-007", "P-009"}, {ws("B2").Value.ToString(), ws("B3").Value.ToString(), ws("B4").Value.ToString()})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NumberingCountsInLettersPastZ()
+        Using dialog As New DialogNumbering(New List(Of Integer) From {7, 3, 5})
+            dialog.Show()
+            Member(Of LookUpEdit)(dialog, "LookUpEdit_Token").EditValue = "[LEVEL]"
+            Member(Of SpinEdit)(dialog, "SpinEdit_StartValue").Value = 25
+            dialog.Close()
+            Assert.Equal({"Y", "Z", "AA"}, {3, 5, 7}.Select(Function(row) dialog.DictRows(row).FormattedString))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CopyToColumnCopiesValueAndFormatOfTheSelectedRows()
+        Using form As MainForm = OpenMainForm()
+            Dim table As Data.Table = PutLevelsTable(form)
+            Dim ws As Worksheet = Sheet(form)
+            ws("A2").Font.Bold = True
+            ws.Selection = ws("A2:A3")
+            Using Answer(Of CopyToColumnDialog)(Sub(d)
+                                                    Member(Of LookUpEdit)(d, "LookUpEdit_Columns").EditValue = 1
+                                                    Member(Of CheckEdit)(d, "CheckEditCopyStyleFormat").Checked = True
+                                                    d.DialogResult = DialogResult.OK
+                                                End Sub)
+                Click(form, "bbiCopyToColumn")
+            End Using
+            Assert.Equal({ws("A2").Value, ws("A3").Value}, {ws("B2").Value, ws("B3").Value})
+            Assert.False(ws("B2").Value.IsEmpty)
+            Assert.True(ws("B2").Font.Bold)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewStyleTakesTheChosenPartsOfTheSelectedCell()
+        Using form As MainForm = OpenMainForm()
+            Dim ws As Worksheet = Sheet(form)
+            ws("C3").Font.Bold = True
+            ws("C3").FillColor = Color.Gold
+            ws.Selection = ws("C3")
+            Using Answer(Of NewStyleDialog)(Sub(d)
+                                                Member(Of Control)(d, "teStyleName").Text = "Marked"
+                                                For Each part As String In {"ceFont", "ceFill"}
+                                                    Member(Of CheckEdit)(d, part).Checked = True
+                                                Next
+                                                Member(Of SimpleButton)(d, "sbOK").PerformClick()
+                                            End Sub)
+                Click(form, "bbiNewStyle")
+            End Using
+            Dim style As Style = ws.Workbook.Styles("Marked")
+            Assert.True(style.Font.Bold)
+            Assert.Equal(Color.Gold.ToArgb(), style.Fill.BackgroundColor.ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FillColourBecomesCodeAndCodeBecomesFillColour()
+        Using form As MainForm = OpenMainForm()
+            Dim ws As Worksheet = Sheet(form)
+            ws("A1").FillColor = Color.FromArgb(10, 20, 30)
+            ws("A2").SetValue("R:200-100-0")
+            ws.Selection = ws("A1:A2")
+            Click(form, "bbiColorToCode")
+            Assert.Equal("R:10 G:20 B:30", ws("A1").Value.ToString())
+            ws("A1").FillColor = Color.Empty
+            Click(form, "bbiCodeToColor")
+            Assert.Equal(Color.FromArgb(10, 20, 30).ToArgb(), ws("A1").FillColor.ToArgb())
+            Assert.Equal(Color.FromArgb(200, 100, 0).ToArgb(), ws("A2").FillColor.ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ABadColourCodeShowsTheErrorAndStopsThere()
+        Using form As MainForm = OpenMainForm()
+            Dim ws As Worksheet = Sheet(form)
+            ws("A1").SetValue("R:300 G:0 B:0")
+            ws("A2").SetValue("R:1 G:2 B:3")
+            ws.Selection = ws("A1:A2")
+            Dim shown As New List(Of String)
+            Using Answer(Of ErrorDialog)(Sub(d) d.Close(), shown)
+                Click(form, "bbiCodeToColor")
+            End Using
+            Assert.Single(shown)
+            Assert.True(ws("A1").FillColor.IsEmpty)
+            Assert.True(ws("A2").FillColor.IsEmpty)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RevitColourFillsTheRowsOfTheSelectedElements()
+        Using form As MainForm = OpenMainForm()
+            PutLevelsTable(form)
+            Dim ws As Worksheet = Sheet(form)
+            ws.Selection = ws("A2:B2")
+            Using Answer(Of Form)(Sub(d)
+                                      Dim dialog As ColorDialog = Member(Of ColorDialog)(d, "color_dialog")
+                                      dialog.Color = Color.FromArgb(0, 128, 255)
+                                      Press(d, "OK")
+                                  End Sub)
+                Click(form, "bbiRevitColorDialog")
+            End Using
+            Assert.Equal(Color.FromArgb(0, 128, 255).ToArgb(), ws("A2").FillColor.ToArgb())
+            Assert.True(ws("A3").FillColor.IsEmpty)
+        End Using
+    End Sub
+
+End Class
