@@ -57,6 +57,8 @@ namespace Autodesk.Revit.DB
         public bool IsValidObject => !deleted;
         public void Dispose() { }
         public bool Pinned { get; set; }
+        /// <summary>The categories a parameter element is bound to (read by the add-in as a feature column); null for other elements.</summary>
+        public string ParameterBinding => this is ParameterElement p && p.bound ? string.Join("; ", p.cats.Select(c => doc.Settings.Categories.get_Item(c)?.Name ?? c.ToString())) : null;
         public bool ViewSpecific => ownerViewId >= 0;
         public ElementId OwnerViewId => new ElementId(ownerViewId);
         public ElementId LevelId => new ElementId(levelId);

@@ -33,8 +33,10 @@ Public Class TablesOnSheetTests
         revit.OpenDocumentFile(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sample.model.xml"))
         Dim uiDoc As UIDocument = New UIApplication(revit).ActiveUIDocument
         Wellalor.RevitAddin.Tables.Utils.MyRegistry.Initialize(uiDoc)
+        Dim settings As Object = GetType(MainForm).Assembly.GetType("My.MySettings").GetProperty("Default").GetValue(Nothing)
+        If Member(settings, "GlobalSettings") Is Nothing Then settings.GetType().GetProperty("GlobalSettings").SetValue(settings, New Wellalor.RevitAddin.Tables.Configuration.GlobalSettings())
         Dim form As New MainForm(uiDoc)
-        form.Show()
+        WithDialogs(form, AddressOf form.Show)
         Return form
     End Function
 
@@ -47,6 +49,12 @@ Public Class TablesOnSheetTests
         Return CType(Member(form, "sscMain"), DevExpress.XtraSpreadsheet.SpreadsheetControl).ActiveWorksheet
     End Function
 
+    ''' <summary> The used cells of the sheet as text, a line a row, cells split by "|". </summary>
+    Private Shared Function Cells(s As Worksheet) As String
+        Dim used As Range = s.GetUsedRange()
+        Return String.Join(vbLf, Enumerable.Range(used.TopRowIndex, used.RowCount).Select(Function(r) String.Join("|", Enumerable.Range(used.LeftColumnIndex, used.ColumnCount).Select(Function(c) s(r, c).Value.ToString()))))
+    End Function
+
     Private Shared Function Texts(c As Control) As String
         Return c.Text & " " & String.Join(" ", c.Controls.Cast(Of Control)().Select(AddressOf Texts))
     End Function
@@ -56,12 +64,21 @@ Public Class TablesOnSheetTests
     ''' open is noted and cancelled. Returns the notes.
     ''' </summary>
     Private Shared Function Click(form As MainForm, item As String, Optional answer As Action(Of Form) = Nothing) As List(Of String)
+        Return WithDialogs(form, Sub() CType(Member(form, item), DevExpress.XtraBars.BarItem).PerformClick(), answer)
+    End Function
+
+    Private Shared Function WithDialogs(form As Form, work As Action, Optional answer As Action(Of Form) = Nothing) As List(Of String)
         Dim shown As New List(Of String)
         Using closer As New Timer With {.Interval = 200}
             AddHandler closer.Tick, Sub()
                                         For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot form AndAlso x.Visible).ToList()
-                                            If answer IsNot Nothing Then answer(f)
-                                            If f.Visible AndAlso Not f.IsDisposed Then
+                                            File.AppendAllText("/tmp/t9.log", "open: " & Texts(f) & vbLf)
+                                            Try
+                                                If answer IsNot Nothing Then answer(f)
+                                            Catch ex As Exception
+                                                File.AppendAllText("/tmp/t9.log", ex.ToString() & vbLf)
+                                            End Try
+                                            If f.DialogResult = DialogResult.None Then
                                                 Dim message As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                                                 shown.Add(f.GetType().Name & ": " & If(message Is Nothing, Texts(f), CStr(message.GetValue(f))))
                                                 f.DialogResult = DialogResult.Cancel
@@ -69,8 +86,9 @@ Public Class TablesOnSheetTests
                                         Next
                                     End Sub
             closer.Start()
-            CType(Member(form, item), DevExpress.XtraBars.BarItem).PerformClick()
+            work()
         End Using
+        File.AppendAllText("/tmp/t9.log", String.Join(vbLf, shown) & vbLf)
         Return shown
     End Function
 
@@ -85,21 +103,237 @@ Public Class TablesOnSheetTests
                    ElseIf TypeOf f Is TableEditDialog Then
                        Dim available As IEnumerable(Of ObjectAttribute) = CType(Member(f, "listAvailableAttributes"), IEnumerable(Of ObjectAttribute))
                        For Each name As String In attributes
-                           Invoke(f, "AddSelectedField", available.First(Function(a) a.ToString() = name))
+                           Invoke(f, "AddSelectedField", available.First(Function(a) a.Name = name AndAlso a.Source = AttributeSource.Element))
                        Next
+                       File.AppendAllText("/tmp/t9.log", "selected " & String.Join(",", CType(Member(f, "listSortGroupAttributes"), IEnumerable(Of ObjectAttribute))) & vbLf)
                        f.DialogResult = DialogResult.OK
                    End If
                End Sub
     End Function
 
+    ''' <summary> Job 1 as the user does it: a table of the walls' Mark and height at A1. </summary>
+    Private Shared Function NewWallTable(form As MainForm) As List(Of String)
+        Return Click(form, "bbiNewInstanceSchedule", NewTableAnswer({"Walls"}, {"Mark", "Wall User Height"}))
+    End Function
+
+    Private Shared Function Document(form As MainForm) As Document
+        Return CType(Member(form, "m_Doc"), Document)
+    End Function
+
+    Private Shared Function Mark(doc As Document, id As Integer) As String
+        Return doc.GetElement(New ElementId(id)).get_Parameter(BuiltInParameter.ALL_MODEL_MARK).AsString()
+    End Function
+
     <Fact>
     Public Sub NewInstanceTableFromCategoriesPutsOneRowPerElementOnTheSheet()
         Using form As MainForm = OpenMainForm()
-            Dim notes As List(Of String) = Click(form, "bbiNewInstanceSchedule", NewTableAnswer({"Walls"}, {"Mark"}))
+            Assert.Empty(NewWallTable(form))
 
-            Assert.Empty(notes)
+            ' one row per wall, one column per chosen attribute, and the hidden key column with each wall's unique id
+            Dim doc As Document = Document(form)
+            Assert.Equal("Mark|Wall User Height|UniqueId" & String.Concat(Enumerable.Range(22, 5).Select(Function(id) vbLf & Mark(doc, id) & "|3.05|" & doc.GetElement(New ElementId(id)).UniqueId)), Cells(Sheet(form)))
+            Assert.False(Sheet(form).Columns(2).Visible)
+            Assert.IsType(Of Table)(Store("GetTable", Sheet(form)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RefreshShowsValuesChangedInTheModel()
+        Using form As MainForm = OpenMainForm()
+            NewWallTable(form)
+            Using t As New Transaction(Document(form), "edit")
+                t.Start()
+                Document(form).GetElement(New ElementId(23)).get_Parameter(BuiltInParameter.ALL_MODEL_MARK).Set("changed")
+                t.Commit()
+            End Using
+
+            Assert.Empty(Click(form, "bbiRefreshCurrentSheet"))
+
+            Assert.Equal("changed", Sheet(form)(2, 0).Value.ToString())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WriteBackPutsEditedCellsIntoTheElementsAndTheSavedModel()
+        Using form As MainForm = OpenMainForm()
+            NewWallTable(form)
+            Sheet(form)(1, 0).SetValue("edited")
+            Sheet(form)(2, 1).SetValue(6.1)
+
+            Assert.Empty(Click(form, "bbiApplyChangesInCurrentSheet"))
+
+            Dim doc As Document = Document(form)
+            Assert.Equal("edited", Mark(doc, 22))
+            Assert.Equal(6.1 / 0.3048, doc.GetElement(New ElementId(23)).get_Parameter(BuiltInParameter.WALL_USER_HEIGHT_PARAM).AsDouble(), 6)
+            Dim saved As String = Path.GetTempFileName()
+            doc.SaveAs(saved)
+            Assert.Equal("edited", Mark(New Autodesk.Revit.ApplicationServices.Application().OpenDocumentFile(saved), 22))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditTableRewritesTheSheetWithTheChosenFields()
+        Using form As MainForm = OpenMainForm()
+            NewWallTable(form)
+            Sheet(form).Selection = Sheet(form)(2, 0)
+
+            Assert.Empty(Click(form, "bbiEditSchedule", NewTableAnswer({}, {"Elem Level"})))
+
+            Assert.Equal("Mark|Wall User Height|Elem Level|W1|3.05|Level 1", Cells(Sheet(form)).Split(CChar(vbLf)).Take(2).Select(Function(l) String.Join("|", l.Split("|"c).Take(3))).Aggregate(Function(a, b) a & "|" & b))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SingleFieldShowsTheProjectInformationValueInItsCell()
+        Using form As MainForm = OpenMainForm()
+            Dim doc As Document = Document(form)
+            ' The handler's attribute list also holds document properties whose names the code keeps hidden, so the field is made as the handler makes it.
+            Dim number As ObjectAttribute = ElementCollection.GetAvailableAttributes(doc.ProjectInformation, AttributeSource.ProjectInfo, False).First(Function(a) a.Name = "Number")
+            Sheet(form).Selection = Sheet(form)(1, 4)
+
+            Store("AddSingleField", Sheet(form), New SingleField(doc, number))
+
+            Assert.Equal("2026-001", Sheet(form)(1, 4).Value.ToString())
+            Assert.IsType(Of SingleField)(Store("FindConnectedObject", Sheet(form).Workbook, Sheet(form)(1, 4)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeleteTakesTheTableOffTheSheetAfterTheQuestion()
+        Using form As MainForm = OpenMainForm()
+            NewWallTable(form)
+            Sheet(form).Selection = Sheet(form)(3, 1)
+
+            Assert.Empty(Click(form, "bbiDeleteSchedule", Sub(f) f.DialogResult = DialogResult.Yes))
+
+            Assert.Null(Store("GetTable", Sheet(form)))
+            Assert.True(Sheet(form)(1, 0).Value.IsEmpty)
+        End Using
+    End Sub
+
+    Private Shared Function WallAttribute(doc As Document, name As String) As ObjectAttribute
+        Return ElementCollection.GetAvailableAttributes(doc.GetElement(New ElementId(22)), AttributeSource.Element, False).FirstOrDefault(Function(a) a.Name = name)
+    End Function
+
+    <Fact>
+    Public Sub ObjectAttributesReadAndWriteEachStorageTypeInDisplayUnits()
+        Using form As MainForm = OpenMainForm()
+            Dim doc As Document = Document(form)
+            Dim wall As Element = doc.GetElement(New ElementId(22))
+            Dim level As Element = doc.GetElement(New ElementId(12))
+            Dim storey As ObjectAttribute = ElementCollection.GetAvailableAttributes(level, AttributeSource.Element, False).First(Function(a) a.Name = "Level Is Building Story")
+
+            ' string, length in the model's metres (10 ft), element id as the element's name, yes/no as Boolean
+            Assert.Equal("W1", WallAttribute(doc, "Mark").GetValue(wall))
+            Assert.Equal(3.05, CDbl(WallAttribute(doc, "Wall User Height").GetValue(wall)), 6)
+            Assert.Equal("Existing", WallAttribute(doc, "Phase Created").GetValue(wall))
+            Assert.Equal(True, storey.GetValue(level))
+            Using t As New Transaction(doc, "set")
+                t.Start()
+                Assert.True(WallAttribute(doc, "Mark").SetValue(wall, "M"))
+                Assert.True(WallAttribute(doc, "Wall User Height").SetValue(wall, 6.1))
+                Assert.True(WallAttribute(doc, "Phase Created").SetValue(wall, "New Construction"))
+                Assert.True(storey.SetValue(level, False))
+                t.Commit()
+            End Using
+
+            Assert.Equal("M", Mark(doc, 22))
+            Assert.Equal(6.1 / 0.3048, wall.get_Parameter(BuiltInParameter.WALL_USER_HEIGHT_PARAM).AsDouble(), 6)
+            Assert.Equal(3, wall.CreatedPhaseId.IntegerValue)
+            Assert.Equal(0, level.get_Parameter(BuiltInParameter.LEVEL_IS_BUILDING_STORY).AsInteger())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ElementFilterDataAndAttributeFiltersChooseTheRows()
+        Using form As MainForm = OpenMainForm()
+            Dim doc As Document = Document(form)
+            Dim walls As ElementCollection = ElementCollection.Create(New List(Of BuiltInCategory) From {BuiltInCategory.OST_Walls}, False)
+            Assert.Equal(5, walls.GetData().Count)
+            Assert.Equal(2, ElementCollection.Create(New List(Of BuiltInCategory) From {BuiltInCategory.OST_Walls}, True).GetData().Count)
+
+            walls.AttributeFilters.Add(AttributeFilter.Create(WallAttribute(doc, "Mark"), AttributeFilterType.Equal, "W2"))
+            Assert.Equal(23, Assert.IsAssignableFrom(Of Element)(Assert.Single(walls.GetData())).Id.IntegerValue)
+            walls.AttributeFilters(0).Inverted = True
+            Assert.Equal(4, walls.GetData().Count)
+            walls.AttributeFilters(0) = AttributeFilter.Create(WallAttribute(doc, "Wall User Height"), AttributeFilterType.Less, 3.0)
+            Assert.Empty(walls.GetData())
+
+            ' the value must have the attribute's type
+            Assert.ThrowsAny(Of Exception)(Function() AttributeFilter.Create(WallAttribute(doc, "Wall User Height"), AttributeFilterType.Less, 3))
+        End Using
+    End Sub
+
+    Private Shared Function FirstTwoColumns(s As Worksheet) As String
+        Return String.Join(" ", Cells(s).Split(CChar(vbLf)).Skip(1).Select(Function(l) String.Join("|", l.Split("|"c).Take(2))))
+    End Function
+
+    <Fact>
+    Public Sub SortingAndGroupingOrderAndCombineTheRows()
+        Using form As MainForm = OpenMainForm()
+            Dim doc As Document = Document(form)
+            Click(form, "bbiNewInstanceSchedule", NewTableAnswer({"Walls"}, {"Elem Level", "Mark"}))
             Dim table As Table = CType(Store("GetTable", Sheet(form)), Table)
-            Assert.NotNull(table)
+            table.SortGroupColumns.Add(New SortGroupColumn(table.Columns(1)) With {.IsGrouped = False})
+            table.LoadData()
+            Assert.Equal("Level 2|W5 Level 1|W4 Level 1|W3 Level 1|W2 Level 1|W1", FirstTwoColumns(Sheet(form)))
+            table.SortGroupColumns.Clear()
+            table.SortGroupColumns.Add(New SortGroupColumn(table.Columns(0)) With {.SortOrder = SortingOrder.Ascending})
+            table.IsItemized = False
+            table.Columns(1).CalculationType = CalculationType.Count
+            table.LoadData()
+            ' a row per level, the Mark column counting the walls of the level
+            Assert.Equal("Level 1|4 Level 2|1", FirstTwoColumns(Sheet(form)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WriteBackSkipsReadOnlyAttributesAndWritesAFormulasValue()
+        Using form As MainForm = OpenMainForm()
+            Dim doc As Document = Document(form)
+            Click(form, "bbiNewInstanceSchedule", NewTableAnswer({"Walls"}, {"Mark", "Elem Level"}))
+            Dim s As Worksheet = Sheet(form)
+            s(0, 6).SetValue("F1")
+            s(1, 0).Formula = "=G1"
+            s(1, 1).SetValue("Level 2")
+
+            Assert.Empty(Click(form, "bbiApplyChangesInCurrentSheet"))
+
+            Assert.Equal("F1", Mark(doc, 22))
+            Assert.Equal(11, doc.GetElement(New ElementId(22)).LevelId.IntegerValue)
+
+            ' a refresh keeps the user's formula when the settings say so, and shows the model's value elsewhere
+            Dim settings As Object = GetType(MainForm).Assembly.GetType("My.MySettings").GetProperty("Default").GetValue(Nothing)
+            Dim globals As Wellalor.RevitAddin.Tables.Configuration.GlobalSettings = CType(Member(settings, "GlobalSettings"), Wellalor.RevitAddin.Tables.Configuration.GlobalSettings)
+            globals.IgnoreCellWithFormulaOnUpdate = True
+            Try
+                Assert.Empty(Click(form, "bbiRefreshCurrentSheet"))
+            Finally
+                globals.IgnoreCellWithFormulaOnUpdate = False
+            End Try
+            Assert.Equal("=G1", s(1, 0).Formula)
+            Assert.Equal("Level 1", s(1, 1).Value.ToString())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheWorkbookKeepsItsTablesEncryptedInItsCustomXmlPart()
+        Dim saved As String = Path.GetTempFileName() & ".xlsx"
+        Using form As MainForm = OpenMainForm()
+            NewWallTable(form)
+            CType(Member(form, "sscMain"), DevExpress.XtraSpreadsheet.SpreadsheetControl).SaveDocument(saved, DocumentFormat.Xlsx)
+            Dim xml As String = Sheet(form).Workbook.CustomXmlParts(0).CustomXmlPartDocument.InnerXml
+            Assert.DoesNotContain("Wall User Height", xml)
+        End Using
+        Using form As MainForm = OpenMainForm()
+            Dim control As DevExpress.XtraSpreadsheet.SpreadsheetControl = CType(Member(form, "sscMain"), DevExpress.XtraSpreadsheet.SpreadsheetControl)
+            control.LoadDocument(saved, DocumentFormat.Xlsx)
+            Store("LoadFromCustomXml", control.Document, Member(form, "m_uiDoc"))
+            Dim table As Table = Assert.IsType(Of Table)(Store("GetTable", Sheet(form)))
+
+            Assert.Equal({"Mark", "Wall User Height", "UniqueId"}, table.Columns.Select(Function(c) c.BoundAttribute.Name))
+            Assert.Empty(Click(form, "bbiRefreshCurrentSheet"))
+            Assert.Equal("W1", Sheet(form)(1, 0).Value.ToString())
         End Using
     End Sub
 

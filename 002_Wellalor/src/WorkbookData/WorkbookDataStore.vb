@@ -37,6 +37,9 @@ Friend Module WorkbookDataStore
 
     End If
 
+    ' Data bound to another workbook (of an earlier window) is not this workbook's data.
+    If (Nothing IsNot _customData) AndAlso _customData.Workbook IsNot workbook Then _customData = Nothing
+
     If (Nothing IsNot _customData) Then
       _customData.Cleanup()
 
@@ -224,7 +227,7 @@ Friend Module WorkbookDataStore
   ''' <summary> Places the single field on the sheet's active cell and shows its value there. </summary>
   Public Sub AddSingleField(ByVal sheet As DevExpress.Spreadsheet.Worksheet, ByVal field As Wellalor.RevitAddin.Tables.Data.SingleField)
     Dim cell As DevExpress.Spreadsheet.Range = sheet.Range.FromLTRB(sheet.Selection.LeftColumnIndex, sheet.Selection.TopRowIndex, sheet.Selection.LeftColumnIndex, sheet.Selection.TopRowIndex)
-    field.ConnectDefinedName(AddSingleFieldName(sheet.Workbook, GetType(Wellalor.RevitAddin.Tables.Data.SingleField), cell))
+    field.ConnectDefinedName(sheet, cell)
     GetCustomData(sheet.Workbook).ConnectedObjects.Add(field)
     field.LoadData()
   End Sub

@@ -14,6 +14,16 @@ Namespace Wellalor.RevitAddin.Tables.Data
         Property InsideHorizontalBorders As BorderFormat
         Property InsideVerticalBorders As BorderFormat
 
+        ''' <summary> The six borders are created up front because ReadFrom calls SaveFrom on them. </summary>
+        Public Sub New()
+            TopBorder = New BorderFormat
+            BottomBorder = New BorderFormat
+            LeftBorder = New BorderFormat
+            RightBorder = New BorderFormat
+            InsideHorizontalBorders = New BorderFormat
+            InsideVerticalBorders = New BorderFormat
+        End Sub
+
         ''' <summary>
         ''' Reads each edge from the single row or column that lies along it, so only the range's
         ''' outline is captured. The inside borders are not read.

@@ -111,7 +111,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 
         Public Overrides Function GetKeyAttribute() As ObjectAttribute
 
-            Return ClassProperty.Create(GetType(Element), "Id", Nothing, False, AttributeSource.Element, Nothing)
+            Return ClassProperty.Create(GetType(Element), "UniqueId", Nothing, False, AttributeSource.Element, Nothing)
         End Function
 
         Public Overrides Function GetObjectByKey(key As String) As Object

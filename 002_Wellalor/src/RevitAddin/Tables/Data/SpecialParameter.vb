@@ -9,7 +9,8 @@ Namespace Wellalor.RevitAddin.Tables.Data
     Public Class SpecialParameter
         Inherits ObjectAttribute
 
-        Private ReadOnly _allowedSheetParameters As List(Of SpecialParameterType)
+        ''' <summary> The types computed from an element type (its instances, its preview image). </summary>
+        Private ReadOnly _allowedSheetParameters As New List(Of SpecialParameterType) From {SpecialParameterType.CountOfInstance, SpecialParameterType.PreviewImage}
 
         Private _specialType As SpecialParameterType
         ''' <summary>

@@ -144,6 +144,8 @@ Namespace Wellalor.RevitAddin.Tables.Data
                 If column.DefinedName Is Nothing OrElse (onlyVisible AndAlso Not column.Visible) Then Continue For
                 Dim values As List(Of Object) = objects.Select(Function(o) Utils.Helpers.GetDisplayValue(column.BoundAttribute.GetValue(o), column)).ToList()
                 Dim value As Object = If(objects.Count = 1 AndAlso column.CalculationType = CalculationType.Standard, values(0), Calculate(column.CalculationType, values))
+                ' A formula the user put in a cell stays when the settings say to ignore such cells on update.
+                If sheet(rowIndex, column.GetColumnIndex()).HasFormula AndAlso My.Settings.GlobalSettings.IgnoreCellWithFormulaOnUpdate Then Continue For
                 sheet(rowIndex, column.GetColumnIndex()).SetValue(value)
             Next
         End Sub
@@ -238,6 +240,8 @@ Namespace Wellalor.RevitAddin.Tables.Data
         Private Sub ApplyFormat(updateColumns As Boolean)
             If updateColumns Then
                 Columns.Where(Function(c) c.Visible AndAlso c.DefinedName IsNot Nothing).ToList().ForEach(Sub(c) c.UpdateSheet(False))
+                ' The key column stays in the sheet for the object lookup, hidden from view.
+                Columns.Where(Function(c) c.IsKey AndAlso c.IsDataLinked).ToList().ForEach(Sub(c) Worksheet.Columns(c.GetColumnIndex()).Visible = False)
             End If
             UpdateStyle()
         End Sub

@@ -543,7 +543,7 @@ Partial Public Class Table
 
         ' A match is cached in mKeyColumn and reused later without searching Columns again. When
         ' no column matches, Nothing is stored and the next call searches again.
-        mKeyColumn = Columns.FirstOrDefault(Function(c) c.BoundAttribute Is keyatrr)
+        mKeyColumn = Columns.FirstOrDefault(Function(c) keyatrr.Equals(c.BoundAttribute))
 
         Return mKeyColumn
     End Function

@@ -1073,6 +1073,24 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             AddHandler Me.sscMain.SheetInserted, AddressOf sscMain_SheetInserted
             AddHandler Me.sscMain.PopupMenuShowing, AddressOf sscMain_PopupMenuShowing
             AddHandler Me.appMenu.CloseUp, AddressOf appMenu_CloseUp
+            ' tables on the sheet (issue 9): new, edit, delete, refresh, write back, element operations
+            AddHandler Me.bbiNewTypeSchedule.ItemClick, AddressOf bbiNewCategoryInstance_ItemClick
+            AddHandler Me.bbiNewSchedule.ItemClick, AddressOf bbiNewCategorySchedule_ItemClick
+            AddHandler Me.bbiEditSchedule.ItemClick, AddressOf bbiTableProperty_ItemClick
+            AddHandler Me.bbiDeleteSchedule.ItemClick, AddressOf bbiDeleteObject_ItemClick
+            AddHandler Me.bbiRefreshCurrentSheet.ItemClick, AddressOf bbiRefreshAll_ItemClick
+            AddHandler Me.bbiPMRefreshAllSheets.ItemClick, AddressOf bbiPMRefreshAll_ItemClick
+            AddHandler Me.bbiApplyChangesInCurrentSheet.ItemClick, AddressOf bbiUpdateAll_ItemClick
+            AddHandler Me.bbiPMApplyAllSheets.ItemClick, AddressOf bbiPMUpdateAll_ItemClick
+            AddHandler Me.bbiPMApplySelectedColumns.ItemClick, AddressOf bbiPMUpdateSelectedColumns_ItemClick
+            AddHandler Me.bbiApply.ItemClick, AddressOf OnApply
+            AddHandler Me.sbExit.Click, AddressOf OnApplyAndClose
+            AddHandler Me.bbiRenameElements.ItemClick, AddressOf saveElementName_ItemClick
+            AddHandler Me.bbiDeleteElements.ItemClick, AddressOf DeleteMultipleElements_ItemClick
+            AddHandler Me.bbiShowValueList.ItemClick, AddressOf bbiSelectElements_ItemClick
+            AddHandler Me.bbiSelectInRevit.ItemClick, AddressOf SelectFamily_ItemClick
+            AddHandler Me.bbiPreview.ItemClick, AddressOf ShowPlanView_ItemClick
+            AddHandler Me.bbiResetGraphicsOverrides.ItemClick, AddressOf bbiTestFormat_ItemClick
             AddHandler Me.bbiCreateSheets.ItemClick, AddressOf bbiCreateSheets_ItemClick
             AddHandler Me.bbiCreateViews.ItemClick, AddressOf bbiCreateViews_ItemClick
             AddHandler Me.bbiModelElements.ItemClick, AddressOf bbiModelElements_ItemClick

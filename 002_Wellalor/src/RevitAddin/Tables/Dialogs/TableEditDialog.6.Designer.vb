@@ -11,7 +11,12 @@ Partial Class TableEditDialog
         Me.GridViewAvailableFields = New DevExpress.XtraGrid.Views.Grid.GridView()
         Me.GridColumnAttributeName = New DevExpress.XtraGrid.Columns.GridColumn()
         Me.sbCancel = New DevExpress.XtraEditors.SimpleButton()
+        Me.sbOK = New DevExpress.XtraEditors.SimpleButton()
         Me.GridControlSelectedFields = New DevExpress.XtraGrid.GridControl()
+        Me.GridControlAvailableFields = New DevExpress.XtraGrid.GridControl()
+        Me.GridViewSelectedFields = New DevExpress.XtraGrid.Views.Grid.GridView()
+        Me.GridColumnSelectedAttributeName = New DevExpress.XtraGrid.Columns.GridColumn()
+        Me.xtcMain = New DevExpress.XtraTab.XtraTabControl()
         Me.BarManager1 = New DevExpress.XtraBars.BarManager(Me.components)
         Me.Bar1 = New DevExpress.XtraBars.Bar()
         Me.bbiUp = New DevExpress.XtraBars.BarButtonItem()
@@ -165,7 +170,35 @@ Partial Class TableEditDialog
         '
         'GridColumnAttributeName
         '
+        Me.GridColumnAttributeName.FieldName = "Name"
         Me.GridColumnAttributeName.Name = "GridColumnAttributeName"
+        Me.GridColumnAttributeName.Visible = True
+        '
+        'GridViewSelectedFields
+        '
+        Me.GridViewSelectedFields.Columns.AddRange(New DevExpress.XtraGrid.Columns.GridColumn() {Me.GridColumnSelectedAttributeName})
+        Me.GridViewSelectedFields.Name = "GridViewSelectedFields"
+        Me.GridViewSelectedFields.OptionsBehavior.Editable = False
+        Me.GridViewSelectedFields.OptionsView.ShowGroupPanel = False
+        Me.GridColumnSelectedAttributeName.FieldName = "Name"
+        Me.GridColumnSelectedAttributeName.Name = "GridColumnSelectedAttributeName"
+        Me.GridColumnSelectedAttributeName.Visible = True
+        '
+        'GridControlAvailableFields
+        '
+        Me.GridControlAvailableFields.Location = New System.Drawing.Point(8, 19)
+        Me.GridControlAvailableFields.MainView = Me.GridViewAvailableFields
+        Me.GridControlAvailableFields.Name = "GridControlAvailableFields"
+        Me.GridControlAvailableFields.Size = New System.Drawing.Size(400, 440)
+        Me.GridControlAvailableFields.ViewCollection.AddRange(New DevExpress.XtraGrid.Views.Base.BaseView() {Me.GridViewAvailableFields})
+        '
+        'xtcMain
+        '
+        Me.xtcMain.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.xtcMain.Location = New System.Drawing.Point(0, 30)
+        Me.xtcMain.Name = "xtcMain"
+        Me.xtcMain.Size = New System.Drawing.Size(1179, 490)
+        Me.xtcMain.TabPages.AddRange(New DevExpress.XtraTab.XtraTabPage() {Me.XtraTabPageFields, Me.XtraTabPageSortGroup, Me.XtraTabPageFormat, Me.XtraTabPageAppearance})
         '
         'sbCancel
         '
@@ -179,14 +212,24 @@ Partial Class TableEditDialog
         Me.sbCancel.TabIndex = 16
         Me.sbCancel.Text = "Cancel"
         '
+        'sbOK
+        '
+        Me.sbOK.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.sbOK.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.sbOK.Location = New System.Drawing.Point(953, 526)
+        Me.sbOK.Name = "sbOK"
+        Me.sbOK.Size = New System.Drawing.Size(72, 22)
+        Me.sbOK.TabIndex = 15
+        Me.sbOK.Text = "OK"
+        '
         'GridControlSelectedFields
         '
-        Me.GridControlSelectedFields.Location = New System.Drawing.Point(8, 19)
-        Me.GridControlSelectedFields.MainView = Me.GridViewAvailableFields
+        Me.GridControlSelectedFields.Location = New System.Drawing.Point(420, 19)
+        Me.GridControlSelectedFields.MainView = Me.GridViewSelectedFields
         Me.GridControlSelectedFields.Name = "GridControlSelectedFields"
-        Me.GridControlSelectedFields.Size = New System.Drawing.Size(152, 490)
+        Me.GridControlSelectedFields.Size = New System.Drawing.Size(400, 440)
         Me.GridControlSelectedFields.TabIndex = 0
-        Me.GridControlSelectedFields.ViewCollection.AddRange(New DevExpress.XtraGrid.Views.Base.BaseView() {Me.GridViewAvailableFields})
+        Me.GridControlSelectedFields.ViewCollection.AddRange(New DevExpress.XtraGrid.Views.Base.BaseView() {Me.GridViewSelectedFields})
         '
         'BarManager1
         '
@@ -355,6 +398,7 @@ Partial Class TableEditDialog
         Me.XtraTabPageFields.Appearance.HeaderActive.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.XtraTabPageFields.Appearance.HeaderActive.Options.UseFont = True
         Me.XtraTabPageFields.Controls.Add(Me.GridControlSelectedFields)
+        Me.XtraTabPageFields.Controls.Add(Me.GridControlAvailableFields)
         Me.XtraTabPageFields.Name = "XtraTabPageFields"
         Me.XtraTabPageFields.Padding = New System.Windows.Forms.Padding(5)
         Me.XtraTabPageFields.Size = New System.Drawing.Size(1168, 570)
@@ -825,6 +869,8 @@ Partial Class TableEditDialog
         Me.Controls.Add(Me.LabelControl2)
         Me.Controls.Add(Me.GroupControl_Diagram)
         Me.Controls.Add(Me.sbCancel)
+        Me.Controls.Add(Me.sbOK)
+        Me.Controls.Add(Me.xtcMain)
         Me.MaximumSize = New System.Drawing.Size(0, 0)
         Me.MinimumSize = New System.Drawing.Size(1188, 483)
         Me.Name = "TableEditDialog"

@@ -57,5 +57,22 @@ Partial Public Class TableEditDialog
     Private _hasDuplicatedColumns As Boolean
 
 #End Region
+
+    ''' <summary> Shows the attributes to choose from and the chosen ones; a double-click moves one across. </summary>
+    Private Sub TableEditDialog_Load(sender As Object, e As EventArgs) Handles Me.Load
+        GridControlAvailableFields.DataSource = listAvailableAttributes
+        GridControlSelectedFields.DataSource = listSortGroupAttributes
+        AddHandler GridViewSelectedFields.DoubleClick, AddressOf OnGridViewSelectedFieldsDoubleClick
+        SetAvailableDefintionSources(Me)
+    End Sub
+
+    ''' <summary> On OK the chosen fields, the filters and the sort and group rules go to the table. </summary>
+    Private Sub TableEditDialog_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If DialogResult <> DialogResult.OK Then Return
+        tableColumns.UpdateColumns(listSortGroupAttributes)
+        table.UpdateColumns(tableColumns)
+        table.Datasource.AttributeFilters = listFilters.ToList()
+        table.SortGroupColumns = listSortGroupColumns.ToList()
+    End Sub
 End Class
 End Namespace
