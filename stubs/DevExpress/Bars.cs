@@ -421,14 +421,17 @@ namespace DevExpress.XtraBars
             var e = new CancelEventArgs();
             BeforePopup?.Invoke(this, e);
             if (e.Cancel) return;
-            strip?.Dispose();
+            if (strip != null) { foreach (var h in strip.Items.OfType<ToolStripControlHost>().ToList()) strip.Items.Remove(h); strip.Dispose(); }
             strip = new ContextMenuStrip { MinimumSize = new Size(MinWidth, 0) };
             Fill(strip.Items);
+            AddPanes(strip.Items);
             strip.Closed += (s, a) => CloseUp?.Invoke(this, EventArgs.Empty);
             Popup?.Invoke(this, EventArgs.Empty);
             strip.Show(screenPoint);
         }
         public void ShowPopup(BarManager manager, Point screenPoint) { Manager = manager; ShowPopup(screenPoint); }
+        /// <summary>Adds panes of controls after the item links (the application menu's right and bottom panes).</summary>
+        internal virtual void AddPanes(ToolStripItemCollection items) { }
         public void HidePopup() => strip?.Close();
         protected override void Dispose(bool disposing) { if (disposing) strip?.Dispose(); base.Dispose(disposing); }
     }
@@ -584,15 +587,21 @@ namespace DevExpress.XtraBars.Ribbon
         {
             Pages = new RibbonPageCollection(p => p.ribbon = this);
             PageCategories = new RibbonPageCategoryCollection(this);
-            Height = 120; Dock = DockStyle.Top;
+            Height = 155; Dock = DockStyle.Top;
             Controls.Add(tabs);
+            Controls.Add(appButton);
+            appButton.Click += (s, e) => (appMenu as PopupMenu)?.ShowPopup(appButton.PointToScreen(new Point(0, appButton.Height)));
+            Disposed += (s, e) => (appMenu as IDisposable)?.Dispose();
             tabs.SelectedIndexChanged += (s, e) => { if (!building) SelectedPageChanged?.Invoke(this, EventArgs.Empty); };
         }
         public RibbonPageCollection Pages { get; }
         public RibbonPageCategoryCollection PageCategories { get; }
         public BarItems Items { get; } = new BarItems();
         public RibbonQuickAccessToolbar Toolbar { get; } = new RibbonQuickAccessToolbar();
-        public IComponent ApplicationButtonDropDownControl { get; set; }
+        IComponent appMenu;
+        readonly Button appButton = new Button { Text = "File", Dock = DockStyle.Left, Width = 48, Visible = false };
+        /// <summary>The menu that the application button (left of the pages) opens.</summary>
+        public IComponent ApplicationButtonDropDownControl { get => appMenu; set { appMenu = value; appButton.Visible = value is PopupMenu; } }
         public BarItem ExpandCollapseItem { get; set; } = new BarButtonItem();
         public int MaxItemId { get; set; }
         public RibbonStatusBar StatusBar { get; set; }
@@ -627,7 +636,7 @@ namespace DevExpress.XtraBars.Ribbon
                 foreach (var page in AllPages)
                 {
                     var tp = new TabPage(page.Text) { Tag = page };
-                    var flow = new FlowLayoutPanel { Dock = DockStyle.Fill, WrapContents = false };
+                    var flow = new FlowLayoutPanel { Dock = DockStyle.Fill, WrapContents = false, AutoScroll = true };
                     foreach (var g in page.Groups.Where(g => g.Visible)) flow.Controls.Add(BuildGroup(g));
                     tp.Controls.Add(flow);
                     tabs.TabPages.Add(tp);
@@ -638,10 +647,20 @@ namespace DevExpress.XtraBars.Ribbon
         }
         Control BuildGroup(RibbonPageGroup g)
         {
-            var box = new GroupBox { Text = g.Text, AutoSize = true, AutoSizeMode = AutoSizeMode.GrowAndShrink, Padding = new Padding(2, 2, 2, 2) };
-            var strip = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.Fill, LayoutStyle = ToolStripLayoutStyle.Flow, AutoSize = true, CanOverflow = false };
-            PopupMenu.FillFrom(g.ItemLinks, strip.Items, false);
-            box.Controls.Add(strip);
+            var box = new GroupBox { Text = g.Text, Padding = new Padding(2, 2, 2, 2) };
+            // Three items a column, the columns side by side.
+            var columns = new FlowLayoutPanel { Location = new Point(3, 16), AutoSize = true, AutoSizeMode = AutoSizeMode.GrowAndShrink, WrapContents = false, Margin = Padding.Empty };
+            var all = new ToolStrip();
+            PopupMenu.FillFrom(g.ItemLinks, all.Items, false);
+            var items = all.Items.Cast<ToolStripItem>().ToList();
+            for (int i = 0; i < items.Count; i += 3)
+            {
+                var strip = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.None, LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow, AutoSize = true, CanOverflow = false };
+                strip.Items.AddRange(items.Skip(i).Take(3).ToArray());
+                columns.Controls.Add(strip);
+            }
+            box.Controls.Add(columns);
+            box.Size = new Size(Math.Max(columns.PreferredSize.Width, TextRenderer.MeasureText(g.Text, box.Font).Width) + 8, columns.PreferredSize.Height + 20);
             return box;
         }
         /// <summary>Clicks an item as if its button were pressed.</summary>
@@ -661,12 +680,45 @@ namespace DevExpress.XtraBars.Ribbon
     {
         public ApplicationMenu() { }
         public ApplicationMenu(IContainer c) : base(c) { }
+        public PopupControlContainer RightPaneControlContainer { get; set; }
+        public PopupControlContainer BottomPaneControlContainer { get; set; }
+        public bool ShowRightPane { get; set; }
+        public int RightPaneWidth { get; set; } = 250;
+        internal override void AddPanes(ToolStripItemCollection items)
+        {
+            foreach (var pane in new[] { ShowRightPane ? RightPaneControlContainer : null, BottomPaneControlContainer })
+            {
+                if (pane == null) continue;
+                if (pane == RightPaneControlContainer) pane.Width = RightPaneWidth;
+                pane.Visible = true;
+                if (items.Count > 0) items.Add(new ToolStripSeparator());
+                if (!hosts.TryGetValue(pane, out var host)) hosts[pane] = host = new PaneHost(pane);
+                host.Size = pane.Size;
+                items.Add(host);
+            }
+        }
+        readonly Dictionary<Control, PaneHost> hosts = new Dictionary<Control, PaneHost>();
+        protected override void Dispose(bool disposing)
+        {
+            base.Dispose(disposing);
+            if (disposing) { foreach (var h in hosts.Values) h.Dispose(); hosts.Clear(); }
+        }
+        /// <summary>Hosts a pane in the menu at the pane's own size.</summary>
+        class PaneHost : ToolStripControlHost
+        {
+            public PaneHost(Control pane) : base(pane) { AutoSize = false; Size = pane.Size; }
+            public override Size GetPreferredSize(Size constrainingSize) => Size;
+        }
     }
     public class AppMenuFileLabel : Label
     {
         bool isChecked;
         public AppMenuFileLabel() { Cursor = Cursors.Hand; AutoSize = false; Height = 20; }
-        public string Caption { get => Text; set => Text = value; }
+        string caption = "", text = "";
+        /// <summary>The short caption (the number) shown before the text.</summary>
+        public string Caption { get => caption; set { caption = value ?? ""; base.Text = Shown; } }
+        public override string Text { get => text; set { text = value ?? ""; base.Text = Shown; } }
+        string Shown => caption.Length == 0 ? text : caption + "  " + text;
         public string Description { get; set; }
         public bool Checked { get => isChecked; set { isChecked = value; Font = new Font(Font, value ? FontStyle.Bold : FontStyle.Regular); } }
         public Image Glyph { get => Image; set => Image = value; }
@@ -677,7 +729,7 @@ namespace DevExpress.XtraBars.Ribbon
         protected override void OnClick(EventArgs e) { base.OnClick(e); LabelClick?.Invoke(this, e); }
         public AppMenuFileLabel Clone()
         {
-            var c = new AppMenuFileLabel { Caption = Caption, Description = Description, Glyph = Glyph, SelectedImage = SelectedImage, Tag = Tag, AutoHeight = AutoHeight, ToolTip = ToolTip, Dock = Dock, Height = Height };
+            var c = new AppMenuFileLabel { Caption = Caption, Text = Text, Description = Description, Glyph = Glyph, SelectedImage = SelectedImage, Tag = Tag, AutoHeight = AutoHeight, ToolTip = ToolTip, Dock = Dock, Height = Height };
             c.Checked = Checked;
             return c;
         }

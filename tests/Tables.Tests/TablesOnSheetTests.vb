@@ -307,7 +307,8 @@ Public Class TablesOnSheetTests
             Dim globals As Wellalor.RevitAddin.Tables.Configuration.GlobalSettings = CType(Member(settings, "GlobalSettings"), Wellalor.RevitAddin.Tables.Configuration.GlobalSettings)
             globals.IgnoreCellWithFormulaOnUpdate = True
             Try
-                Assert.Empty(Click(form, "bbiRefreshCurrentSheet"))
+                s.Selection = s.Range.FromLTRB(0, 0, 1, 5)
+                Assert.Empty(Click(form, "bbiPMRefreshSelectedColumns"))
             Finally
                 globals.IgnoreCellWithFormulaOnUpdate = False
             End Try

@@ -57,6 +57,11 @@ Namespace Wellalor.RevitAddin.Tables.Data
             Me.IsElementType = iselementtype
         End Sub
 
+        ''' <summary> An empty filter, as the serializer creates it when the workbook's data is read. </summary>
+        Public Sub New()
+            Me.New(New List(Of BuiltInCategory), False)
+        End Sub
+
         Public Sub New(onlyModelElement As Boolean, iselementtype As Boolean, scope As FilterScope)
             Me.New(New List(Of BuiltInCategory), iselementtype)
             Me.OnlyModelElement = onlyModelElement

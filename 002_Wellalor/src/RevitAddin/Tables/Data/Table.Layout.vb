@@ -52,7 +52,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
         ''' the table is not itemized), then the grand total row, and returns the number of rows.
         ''' </summary>
         Public Overloads Function LoadData(ByVal applyFormatting As Boolean) As Integer
-            Dim objects As List(Of Object) = Datasource.GetData()
+            Dim objects As List(Of Object) = If(Datasource.GetData(), New List(Of Object))
             Dim rows As List(Of List(Of Object)) = GetRowObjects(objects)
             Worksheet.Workbook.BeginUpdate()
             SetDoNotTrackObjects(True)
@@ -89,6 +89,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                 If applyFormatting Then
                     ApplyFormat(True)
                 End If
+                RefreshChart()
                 SetSplits(False, True)
                 LastUpdateDate = Date.Now
                 Return rows.Count
@@ -239,7 +240,14 @@ Namespace Wellalor.RevitAddin.Tables.Data
         ''' <summary> Restyles the table and, with updateColumns, writes the columns' settings to the sheet. </summary>
         Private Sub ApplyFormat(updateColumns As Boolean)
             If updateColumns Then
-                Columns.Where(Function(c) c.Visible AndAlso c.DefinedName IsNot Nothing).ToList().ForEach(Sub(c) c.UpdateSheet(False))
+                For Each c As TableColumn In Columns.Where(Function(x) x.Visible AndAlso x.DefinedName IsNot Nothing).ToList()
+                    ' A column without a stored width takes the width that fits its cells.
+                    If c.WidthInPixel = 0 Then
+                        Worksheet.Columns(c.GetColumnIndex()).AutoFit()
+                        c.WidthInPixel = Worksheet.Columns(c.GetColumnIndex()).WidthInPixels
+                    End If
+                    c.UpdateSheet(False)
+                Next
                 ' The key column stays in the sheet for the object lookup, hidden from view.
                 Columns.Where(Function(c) c.IsKey AndAlso c.IsDataLinked).ToList().ForEach(Sub(c) Worksheet.Columns(c.GetColumnIndex()).Visible = False)
             End If

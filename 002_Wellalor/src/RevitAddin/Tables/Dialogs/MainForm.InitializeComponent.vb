@@ -1127,6 +1127,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             AddHandler Me.iHelp.ItemClick, AddressOf OpenHelp
             AddHandler Me.bbiHelp.ItemClick, AddressOf OpenHelp
             AddHandler Me.bbiTesting_GetSelectedObjects.ItemClick, AddressOf ShowSelectedObjects
+            InitializeRibbonLayout()
             Me.ResumeLayout(False)
             Me.PerformLayout()
         End Sub
