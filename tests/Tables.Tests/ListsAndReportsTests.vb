@@ -30,7 +30,6 @@ Public Class ListsAndReportsTests
     Private Shared Function Pick(name As String, Optional rows As List(Of String) = Nothing) As IDisposable
         Return Answer(Of SimpleElementDialog)(Sub(d)
                                                   Dim view As Object = Member(Of Object)(d, "GridView1")
-                                                  IO.File.AppendAllText("/tmp/dbg10.txt", "rows " & view.RowCount & vbLf)
                                                   For i As Integer = 0 To view.RowCount - 1
                                                       rows?.Add(view.GetRow(i).Element.Name)
                                                       If view.GetRow(i).Element.Name = name Then view.FocusedRowHandle = i
@@ -68,7 +67,8 @@ Public Class ListsAndReportsTests
             Assert.Equal(2, messages.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Length)
             Dim filter As AttributeFilter = Assert.Single(table.Datasource.AttributeFilters)
             Assert.Equal((AttributeFilterType.Contains, True, "9"), (filter.FilterType, filter.Inverted, CStr(filter.CheckValue)))
-            Assert.Equal({22, 25, 26}, table.Datasource.GetData().Cast(Of Element)().Select(Function(e) e.Id.IntegerValue).OrderBy(Function(i) i))
+            ' The rows are the schedule's own (its "begins with F" filter is back after the roll-back) that pass the mapped filter too.
+            Assert.Equal({22, 25}, table.Datasource.GetData().Cast(Of Element)().Select(Function(e) e.Id.IntegerValue).OrderBy(Function(i) i))
             Dim sort As SortGroupColumn = Assert.Single(table.SortGroupColumns)
             Assert.Equal((SortingOrder.Ascending, table.Columns(0).ID), (sort.SortOrder, sort.ColumnID))
         End Using
@@ -137,7 +137,6 @@ Public Class ListsAndReportsTests
             Assert.Equal({"Filter|Count", "Floor Plan|2", "|2"}, Rows(form, 2))
             Using dialogs As IDisposable = Answer(Of CategoriesDialog)(Sub(d)
                                                                           Dim view As Object = Member(Of Object)(d, "GridView1")
-                                                  IO.File.AppendAllText("/tmp/dbg10.txt", "rows " & view.RowCount & vbLf)
                                                                           view.FocusedRowHandle = Enumerable.Range(0, view.RowCount).First(Function(i) view.GetRow(i).Name = "Doors")
                                                                           d.DialogResult = DialogResult.OK
                                                                       End Sub)
@@ -150,15 +149,8 @@ Public Class ListsAndReportsTests
     <Fact>
     Public Sub CreatedLevelRowIsANewLevelInTheSavedModel()
         Dim saved As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".xml")
-        Dim dbg As New List(Of String)
-        Using form As MainForm = OpenMainForm(), dialogs As IDisposable = Answer(Of TableEditDialog)(Sub(d) d.DialogResult = DialogResult.OK, dbg), d2 = Answer(Of Form)(Sub(f) dbg.Add(f.GetType().Name & Text(f)))
-            AddHandler System.Windows.Forms.Application.ThreadException, Sub(o, ev) dbg.Add("TE " & ev.Exception.ToString())
-            Try
-                CreationFactory.CreateLevels(Sheet(form))
-            Catch ex As Exception
-                dbg.Add("EX " & ex.ToString())
-            End Try
-            IO.File.WriteAllLines("/tmp/dbg10.txt", dbg)
+        Using form As MainForm = OpenMainForm(), dialogs As IDisposable = Answer(Of TableEditDialog)(Sub(d) d.DialogResult = DialogResult.OK)
+            Click(form, "bbiCreateLevels")
             Assert.Equal({"Elem Type|Level Elev|Level Name"}, Rows(form, 3))
             Sheet(form)("B2").SetValue(6)
             Sheet(form)("C2").SetValue("Level 3")

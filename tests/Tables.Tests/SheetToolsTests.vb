@@ -61,7 +61,7 @@ Friend Module MainFormDriver
     Public Function Answer(Of T As Form)(act As Action(Of T), Optional shown As List(Of String) = Nothing) As IDisposable
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick, Sub()
-                                   For Each open As T In System.Windows.Forms.Application.OpenForms.OfType(Of T)().ToList()
+                                   For Each open As T In System.Windows.Forms.Application.OpenForms.OfType(Of T)().Where(Function(f) f.Visible).ToList()
                                        timer.Stop()
                                        shown?.Add(Text(open))
                                        act(open)
@@ -226,7 +226,7 @@ Public Class SheetToolsTests
             Dim ws As Worksheet = Sheet(form)
             ws.Selection = ws("A2:B2")
             Using Answer(Of Form)(Sub(d)
-                                      Dim dialog As ColorDialog = Member(Of ColorDialog)(d, "color_dialog")
+                                      Dim dialog As ColorDialog = Member(Of ColorDialog)(d, "owner")
                                       dialog.Color = Color.FromArgb(0, 128, 255)
                                       Press(d, "OK")
                                   End Sub)

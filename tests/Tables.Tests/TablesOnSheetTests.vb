@@ -338,4 +338,132 @@ Public Class TablesOnSheetTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RenameGivesTheSelectedRowsElementsTheNamesInTheirCells()
+        Using form As MainForm = OpenMainForm()
+            Click(form, "bbiNewInstanceSchedule", NewTableAnswer({"Levels"}, {"Level Name"}))
+            Dim s As Worksheet = Sheet(form)
+            s(1, 0).SetValue("Ground")
+            s.Selection = s.Range.FromLTRB(0, 1, 0, 2)
+
+            Assert.Empty(Click(form, "bbiRenameElements"))
+
+            Assert.Equal("Ground", Document(form).GetElement(New ElementId(11)).Name)
+            Assert.Equal("Level 2", Document(form).GetElement(New ElementId(12)).Name)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeleteElementsRemovesTheSelectedRowsElementsAfterTheLog()
+        Using form As MainForm = OpenMainForm()
+            NewWallTable(form)
+            Sheet(form).Selection = Sheet(form).Range.FromLTRB(0, 2, 1, 3)
+            Dim log As String = Nothing
+
+            Assert.Empty(Click(form, "bbiDeleteElements", Sub(f)
+                                                               If TypeOf f IsNot Wellalor.RevitAddin.Tables.FormLogging Then Return
+                                                               log = Texts(f)
+                                                               f.DialogResult = DialogResult.Yes
+                                                           End Sub))
+            System.Windows.Forms.Application.DoEvents()
+
+            Assert.Contains("2", log)
+            Assert.Null(Document(form).GetElement(New ElementId(23)))
+            Assert.Null(Document(form).GetElement(New ElementId(24)))
+            Assert.NotNull(Document(form).GetElement(New ElementId(22)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectInRevitSelectsAndShowsTheSelectedRowsElements()
+        Using form As MainForm = OpenMainForm()
+            NewWallTable(form)
+            Sheet(form).Selection = Sheet(form).Range.FromLTRB(1, 1, 1, 2)
+
+            Assert.Empty(Click(form, "bbiSelectInRevit"))
+
+            Dim uiDoc As UIDocument = CType(Member(form, "m_uiDoc"), UIDocument)
+            Assert.Equal({22, 23}, uiDoc.Selection.GetElementIds().Select(Function(id) id.IntegerValue).OrderBy(Function(i) i))
+            Assert.Equal({22, 23}, uiDoc.ShownElementIds.Select(Function(id) id.IntegerValue).OrderBy(Function(i) i))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ResetGraphicOverridesClearsThoseOfTheSelectedRowsElementsInTheActiveView()
+        Using form As MainForm = OpenMainForm()
+            Dim doc As Document = Document(form)
+            Using t As New Transaction(doc, "override")
+                t.Start()
+                doc.ActiveView.SetElementOverrides(New ElementId(22), New OverrideGraphicSettings().SetProjectionLineColor(New Color(255, 0, 0)))
+                doc.ActiveView.SetElementOverrides(New ElementId(23), New OverrideGraphicSettings().SetProjectionLineColor(New Color(255, 0, 0)))
+                t.Commit()
+            End Using
+            NewWallTable(form)
+            Sheet(form).Selection = Sheet(form)(1, 0)
+
+            Assert.Empty(Click(form, "bbiResetGraphicsOverrides"))
+
+            Assert.False(doc.ActiveView.GetElementOverrides(New ElementId(22)).ProjectionLineColor.IsValid)
+            Assert.True(doc.ActiveView.GetElementOverrides(New ElementId(23)).ProjectionLineColor.IsValid)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheCellMenuOpensTheViewOfTheSelectedRow()
+        Using form As MainForm = OpenMainForm()
+            Click(form, "bbiNewInstanceSchedule", NewTableAnswer({"Views"}, {"View Name"}))
+            Dim s As Worksheet = Sheet(form)
+            s.Selection = s(Enumerable.Range(1, 5).First(Function(r) s(r, 0).Value.ToString() = "Level 2"), 0)
+            Dim menu As New DevExpress.XtraSpreadsheet.Menu.SpreadsheetPopupMenu()
+            menu.Items.Add(New DevExpress.XtraSpreadsheet.Menu.SpreadsheetMenuItem("Copy", Nothing))
+
+            WithDialogs(form, Sub() Invoke(form, "sscMain_PopupMenuShowing", Member(form, "sscMain"), New DevExpress.XtraSpreadsheet.PopupMenuShowingEventArgs(menu, DevExpress.XtraSpreadsheet.Menu.SpreadsheetMenuType.Cell)))
+            menu.Items.Cast(Of DevExpress.Utils.Menu.DXMenuItem)().First(Function(i) TypeOf i.Tag Is Autodesk.Revit.DB.View).PerformClick()
+
+            Assert.Equal(41, CType(Member(form, "m_uiDoc"), UIDocument).ActiveView.Id.IntegerValue)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CopyToProjectCopiesTheSelectedRowsElementsIntoTheChosenOpenModel()
+        Using form As MainForm = OpenMainForm()
+            Dim other As String = Path.Combine(Path.GetTempPath(), "Other.model.xml")
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sample.model.xml"), other, True)
+            Dim target As Document = Document(form).Application.OpenDocumentFile(other)
+            NewWallTable(form)
+            Sheet(form).Selection = Sheet(form).Range.FromLTRB(0, 1, 0, 2)
+
+            Dim notes As List(Of String) = Click(form, "bbiCopyToProject", Sub(f)
+                                                                                If TypeOf f IsNot Wellalor.RevitAddin.Tables.DocumentsSelectionDialog Then Return
+                                                                                For Each item As Object In CType(Member(f, "Documents"), IEnumerable)
+                                                                                    item.GetType().GetProperty("IsSelected").SetValue(item, True)
+                                                                                Next
+                                                                                Invoke(f, "sbOK_Click", Nothing, EventArgs.Empty)
+                                                                                f.DialogResult = DialogResult.OK
+                                                                            End Sub)
+
+            Assert.Equal(7, New FilteredElementCollector(target).OfClass(GetType(Wall)).GetElementCount())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PickingAnElementWritesItIntoTheSelectedCells()
+        Using form As MainForm = OpenMainForm()
+            Click(form, "bbiNewInstanceSchedule", NewTableAnswer({"Walls"}, {"Mark", "Phase Created"}))
+            Sheet(form).Selection = Sheet(form)(1, 1)
+
+            Assert.Empty(Click(form, "bbiShowValueList", Sub(f)
+                                                              If TypeOf f IsNot SimpleElementDialog Then Return
+                                                              For Each row As Object In CType(Member(f, "m_oElementBList"), IEnumerable)
+                                                                  If CType(Member(row, "Element"), Element).Name = "New Construction" Then row.GetType().GetProperty("Selected").SetValue(row, True)
+                                                              Next
+                                                              f.DialogResult = DialogResult.OK
+                                                          End Sub))
+
+            ' the cell takes the picked phase; the model keeps its own until the values are written back
+            Assert.Equal("New Construction", Sheet(form)(1, 1).Value.ToString())
+            Assert.Equal(2, Document(form).GetElement(New ElementId(22)).CreatedPhaseId.IntegerValue)
+        End Using
+    End Sub
+
 End Class

@@ -215,6 +215,11 @@ Friend Module WorkbookDataStore
   ''' workbook's data and loads its rows.
   ''' </summary>
   Public Sub AddTable(ByVal sheet As DevExpress.Spreadsheet.Worksheet, ByVal table As Wellalor.RevitAddin.Tables.Data.Table)
+    ' A table is not written over another table or field: it then goes to a new sheet.
+    If FindConnectedObject(sheet.Workbook, sheet.Selection(0)) IsNot Nothing Then
+      sheet = sheet.Workbook.Worksheets.Add()
+      sheet.Workbook.Worksheets.ActiveWorksheet = sheet
+    End If
     Dim top As Integer = sheet.Selection.TopRowIndex
     Dim left As Integer = sheet.Selection.LeftColumnIndex
     Dim width As Integer = Math.Max(1, table.Columns.Where(Function(c) c.Visible).Count())

@@ -248,8 +248,8 @@ Namespace Wellalor.RevitAddin.Tables.Data
                     End If
                     c.UpdateSheet(False)
                 Next
-                ' The key column stays in the sheet for the object lookup, hidden from view.
-                Columns.Where(Function(c) c.IsKey AndAlso c.IsDataLinked).ToList().ForEach(Sub(c) Worksheet.Columns(c.GetColumnIndex()).Visible = False)
+                ' The key column is hidden again, and columns without a stored width are fitted.
+                UpdateColumns2()
             End If
             UpdateStyle()
         End Sub

@@ -199,6 +199,15 @@ Partial Public Class MainForm
         End Try
     End Sub
 
+    ''' <summary> Copies the elements of the selected rows into the other open models the user picks. </summary>
+    Private Sub bbiCopyToProject_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+        Try
+            CopySelectedElementsToDocuments(Me.sscMain.ActiveWorksheet, Me.m_Doc)
+        Catch ex As Exception
+            Utils.Helpers.HandleException(ex)
+        End Try
+    End Sub
+
     Private Sub DeleteElement_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Try
             DeleteMultipleElements_ItemClick(sender, e)

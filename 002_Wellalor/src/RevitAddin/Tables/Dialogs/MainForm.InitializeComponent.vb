@@ -1091,6 +1091,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             AddHandler Me.bbiSelectInRevit.ItemClick, AddressOf SelectFamily_ItemClick
             AddHandler Me.bbiPreview.ItemClick, AddressOf ShowPlanView_ItemClick
             AddHandler Me.bbiResetGraphicsOverrides.ItemClick, AddressOf bbiTestFormat_ItemClick
+            AddHandler Me.bbiCopyToProject.ItemClick, AddressOf bbiCopyToProject_ItemClick
             AddHandler Me.bbiCreateSheets.ItemClick, AddressOf bbiCreateSheets_ItemClick
             AddHandler Me.bbiCreateViews.ItemClick, AddressOf bbiCreateViews_ItemClick
             AddHandler Me.bbiModelElements.ItemClick, AddressOf bbiModelElements_ItemClick

@@ -106,7 +106,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 End Try
 
             Catch ex As Exception
-IO.File.AppendAllText("/tmp/t9.log", "DBG " & ex.ToString() & vbLf)
+
             End Try
         End Sub
 

@@ -31,6 +31,7 @@ Partial Class TableEditDialog
         Me.bbiAddFilter = New DevExpress.XtraBars.BarButtonItem()
         Me.LabelControl2 = New DevExpress.XtraEditors.LabelControl()
         Me.LookUpEdit_Datasource = New DevExpress.XtraEditors.LookUpEdit()
+        Me.LookUpEditSourceFilter = New DevExpress.XtraEditors.LookUpEdit()
         Me.LabelControl_Datasource = New DevExpress.XtraEditors.LabelControl()
         Me.ButtonEdit_TableName = New DevExpress.XtraEditors.ButtonEdit()
         Me.LabelControl_TableName = New DevExpress.XtraEditors.LabelControl()
@@ -399,6 +400,8 @@ Partial Class TableEditDialog
         Me.XtraTabPageFields.Appearance.HeaderActive.Options.UseFont = True
         Me.XtraTabPageFields.Controls.Add(Me.GridControlSelectedFields)
         Me.XtraTabPageFields.Controls.Add(Me.GridControlAvailableFields)
+        Me.LookUpEditSourceFilter.Dock = System.Windows.Forms.DockStyle.Top
+        Me.XtraTabPageFields.Controls.Add(Me.LookUpEditSourceFilter)
         Me.XtraTabPageFields.Name = "XtraTabPageFields"
         Me.XtraTabPageFields.Padding = New System.Windows.Forms.Padding(5)
         Me.XtraTabPageFields.Size = New System.Drawing.Size(1168, 570)
