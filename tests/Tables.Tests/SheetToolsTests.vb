@@ -57,11 +57,13 @@ Friend Module MainFormDriver
         Member(Of DevExpress.XtraBars.BarItem)(form, item).PerformClick()
     End Sub
 
-    ''' <summary> While it lives, each form of type T that opens is handed to answer (which closes it) and noted. </summary>
+    ''' <summary> While it lives, each form of type T that opens is handed to act (which closes it) and noted. </summary>
     Public Function Answer(Of T As Form)(act As Action(Of T), Optional shown As List(Of String) = Nothing) As IDisposable
-        Dim timer As New Timer With {.Interval = 200}
+        Dim timer As New Timer With {.Interval = 150}
+        Dim seen As New HashSet(Of Form)
         AddHandler timer.Tick, Sub()
-                                   For Each open As T In System.Windows.Forms.Application.OpenForms.OfType(Of T)().Where(Function(f) f.Visible).ToList()
+                                   ' A form is answered once it was already open at the tick before, so that it has loaded.
+                                   For Each open As T In System.Windows.Forms.Application.OpenForms.OfType(Of T)().Where(Function(f) Not seen.Add(f)).ToList()
                                        timer.Stop()
                                        shown?.Add(Text(open))
                                        act(open)

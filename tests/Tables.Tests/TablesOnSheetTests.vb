@@ -72,11 +72,10 @@ Public Class TablesOnSheetTests
         Using closer As New Timer With {.Interval = 200}
             AddHandler closer.Tick, Sub()
                                         For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot form AndAlso x.Visible).ToList()
-                                            File.AppendAllText("/tmp/t9.log", "open: " & Texts(f) & vbLf)
                                             Try
                                                 If answer IsNot Nothing Then answer(f)
                                             Catch ex As Exception
-                                                File.AppendAllText("/tmp/t9.log", ex.ToString() & vbLf)
+                                                shown.Add("answer: " & ex.Message)
                                             End Try
                                             If f.DialogResult = DialogResult.None Then
                                                 Dim message As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
@@ -88,7 +87,6 @@ Public Class TablesOnSheetTests
             closer.Start()
             work()
         End Using
-        File.AppendAllText("/tmp/t9.log", String.Join(vbLf, shown) & vbLf)
         Return shown
     End Function
 
@@ -105,7 +103,6 @@ Public Class TablesOnSheetTests
                        For Each name As String In attributes
                            Invoke(f, "AddSelectedField", available.First(Function(a) a.Name = name AndAlso a.Source = AttributeSource.Element))
                        Next
-                       File.AppendAllText("/tmp/t9.log", "selected " & String.Join(",", CType(Member(f, "listSortGroupAttributes"), IEnumerable(Of ObjectAttribute))) & vbLf)
                        f.DialogResult = DialogResult.OK
                    End If
                End Sub

@@ -54,6 +54,8 @@ Public Class TablesTests
         Assert.Contains("MessageBoxForm: " & reason, shown)
         Assert.Contains(shown, Function(s) s.StartsWith(GetType(Licensing.LicenseWizard).Name & ":"))
         Assert.DoesNotContain(shown, Function(s) s.StartsWith(GetType(Dialogs.MainForm).Name & ":"))
+        ' The server lists no newer version either, so no update is offered.
+        Assert.Null(Utils.MyRegistry.GetLicenseManager().GetLatestVersion())
     End Sub
 
 End Class
