@@ -63,11 +63,14 @@ Friend Module MainFormDriver
         Dim seen As New HashSet(Of Form)
         AddHandler timer.Tick, Sub()
                                    ' A form is answered once it was already open at the tick before, so that it has loaded.
-                                   For Each open As T In System.Windows.Forms.Application.OpenForms.OfType(Of T)().Where(Function(f) Not seen.Add(f)).ToList()
+                                   For Each open As T In System.Windows.Forms.Application.OpenForms.OfType(Of T)().Where(Function(f) f.Modal AndAlso Not seen.Add(f)).ToList()
                                        timer.Stop()
                                        shown?.Add(Text(open))
-                                       act(open)
-                                       timer.Start()
+                                       Try
+                                           act(open)
+                                       Finally
+                                           timer.Start()
+                                       End Try
                                    Next
                                End Sub
         timer.Start()
@@ -94,6 +97,18 @@ Friend Module MainFormDriver
                                                    Return c.Controls.Cast(Of Control)().Select(find).FirstOrDefault(Function(b) b IsNot Nothing)
                                                End Function
         find(form).PerformClick()
+    End Sub
+
+    ''' <summary> Runs a spreadsheet command as the control's ribbon items and keys run it: through its command factory service. </summary>
+    Public Sub Command(form As MainForm, id As DevExpress.XtraSpreadsheet.Commands.SpreadsheetCommandId)
+        Dim control As DevExpress.XtraSpreadsheet.SpreadsheetControl = Member(Of DevExpress.XtraSpreadsheet.SpreadsheetControl)(form, "sscMain")
+        control.GetService(Of DevExpress.XtraSpreadsheet.Services.ISpreadsheetCommandFactoryService)().CreateCommand(id).Execute()
+    End Sub
+
+    ''' <summary> Answers an open or save file dialog with the given file. </summary>
+    Public Sub ChooseFile(dialog As Form, file As String)
+        Member(Of Control)(Member(Of Object)(dialog, "owner"), "fileNameComboBox").Text = file
+        Press(dialog, If(dialog.Text = "Save As", "Save", "Open"))
     End Sub
 
     ''' <summary> The sheet ⇄ table binding of the add-in (WorkbookData.WorkbookDataStore). </summary>
@@ -151,7 +166,9 @@ Public Class SheetToolsTests
         Using form As MainForm = OpenMainForm()
             Dim table As Data.Table = PutLevelsTable(form)
             Dim ws As Worksheet = Sheet(form)
-            ws("A2").Font.Bold = True
+            Dim bold As Style = ws.Workbook.Styles.Add("Bold")
+            bold.Font.Bold = True
+            ws("A2").Style = bold
             ws.Selection = ws("A2:A3")
             Using Answer(Of CopyToColumnDialog)(Sub(d)
                                                     Member(Of LookUpEdit)(d, "LookUpEdit_Columns").EditValue = 1
@@ -162,7 +179,7 @@ Public Class SheetToolsTests
             End Using
             Assert.Equal({ws("A2").Value, ws("A3").Value}, {ws("B2").Value, ws("B3").Value})
             Assert.False(ws("B2").Value.IsEmpty)
-            Assert.True(ws("B2").Font.Bold)
+            Assert.Equal("Bold", ws("B2").Style.Name)
         End Using
     End Sub
 
@@ -236,6 +253,185 @@ Public Class SheetToolsTests
             End Using
             Assert.Equal(Color.FromArgb(0, 128, 255).ToArgb(), ws("A2").FillColor.ToArgb())
             Assert.True(ws("A3").FillColor.IsEmpty)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CompareMarksChangedAddedAndRemovedRowsByKey()
+        Using form As MainForm = OpenMainForm()
+            Dim other As Worksheet = Sheet(form)
+            Dim otherKey As Integer = PutLevelsTable(form).GetKeyColumn().GetColumnIndex()
+            Dim main As Worksheet = other.Workbook.Worksheets.Add()
+            other.Workbook.Worksheets.ActiveWorksheet = main
+            PutLevelsTable(form)
+            main("A2").SetValue("Renamed")
+            other(2, otherKey).SetValue("999")
+            Click(form, "bbiDCompareSimple")
+            Assert.Equal(Color.LightYellow.ToArgb(), main("A2").Fill.BackgroundColor.ToArgb())
+            Assert.Equal(Color.LightYellow.ToArgb(), other("A2").Fill.BackgroundColor.ToArgb())
+            Assert.Equal(Color.LightSalmon.ToArgb(), main("A3").Fill.BackgroundColor.ToArgb())
+            Assert.Equal(Color.LightSalmon.ToArgb(), other("A3").Fill.BackgroundColor.ToArgb())
+            Assert.True(main("A1").Fill.BackgroundColor.IsEmpty)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ColumnInfoShowsTheAttributeOfTheColumnAndCopiesIt()
+        Using form As MainForm = OpenMainForm()
+            Dim table As Data.Table = PutLevelsTable(form)
+            Sheet(form).Selection = Sheet(form)("B2")
+            Click(form, "bbiColumnProperties")
+            Dim label As Control = Member(Of Control)(form, "LabelControl2")
+            Assert.Equal(table.Columns(1).BoundAttribute.Text, label.Text)
+            Assert.True(Member(Of Control)(form, "FlyoutPanel1").Visible)
+            GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(label, {EventArgs.Empty})
+            Assert.Equal(table.Columns(1).BoundAttribute.ToString(), Clipboard.GetText())
+        End Using
+    End Sub
+
+End Class
+
+''' <summary> Files of MainForm (issue 11, job 3): New, Open, Save, Save As, recent files, the close question. </summary>
+Public Class WorkbookFileTests
+
+    <Fact>
+    Public Sub SaveAsThenOpenBringsBackValuesFormulasAndTheTablesData()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "tables-" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Using form As MainForm = OpenMainForm()
+            Dim headers As String() = PutLevelsTable(form).Columns.Select(Function(c) c.HeaderText).ToArray()
+            Dim ws As Worksheet = Sheet(form)
+            ws("E1").Value = 5
+            ws("E2").Formula = "=E1"
+            Using Answer(Of Form)(Sub(d) ChooseFile(d, file))
+                Command(form, DevExpress.XtraSpreadsheet.Commands.SpreadsheetCommandId.FileSaveAs)
+            End Using
+            Dim part As String = ws.Workbook.CustomXmlParts(0).CustomXmlPartDocument.OuterXml
+            Assert.Equal(file, Member(Of ArrayList)(form, "m_MRU")(0))
+
+            Command(form, DevExpress.XtraSpreadsheet.Commands.SpreadsheetCommandId.FileNew)
+            Assert.Equal(0, Sheet(form).Workbook.CustomXmlParts.Count)
+            Assert.Null(Store("GetTable", Sheet(form)))
+
+            Using Answer(Of Form)(Sub(d) ChooseFile(d, file))
+                Command(form, DevExpress.XtraSpreadsheet.Commands.SpreadsheetCommandId.FileOpen)
+            End Using
+            ws = Sheet(form)
+            Assert.Equal(5.0, ws("E1").Value.NumericValue)
+            Assert.Equal("=E1", ws("E2").Formula)
+            Assert.Equal("Level 1", ws("A2").Value.ToString())
+            Assert.Equal(part, ws.Workbook.CustomXmlParts(0).CustomXmlPartDocument.OuterXml)
+            Dim table As Data.Table = CType(Store("GetTable", ws), Data.Table)
+            Assert.Equal(headers, table.Columns.Select(Function(c) c.HeaderText).ToArray())
+        End Using
+        System.IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub RecentFilesKeepTheNewestFirstAndThePinnedOnesAcrossRuns()
+        Settings("RecentFileList") = ""
+        Dim recent As New Utils.MRUArrayList(New Panel(), Nothing, Nothing)
+        For i As Integer = 1 To 10
+            recent.InsertElement("f" & i & ".xlsx")
+        Next
+        Dim labels As Control.ControlCollection = Member(Of Control)(recent, "RibbonControl").Controls
+        labels.OfType(Of DevExpress.XtraBars.Ribbon.AppMenuFileLabel)().Single(Function(l) CStr(l.Tag) = "f1.xlsx").Checked = True
+        recent.InsertElement("f11.xlsx")
+        recent.InsertElement("f5.xlsx")
+        Dim expected As String() = {"f5.xlsx", "f11.xlsx", "f10.xlsx", "f9.xlsx", "f8.xlsx", "f7.xlsx", "f6.xlsx", "f4.xlsx", "f3.xlsx", "f1.xlsx"}
+        Assert.Equal(expected, recent.Cast(Of String)())
+
+        recent.Save()
+        Dim again As New Utils.MRUArrayList(New Panel(), Nothing, Nothing)
+        again.Init()
+        Assert.Equal(expected, again.Cast(Of String)())
+        Assert.True(again.GetLabelChecked("f1.xlsx"))
+        Assert.False(again.GetLabelChecked("f3.xlsx"))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingWithUnsavedEditsAsksAndCancelKeepsTheFormOpenYesSaves()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "tables-" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Using form As MainForm = OpenMainForm()
+            Dim control As DevExpress.XtraSpreadsheet.SpreadsheetControl = Member(Of DevExpress.XtraSpreadsheet.SpreadsheetControl)(form, "sscMain")
+            ' The user types 7 into A1.
+            GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {New KeyPressEventArgs("7"c)})
+            control.GetType().GetMethod("CommitEdit", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, Nothing)
+            Dim asked As New List(Of String)
+            Using Answer(Of Form)(Sub(d) Press(d, "Cancel"), asked)
+                form.Close()
+            End Using
+            Assert.Single(asked)
+            Assert.False(form.IsDisposed)
+            Assert.False(System.IO.File.Exists(file))
+
+            Using Answer(Of Form)(Sub(d) If d.Text = "Save As" Then ChooseFile(d, file) Else Press(d, "Yes"))
+                form.Close()
+            End Using
+            Assert.True(form.IsDisposed)
+        End Using
+        Dim saved As New Workbook()
+        saved.LoadDocument(file)
+        Assert.Equal(7.0, saved.Worksheets(0)("A1").Value.NumericValue)
+        System.IO.File.Delete(file)
+    End Sub
+
+End Class
+
+''' <summary> Table presets of MainForm (issue 11, job 2). </summary>
+Public Class TablePresetTests
+
+    Private Shared Function Preset(table As Data.Table, name As String, category As String) As ShortcutTable
+        Dim result As New ShortcutTable With {.Table = table, .Name = name, .Category = category, .Type = ShortcutTable.ShortcutType}
+        Return result
+    End Function
+
+    <Fact>
+    Public Sub PresetsGoThroughTheirXmlWithTablesAndCategories()
+        Dim manager As New ShortCutFramework.ShortcutManager()
+        Dim headers As String()
+        Using form As MainForm = OpenMainForm()
+            Dim table As Data.Table = PutLevelsTable(form)
+            headers = table.Columns.Select(Function(c) c.HeaderText).ToArray()
+            Assert.True(manager.AddShortcut(Preset(table, "Levels", "Datum")))
+            Assert.True(manager.AddShortcut(Preset(table, "Plain", "")))
+            Assert.False(manager.AddShortcut(Preset(table, "Levels", "Other")))
+        End Using
+        Dim again As New ShortCutFramework.ShortcutManager()
+        Assert.True(again.XMLStringToShortcuts(manager.ShortcutsToXMLString()))
+        Assert.Equal({"Datum"}, again.GetCategories(ShortcutTable.ShortcutType, False))
+        Assert.Equal({"Plain"}, again.GetShortcutsByCategory(ShortcutTable.ShortcutType, GetType(ShortcutTable), "").Select(Function(p) p.Name))
+        Dim levels As ShortcutTable = CType(again.GetShortcut("Levels", ShortcutTable.ShortcutType, GetType(ShortcutTable)), ShortcutTable)
+        Assert.Equal("Datum", levels.Category)
+        Assert.Equal(headers, levels.Table.Columns.Select(Function(c) c.HeaderText).ToArray())
+        Assert.All(levels.Table.Columns, Sub(c) Assert.Same(levels.Table, c.Table))
+    End Sub
+
+    <Fact>
+    Public Sub PresetsAreKeptInTheSettingsFromOneRunToTheNext()
+        Dim manager As New ShortCutFramework.ShortcutManager()
+        Using form As MainForm = OpenMainForm()
+            manager.AddShortcut(Preset(PutLevelsTable(form), "Levels", "Datum"))
+        End Using
+        Dim stored As Wellalor.RevitAddin.Tables.Configuration.GlobalSettings = CType(Settings("GlobalSettings"), Wellalor.RevitAddin.Tables.Configuration.GlobalSettings)
+        stored.TablePresetsXmlString = manager.ShortcutsToXMLString()
+        Using form As MainForm = OpenMainForm()
+            Assert.Equal(1, Member(Of ShortCutFramework.ShortcutManager)(form, "m_shortcutManager").Count())
+            stored.TablePresetsXmlString = Nothing
+            form.Close()
+        End Using
+        Assert.Equal(manager.ShortcutsToXMLString(), stored.TablePresetsXmlString)
+    End Sub
+
+    <Fact>
+    Public Sub ThePresetMenuOffersSavingOnlyOnASheetWithATable()
+        Using form As MainForm = OpenMainForm()
+            Dim menu As ShortCutDevExpressUI.ShortcutContextMenu = CType(Member(Of DevExpress.XtraBars.BarButtonItem)(form, "bbiShortcuts").DropDownControl, ShortCutDevExpressUI.ShortcutContextMenu)
+            Dim saveItem As DevExpress.XtraBars.BarButtonItem = Member(Of DevExpress.XtraBars.BarButtonItem)(menu, "m_barButtonItem_New")
+            menu.ShowPopup(Point.Empty)
+            Assert.False(saveItem.Enabled)
+            PutLevelsTable(form)
+            menu.ShowPopup(Point.Empty)
+            Assert.True(saveItem.Enabled)
         End Using
     End Sub
 

@@ -181,6 +181,29 @@ Public Class TablesOnSheetTests
     End Sub
 
     <Fact>
+    Public Sub ACalculationAttributeAddedInTheEditDialogBecomesAFormulaColumn()
+        Using form As MainForm = OpenMainForm()
+            NewWallTable(form)
+            ' The edit dialog's "add calculation attribute" as it runs behind its button: the calculation dialog's OK, then the field added.
+            Assert.Empty(Click(form, "bbiEditSchedule", Sub(f)
+                                                             If TypeOf f IsNot TableEditDialog Then Return
+                                                             Using calc As New Wellalor.RevitAddin.Tables.CalculationAttributeEditDialog(Nothing, New List(Of ObjectAttribute))
+                                                                 CType(Member(calc, "beName"), Control).Text = "Copy"
+                                                                 CType(Member(calc, "beFormula"), Control).Text = "=[Mark]"
+                                                                 Invoke(calc, "kbtOK_Click", Nothing, EventArgs.Empty)
+                                                                 Invoke(f, "AddSelectedField", calc.Attribute)
+                                                             End Using
+                                                             f.DialogResult = DialogResult.OK
+                                                         End Sub))
+
+            Dim s As Worksheet = Sheet(form)
+            Dim copy As Integer = Enumerable.Range(0, 4).First(Function(c) s(0, c).Value.ToString() = "Copy")
+            Assert.Equal("=A3", s(2, copy).Formula)
+            Assert.Equal("W2", s(2, copy).Value.ToString())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SingleFieldShowsTheProjectInformationValueInItsCell()
         Using form As MainForm = OpenMainForm()
             Dim doc As Document = Document(form)

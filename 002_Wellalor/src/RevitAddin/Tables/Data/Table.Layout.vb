@@ -143,6 +143,11 @@ Namespace Wellalor.RevitAddin.Tables.Data
             Dim objects As List(Of Object) = If(TryCast(data, List(Of Object)), New List(Of Object) From {data})
             For Each column As TableColumn In Columns
                 If column.DefinedName Is Nothing OrElse (onlyVisible AndAlso Not column.Visible) Then Continue For
+                ' A calculated column always gets the formula built for this row.
+                If Not String.IsNullOrEmpty(column.BoundAttribute.CalcFunction) Then
+                    sheet(rowIndex, column.GetColumnIndex()).Formula = CalculationAttribute.GetFormula(column.BoundAttribute, rowIndex, Columns)
+                    Continue For
+                End If
                 Dim values As List(Of Object) = objects.Select(Function(o) Utils.Helpers.GetDisplayValue(column.BoundAttribute.GetValue(o), column)).ToList()
                 Dim value As Object = If(objects.Count = 1 AndAlso column.CalculationType = CalculationType.Standard, values(0), Calculate(column.CalculationType, values))
                 ' A formula the user put in a cell stays when the settings say to ignore such cells on update.
