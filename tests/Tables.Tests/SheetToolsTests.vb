@@ -266,12 +266,29 @@ Public Class SheetToolsTests
             PutLevelsTable(form)
             main("A2").SetValue("Renamed")
             other(2, otherKey).SetValue("999")
-            Click(form, "bbiDCompareSimple")
+            Dim shown As New List(Of String)
+            Using Answer(Of Form)(Sub(d) d.Close(), shown)
+                Click(form, "bbiDCompareSimple")
+            End Using
+            Assert.Empty(shown)
             Assert.Equal(Color.LightYellow.ToArgb(), main("A2").Fill.BackgroundColor.ToArgb())
             Assert.Equal(Color.LightYellow.ToArgb(), other("A2").Fill.BackgroundColor.ToArgb())
             Assert.Equal(Color.LightSalmon.ToArgb(), main("A3").Fill.BackgroundColor.ToArgb())
             Assert.Equal(Color.LightSalmon.ToArgb(), other("A3").Fill.BackgroundColor.ToArgb())
             Assert.True(main("A1").Fill.BackgroundColor.IsEmpty)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RestyleGivesTheTablesOfTheSheetTheirFormatBack()
+        Using form As MainForm = OpenMainForm()
+            Dim table As Data.Table = PutLevelsTable(form)
+            Dim ws As Worksheet = Sheet(form)
+            ws.Workbook.Styles.Add("Marked").Font.Bold = True
+            table.FormatOptions.OddRowStyle.StyleName = "Marked"
+            Click(form, "bbiUpdateTableStyles")
+            Assert.Equal("Marked", ws("A2").Style.Name)
+            Assert.NotEqual("Marked", ws("A3").Style.Name)
         End Using
     End Sub
 
@@ -323,6 +340,34 @@ Public Class WorkbookFileTests
             Dim table As Data.Table = CType(Store("GetTable", ws), Data.Table)
             Assert.Equal(headers, table.Columns.Select(Function(c) c.HeaderText).ToArray())
         End Using
+        System.IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub ARecentFileOpensAgainAndSaveWritesItInPlace()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "tables-" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Using form As MainForm = OpenMainForm()
+            PutLevelsTable(form)
+            Using Answer(Of Form)(Sub(d) ChooseFile(d, file))
+                Command(form, DevExpress.XtraSpreadsheet.Commands.SpreadsheetCommandId.FileSaveAs)
+            End Using
+            Command(form, DevExpress.XtraSpreadsheet.Commands.SpreadsheetCommandId.FileNew)
+            Dim label As Control = Member(Of Control)(form, "pcAppMenuFileLabels").Controls.OfType(Of DevExpress.XtraBars.Ribbon.AppMenuFileLabel)().Single(Function(l) CStr(l.Tag) = file)
+            GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(label, {EventArgs.Empty})
+            Dim ws As Worksheet = Sheet(form)
+            Assert.Equal(file, ws.Workbook.Path)
+            Assert.NotNull(Store("GetTable", ws))
+
+            ws("E1").Value = 9
+            Command(form, DevExpress.XtraSpreadsheet.Commands.SpreadsheetCommandId.FileSave)
+            Dim waited As Stopwatch = Stopwatch.StartNew()
+            While ws.Workbook.Modified AndAlso waited.ElapsedMilliseconds < 5000
+                System.Windows.Forms.Application.DoEvents()
+            End While
+        End Using
+        Dim saved As New Workbook()
+        saved.LoadDocument(file)
+        Assert.Equal(9.0, saved.Worksheets(0)("E1").Value.NumericValue)
         System.IO.File.Delete(file)
     End Sub
 
@@ -407,6 +452,25 @@ Public Class TablePresetTests
     End Sub
 
     <Fact>
+    Public Sub AnExportedSetImportsOnlyThePresetsNotYetThere()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "presets-" & Guid.NewGuid().ToString("N") & ".xml")
+        Dim manager As New ShortCutFramework.ShortcutManager()
+        Dim other As New ShortCutFramework.ShortcutManager()
+        Using form As MainForm = OpenMainForm()
+            Dim table As Data.Table = PutLevelsTable(form)
+            manager.AddShortcut(Preset(table, "Levels", "Datum"))
+            manager.AddShortcut(Preset(table, "Plain", ""))
+            other.AddShortcut(Preset(table, "Plain", ""))
+        End Using
+        Assert.Equal(ShortCutFramework.ShortcutSource.SourceError.NONE, manager.ExportSources(file))
+        Dim imported, total As Integer
+        Assert.Equal(ShortCutFramework.ShortcutSource.SourceError.NONE, other.ImportSource(file, imported, total))
+        Assert.Equal({1, 2}, {imported, total})
+        Assert.Equal("Datum", other.GetShortcut("Levels", ShortcutTable.ShortcutType, GetType(ShortcutTable)).Category)
+        System.IO.File.Delete(file)
+    End Sub
+
+    <Fact>
     Public Sub PresetsAreKeptInTheSettingsFromOneRunToTheNext()
         Dim manager As New ShortCutFramework.ShortcutManager()
         Using form As MainForm = OpenMainForm()
@@ -432,6 +496,38 @@ Public Class TablePresetTests
             PutLevelsTable(form)
             menu.ShowPopup(Point.Empty)
             Assert.True(saveItem.Enabled)
+        End Using
+    End Sub
+
+End Class
+
+''' <summary> Settings, About and Help of MainForm (issue 11, job 4). </summary>
+Public Class SettingsTests
+
+    <Fact>
+    Public Sub SettingsButtonStoresTheEditedSettings()
+        Using form As MainForm = OpenMainForm()
+            Dim stored As Wellalor.RevitAddin.Tables.Configuration.GlobalSettings = CType(Settings("GlobalSettings"), Wellalor.RevitAddin.Tables.Configuration.GlobalSettings)
+            stored.IgnoreCellWithFormulaOnUpdate = False
+            Using Answer(Of SettingDialog)(Sub(d)
+                                               Member(Of CheckBox)(d, "cbIgnoreCellWithFormula").Checked = True
+                                               d.DialogResult = DialogResult.OK
+                                           End Sub)
+                Member(Of SimpleButton)(form, "sbSettings").PerformClick()
+            End Using
+            Settings.Reload()
+            Assert.True(CType(Settings("GlobalSettings"), Wellalor.RevitAddin.Tables.Configuration.GlobalSettings).IgnoreCellWithFormulaOnUpdate)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsTheProductAndItsVersion()
+        Using form As MainForm = OpenMainForm()
+            Dim shown As New List(Of String)
+            Using Answer(Of AboutBox)(Sub(d) d.Close(), shown)
+                Click(form, "iAbout")
+            End Using
+            Assert.Contains(GetType(MainForm).Assembly.GetName().Version.ToString(), Assert.Single(shown))
         End Using
     End Sub
 

@@ -41,9 +41,9 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 ' Key and hidden columns are left out of the compared values, so differences in
                 ' them never mark a row as changed.
                 If Not (column.IsKey Or Not column.Visible) Then
-                    ' Columns are paired by name, not position, so the two tables may order their
-                    ' columns differently.
-                    Dim matchingColumn As Wellalor.RevitAddin.Tables.Data.TableColumn = compTable.Columns.FirstOrDefault(Function(c) c.Name = column.Name)
+                    ' Columns are paired by header text, not position, so the two tables may order
+                    ' their columns differently.
+                    Dim matchingColumn As Wellalor.RevitAddin.Tables.Data.TableColumn = compTable.Columns.FirstOrDefault(Function(c) c.HeaderText = column.HeaderText)
                     If matchingColumn IsNot Nothing Then
                         mappings.Add(New CompTableMapping With {.ActiveTableColumnIndex = column.GetColumnIndex(), .ComparingTableColumnIndex = matchingColumn.GetColumnIndex()})
                     End If

@@ -1128,6 +1128,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             AddHandler Me.iHelp.ItemClick, AddressOf OpenHelp
             AddHandler Me.bbiHelp.ItemClick, AddressOf OpenHelp
             AddHandler Me.bbiTesting_GetSelectedObjects.ItemClick, AddressOf ShowSelectedObjects
+            AddHandler Me.bbiImportScheduleTest.ItemClick, AddressOf NewSchedule
             InitializeRibbonLayout()
             Me.ResumeLayout(False)
             Me.PerformLayout()

@@ -4,8 +4,8 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
         ''' <summary>
         ''' Places the designer's ribbon pages, groups and items: the add-in's page, the spreadsheet's
-        ''' pages of set 1 (their contextual pages stay hidden) and the skins page. Items that have no
-        ''' command or no handler stay out.
+        ''' pages of set 1 (their contextual pages stay hidden), the application menu, the skins and the
+        ''' debug page. Items that have no command or no handler stay out.
         ''' </summary>
         Private Sub InitializeRibbonLayout()
             Me.ClientSize = New System.Drawing.Size(1100, 700)
@@ -50,7 +50,8 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             RibbonPageGroup8.Text = "Elements"
             AddLinks(BarSubItem4.ItemLinks, bbiCreateLevels, "Levels", bbiCreateViews, "Views", bbiCreateSheets, "Sheets", bbiCreateRooms, "Rooms")
             AddLinks(RibbonPageGroup8.ItemLinks, BarSubItem4, "Create", bbiRenameElements, "Rename elements", bbiDeleteElements, "Delete elements",
-                     bbiSelectInRevit, "Select in Revit", bbiPreview, "Preview", bbiShowValueList, "Show value list", bbiResetGraphicsOverrides, "Reset graphics overrides")
+                     bbiSelectInRevit, "Select in Revit", bbiPreview, "Preview", bbiShowValueList, "Show value list", bbiResetGraphicsOverrides, "Reset graphics overrides",
+                     bbiCopyToProject, "Copy to project")
 
             RibbonPageGroup9.Text = "Sheet tools"
             AddLinks(RibbonPageGroup9.ItemLinks, bbiNumberingDialog, "Numbering", bbiCopyToColumn, "Copy to column", bbiNewStyle, "New style",
@@ -125,7 +126,12 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             skinsRibbonPageGroup.Text = "Skins"
             AddLinks(skinsRibbonPageGroup.ItemLinks, rgbiSkins, "Skins")
             rpSkins.Groups.Add(skinsRibbonPageGroup)
-            ribbonControl.Pages.AddRange({rpRevit, HomeRibbonPage1, InsertRibbonPage1, PageLayoutRibbonPage1, FormulasRibbonPage1, DataRibbonPage1, ReviewRibbonPage1, ViewRibbonPage1, rpSkins})
+            ' The debug page holds the debug items whose handlers are built.
+            rpDebug.Text = "Debug"
+            rpgDebug.Text = "Debug"
+            AddLinks(rpgDebug.ItemLinks, bbiTest1, "Test 1", bbiTesting_GetSelectedObjects, "Get selected objects")
+            rpDebug.Groups.Add(rpgDebug)
+            ribbonControl.Pages.AddRange({rpRevit, HomeRibbonPage1, InsertRibbonPage1, PageLayoutRibbonPage1, FormulasRibbonPage1, DataRibbonPage1, ReviewRibbonPage1, ViewRibbonPage1, rpSkins, rpDebug})
         End Sub
 
         ''' <summary> Links each item to the list, giving an item without a caption the caption that follows it. </summary>
