@@ -40,15 +40,6 @@ Public Class TablesOnSheetTests
         Return form
     End Function
 
-    ''' <summary> A member of the sheet-to-table binding, WorkbookData.WorkbookDataStore. </summary>
-    Private Shared Function Store(name As String, ParamArray args() As Object) As Object
-        Return GetType(MainForm).Assembly.GetType("WorkbookData.WorkbookDataStore").GetMethod(name, Flags).Invoke(Nothing, args)
-    End Function
-
-    Private Shared Function Sheet(form As MainForm) As Worksheet
-        Return CType(Member(form, "sscMain"), DevExpress.XtraSpreadsheet.SpreadsheetControl).ActiveWorksheet
-    End Function
-
     ''' <summary> The used cells of the sheet as text, a line a row, cells split by "|". </summary>
     Private Shared Function Cells(s As Worksheet) As String
         Dim used As Range = s.GetUsedRange()
