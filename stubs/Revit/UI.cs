@@ -211,32 +211,15 @@ namespace Autodesk.Revit.UI
         public void Close() { }
     }
 
-    /// <summary>Shows the given view of a document: the plan outlines of the elements it shows.</summary>
-    public class PreviewControl : System.Windows.Controls.UserControl, IDisposable
+    /// <summary>A view of a document for a WPF host: holds the view's own zoom; it draws nothing (plain stand-in).</summary>
+    public class PreviewControl : System.Windows.UIElement, IDisposable
     {
         public PreviewControl(Document d, ElementId viewId)
         {
             var v = d.GetElement(viewId) as View ?? throw new Autodesk.Revit.Exceptions.ArgumentException("viewId", "No such view.");
-            UIView = new UIView(d.Application == null ? new UIDocument(d) : new UIDocument(d), v);
-            var canvas = new System.Windows.Controls.Canvas { Background = System.Windows.Media.Brushes.White, ClipToBounds = true };
-            Content = canvas;
-            SizeChanged += (s, e) => Draw(canvas, d, v);
+            UIView = new UIView(new UIDocument(d), v);
         }
         public UIView UIView { get; }
-        void Draw(System.Windows.Controls.Canvas c, Document d, View v)
-        {
-            c.Children.Clear();
-            var z = UIView.GetZoomCorners(); double w = Math.Max(1e-6, z[1].X - z[0].X), h = Math.Max(1e-6, z[1].Y - z[0].Y);
-            var k = Math.Min(ActualWidth / w, ActualHeight / h) * 0.9;
-            System.Windows.Point P(XYZ p) => new System.Windows.Point((p.X - z[0].X) * k + 5, ActualHeight - ((p.Y - z[0].Y) * k + 5));
-            foreach (var e in d.elems.Values.Where(v.Shows))
-            {
-                var b = e.get_BoundingBox(null); if (b == null) continue;
-                var r = new System.Windows.Shapes.Rectangle { Width = Math.Max(1, (b.Max.X - b.Min.X) * k), Height = Math.Max(1, (b.Max.Y - b.Min.Y) * k), Stroke = System.Windows.Media.Brushes.Black };
-                System.Windows.Controls.Canvas.SetLeft(r, P(b.Min).X); System.Windows.Controls.Canvas.SetTop(r, P(b.Max).Y);
-                c.Children.Add(r);
-            }
-        }
         public void Dispose() { }
     }
 

@@ -400,6 +400,23 @@ Public Class TablesOnSheetTests
     End Sub
 
     <Fact>
+    Public Sub PreviewSelectsTheRowsElementAndZoomsItsViewToTheElementWithAMargin()
+        Using form As MainForm = OpenMainForm()
+            NewWallTable(form)
+            Sheet(form).Selection = Sheet(form)(2, 0)
+
+            Assert.Empty(Click(form, "bbiPreview"))
+
+            Dim preview As ElementPreview = CType(Member(form, "ePreview"), ElementPreview)
+            Dim box As BoundingBoxXYZ = Document(form).GetElement(New ElementId(23)).BoundingBox(preview.RevitView)
+            Dim corners As IList(Of XYZ) = CType(Member(Member(preview, "ehElementPreviewHost"), "Child"), PreviewControl).UIView.GetZoomCorners()
+            Assert.True(preview.Visible)
+            Assert.Equal({23}, CType(Member(form, "m_uiDoc"), UIDocument).Selection.GetElementIds().Select(Function(id) id.IntegerValue))
+            Assert.True(corners(0).IsAlmostEqualTo(box.Min - (box.Max - box.Min) / 2) AndAlso corners(1).IsAlmostEqualTo(box.Max + (box.Max - box.Min) / 2))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ResetGraphicOverridesClearsThoseOfTheSelectedRowsElementsInTheActiveView()
         Using form As MainForm = OpenMainForm()
             Dim doc As Document = Document(form)
