@@ -77,7 +77,7 @@ Public Class ListsAndReportsTests
     <Fact>
     Public Sub SpecialListsPutTheModelsElementsOfTheirKindOnTheSheet()
         Dim lists As New Dictionary(Of String, String()) From {
-            {"bbiSLSheets", {"Ground Floor"}}, {"bbiSLMaterials", {"Concrete", "Brick"}}, {"bbiSLFillPatterns", {"Solid fill"}},
+            {"bbiSLSheets", {"Ground Floor"}}, {"bbiSLMaterials", {"Concrete", "Brick"}}, {"bbiSLFillPatterns", {"Solid fill"}}, {"bbiSLLinePatterns", {"Dash"}},
             {"bbiSLFilters", {"Fire Walls"}}, {"bbiSLFamilies", {"Single Door", "A1 Title Block"}}, {"bbiSLDimensionsTypes", {"Linear 2.5mm"}},
             {"bbiSLTextnotesTypes", {"2.5mm Arial"}}, {"bbiSLDetailGroupTypes", {"Door Notes"}}, {"bbiSLModelGroupTypes", {"Desk Group"}},
             {"bbiSLObjectStyles", {"Thin Lines"}}, {"bbiSLSharedParameters", {"Fire Rating", "Cost Center"}}}
@@ -114,7 +114,7 @@ Public Class ListsAndReportsTests
             Click(form, "bbiSLWorksets")
             Assert.Equal({"Architecture", "Shared Levels and Grids"}, Rows(form, 5).Skip(1).Select(Function(r) r.Split("|"c)(4)))
             NewSheet(form)
-            Run(form, "bbiCategoriesTable_ItemClick")
+            Click(form, "bbiCategoriesTable")
             Assert.Contains("Walls|OST_Walls|Model", Rows(form, 3))
         End Using
     End Sub
@@ -147,6 +147,21 @@ Public Class ListsAndReportsTests
     End Sub
 
     <Fact>
+    Public Sub SharedParameterMatrixMarksTheChosenCategoriesEachParameterIsBoundTo()
+        Using form As MainForm = OpenMainForm(), dialogs As IDisposable = Answer(Of Form)(Sub(d)
+                                                                                             If TypeOf d Is CategoriesDialog Then
+                                                                                                 For Each item As Object In Member(Of IEnumerable)(d, "_items")
+                                                                                                     If item.Name = "Walls" OrElse item.Name = "Rooms" Then item.Selected = True
+                                                                                                 Next
+                                                                                             End If
+                                                                                             d.DialogResult = DialogResult.OK
+                                                                                         End Sub)
+            Click(form, "bbiSharedParameterCategoryMatrix")
+            Assert.Equal({"k_SHAREDPARAMETER|Rooms|Walls", "Fire Rating||X"}, Rows(form, 6).Take(2).Select(Function(r) String.Join("|", r.Split("|"c).Where(Function(c, i) i = 0 OrElse i > 3))))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CreatedLevelRowIsANewLevelInTheSavedModel()
         Dim saved As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".xml")
         Using form As MainForm = OpenMainForm(), dialogs As IDisposable = Answer(Of TableEditDialog)(Sub(d) d.DialogResult = DialogResult.OK)
@@ -161,6 +176,20 @@ Public Class ListsAndReportsTests
         Dim level As Level = New FilteredElementCollector(reopened).OfClass(GetType(Level)).Cast(Of Level)().Single(Function(l) l.Name = "Level 3")
         Assert.Equal(6 / 0.3048, level.Elevation, 6)
         File.Delete(saved)
+    End Sub
+
+    <Fact>
+    Public Sub CreatedGridRowIsANewGridInTheModel()
+        Using form As MainForm = OpenMainForm(), dialogs As IDisposable = Answer(Of TableEditDialog)(Sub(d)
+                                                                                                        Dim number As ObjectAttribute = Member(Of IEnumerable(Of ObjectAttribute))(d, "listAvailableAttributes").First(Function(a) a.Name = "Number")
+                                                                                                        GetType(TableEditDialog).GetMethod("AddSelectedField", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(ObjectAttribute)}, Nothing).Invoke(d, {number})
+                                                                                                        d.DialogResult = DialogResult.OK
+                                                                                                    End Sub)
+            Click(form, "bbiCreateGrids")
+            Sheet(form)("A2").SetValue("C")
+            Click(form, "bbiApplyChangesInCurrentSheet")
+            Assert.Equal({"A", "1", "2"}, New FilteredElementCollector(Utils.MyRegistry.ActiveUIDocument.Document).OfClass(GetType(Grid)).Select(Function(g) g.Name))
+        End Using
     End Sub
 
     <Fact>

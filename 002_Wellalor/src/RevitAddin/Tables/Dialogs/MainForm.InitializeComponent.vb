@@ -24,6 +24,8 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             End Try
         End Sub
 
+        Friend WithEvents bbiSLLinePatterns, bbiCategoriesTable, bbiSharedParameterCategoryMatrix, bbiCreateGrids As DevExpress.XtraBars.BarButtonItem
+
         ''' <summary> Creates the designer fields, places the ribbon and the spreadsheet, and wires the handlers named after them. </summary>
         <System.Diagnostics.DebuggerStepThrough()>
         Private Sub InitializeComponent()
@@ -189,6 +191,10 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Me.bbiCreateViews = New DevExpress.XtraBars.BarButtonItem()
             Me.bbiCreateSheets = New DevExpress.XtraBars.BarButtonItem()
             Me.bbiCreateRooms = New DevExpress.XtraBars.BarButtonItem()
+            Me.bbiCreateGrids = New DevExpress.XtraBars.BarButtonItem()
+            Me.bbiSLLinePatterns = New DevExpress.XtraBars.BarButtonItem()
+            Me.bbiCategoriesTable = New DevExpress.XtraBars.BarButtonItem()
+            Me.bbiSharedParameterCategoryMatrix = New DevExpress.XtraBars.BarButtonItem()
             Me.bbiCreateWorksets = New DevExpress.XtraBars.BarButtonItem()
             Me.bbiCreateMaterials = New DevExpress.XtraBars.BarButtonItem()
             Me.bbiDeleteElements = New DevExpress.XtraBars.BarButtonItem()
@@ -1098,6 +1104,10 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             AddHandler Me.bbiSLViews.ItemClick, AddressOf bbiSLViews_ItemClick
             AddHandler Me.bbiSLViewTemplates.ItemClick, AddressOf bbiSLViewTemplates_ItemClick
             AddHandler Me.bbiSLFillPatterns.ItemClick, AddressOf bbiSLFillPatterns_ItemClick
+            AddHandler Me.bbiSLLinePatterns.ItemClick, AddressOf bbiSLLinePatterns_ItemClick
+            AddHandler Me.bbiCategoriesTable.ItemClick, AddressOf bbiCategoriesTable_ItemClick
+            AddHandler Me.bbiSharedParameterCategoryMatrix.ItemClick, AddressOf bbiSharedParameterCategoryMatrix_ItemClick
+            AddHandler Me.bbiCreateGrids.ItemClick, AddressOf bbiCreateGrids_ItemClick
             AddHandler Me.bbiSLIndependentTags.ItemClick, AddressOf bbiSLIndependentTags_ItemClick
             AddHandler Me.bbiSLModelGroupTypes.ItemClick, AddressOf bbiSLModelGroupTypes_ItemClick
             AddHandler Me.bbiModelElementsAll.ItemClick, AddressOf bbiModelElements_ItemClick

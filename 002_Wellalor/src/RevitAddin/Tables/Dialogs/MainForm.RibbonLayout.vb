@@ -32,9 +32,9 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
             RibbonPageGroup6.Text = "Special lists"
             AddLinks(BarSubItem3.ItemLinks, bbiSLViews, "Views", bbiSLViewTemplates, "View templates", bbiSLSheets, "Sheets", bbiSLFilters, "Filters",
-                     bbiSLMaterials, "Materials", bbiSLFillPatterns, "Fill patterns", bbiSLFamilies, "Families", bbiSLDimensionsTypes, "Dimension types",
+                     bbiSLMaterials, "Materials", bbiSLFillPatterns, "Fill patterns", bbiSLLinePatterns, "Line patterns", bbiSLFamilies, "Families", bbiSLDimensionsTypes, "Dimension types",
                      bbiSLTextnotesTypes, "Text note types", bbiSLIndependentTags, "Independent tags", bbiSLObjectStyles, "Object styles",
-                     bbiSLSharedParameters, "Shared parameters", bbiSLWorksets, "Worksets")
+                     bbiSLSharedParameters, "Shared parameters", bbiSLWorksets, "Worksets", bbiCategoriesTable, "Categories table")
             AddLinks(BarSubItem8.ItemLinks, bbiSLDetailGroupInstances, "Detail group instances", bbiSLDetailGroupTypes, "Detail group types")
             AddLinks(BarSubItem9.ItemLinks, bbiSLModelGroupInstances, "Model group instances", bbiSLModelGroupTypes, "Model group types")
             AddLinks(BarSubItem7.ItemLinks, bbiAllInstanceElements, "All instance elements", bbiAllInstanceElementsOfActiveView, "All instance elements of active view",
@@ -44,11 +44,11 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
             RibbonPageGroup7.Text = "Reports"
             AddLinks(bbiBenchmarks.ItemLinks, bbiBenchmarksPlacedRooms, "Placed rooms", bbiBenchmarksViewsOnSheets, "Views on sheets")
-            AddLinks(RibbonPageGroup7.ItemLinks, bbiModelBasedReport, "Model based report", bbiTypeReports, "Type reports", bbiBenchmarks, "Benchmarks",
+            AddLinks(RibbonPageGroup7.ItemLinks, bbiModelBasedReport, "Model based report", bbiTypeReports, "Type reports", bbiSharedParameterCategoryMatrix, "Shared parameter category matrix", bbiBenchmarks, "Benchmarks",
                      bbiViewFamilyTypes, "View family types", bbiElementsOnWorksetsReport, "Elements on worksets")
 
             RibbonPageGroup8.Text = "Elements"
-            AddLinks(BarSubItem4.ItemLinks, bbiCreateLevels, "Levels", bbiCreateViews, "Views", bbiCreateSheets, "Sheets", bbiCreateRooms, "Rooms")
+            AddLinks(BarSubItem4.ItemLinks, bbiCreateLevels, "Levels", bbiCreateViews, "Views", bbiCreateSheets, "Sheets", bbiCreateGrids, "Grids", bbiCreateRooms, "Rooms")
             AddLinks(RibbonPageGroup8.ItemLinks, BarSubItem4, "Create", bbiRenameElements, "Rename elements", bbiDeleteElements, "Delete elements",
                      bbiSelectInRevit, "Select in Revit", bbiPreview, "Preview", bbiShowValueList, "Show value list", bbiResetGraphicsOverrides, "Reset graphics overrides",
                      bbiCopyToProject, "Copy to project")
