@@ -11,33 +11,8 @@ Imports Wellalor.RevitAddin.Tables.Dialogs
 Public Class TablesOnSheetTests
     Private Const Flags As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
 
-    Private Shared Function Member(target As Object, name As String) As Object
-        Dim t As Type = If(TypeOf target Is Type, CType(target, Type), target.GetType())
-        Dim o As Object = If(TypeOf target Is Type, Nothing, target)
-        Do
-            Dim p As PropertyInfo = t.GetProperty(name, Flags Or BindingFlags.DeclaredOnly)
-            If p IsNot Nothing Then Return p.GetValue(o)
-            Dim f As FieldInfo = t.GetField(name, Flags Or BindingFlags.DeclaredOnly)
-            If f IsNot Nothing Then Return f.GetValue(o)
-            t = t.BaseType
-        Loop
-    End Function
-
     Private Shared Function Invoke(target As Object, name As String, ParamArray args() As Object) As Object
         Return target.GetType().GetMethods(Flags).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length).Invoke(target, args)
-    End Function
-
-    ''' <summary> The sample model opened as MainCommand opens it before its licence check, and MainForm shown on it. </summary>
-    Private Shared Function OpenMainForm() As MainForm
-        Dim revit As New Autodesk.Revit.ApplicationServices.Application()
-        revit.OpenDocumentFile(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sample.model.xml"))
-        Dim uiDoc As UIDocument = New UIApplication(revit).ActiveUIDocument
-        Wellalor.RevitAddin.Tables.Utils.MyRegistry.Initialize(uiDoc)
-        Dim settings As Object = GetType(MainForm).Assembly.GetType("My.MySettings").GetProperty("Default").GetValue(Nothing)
-        If Member(settings, "GlobalSettings") Is Nothing Then settings.GetType().GetProperty("GlobalSettings").SetValue(settings, New Wellalor.RevitAddin.Tables.Configuration.GlobalSettings())
-        Dim form As New MainForm(uiDoc)
-        WithDialogs(form, AddressOf form.Show)
-        Return form
     End Function
 
     ''' <summary> The used cells of the sheet as text, a line a row, cells split by "|". </summary>
@@ -46,16 +21,12 @@ Public Class TablesOnSheetTests
         Return String.Join(vbLf, Enumerable.Range(used.TopRowIndex, used.RowCount).Select(Function(r) String.Join("|", Enumerable.Range(used.LeftColumnIndex, used.ColumnCount).Select(Function(c) s(r, c).Value.ToString()))))
     End Function
 
-    Private Shared Function Texts(c As Control) As String
-        Return c.Text & " " & String.Join(" ", c.Controls.Cast(Of Control)().Select(AddressOf Texts))
-    End Function
-
     ''' <summary>
     ''' Clicks the ribbon item while a timer answers each dialog it opens; a dialog the answer leaves
     ''' open is noted and cancelled. Returns the notes.
     ''' </summary>
     Private Shared Function Click(form As MainForm, item As String, Optional answer As Action(Of Form) = Nothing) As List(Of String)
-        Return WithDialogs(form, Sub() CType(Member(form, item), DevExpress.XtraBars.BarItem).PerformClick(), answer)
+        Return WithDialogs(form, Sub() Member(Of DevExpress.XtraBars.BarItem)(form, item).PerformClick(), answer)
     End Function
 
     Private Shared Function WithDialogs(form As Form, work As Action, Optional answer As Action(Of Form) = Nothing) As List(Of String)
@@ -69,8 +40,7 @@ Public Class TablesOnSheetTests
                                                 shown.Add("answer: " & ex.Message)
                                             End Try
                                             If f.DialogResult = DialogResult.None Then
-                                                Dim message As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                                shown.Add(f.GetType().Name & ": " & If(message Is Nothing, Texts(f), CStr(message.GetValue(f))))
+                                                shown.Add(f.GetType().Name & ": " & Text(f))
                                                 f.DialogResult = DialogResult.Cancel
                                             End If
                                         Next
@@ -85,12 +55,12 @@ Public Class TablesOnSheetTests
     Private Shared Function NewTableAnswer(categories As String(), attributes As String()) As Action(Of Form)
         Return Sub(f As Form)
                    If TypeOf f Is CategoriesDialog Then
-                       For Each item As Object In CType(Member(f, "_items"), IEnumerable)
-                           If categories.Contains(CStr(Member(item, "Name"))) Then item.GetType().GetProperty("Selected").SetValue(item, True)
+                       For Each item As Object In Member(Of IEnumerable)(f, "_items")
+                           If categories.Contains(Member(Of String)(item, "Name")) Then item.GetType().GetProperty("Selected").SetValue(item, True)
                        Next
                        f.DialogResult = DialogResult.OK
                    ElseIf TypeOf f Is TableEditDialog Then
-                       Dim available As IEnumerable(Of ObjectAttribute) = CType(Member(f, "listAvailableAttributes"), IEnumerable(Of ObjectAttribute))
+                       Dim available As IEnumerable(Of ObjectAttribute) = Member(Of IEnumerable(Of ObjectAttribute))(f, "listAvailableAttributes")
                        For Each name As String In attributes
                            Invoke(f, "AddSelectedField", available.First(Function(a) a.Name = name AndAlso a.Source = AttributeSource.Element))
                        Next
@@ -105,7 +75,7 @@ Public Class TablesOnSheetTests
     End Function
 
     Private Shared Function Document(form As MainForm) As Document
-        Return CType(Member(form, "m_Doc"), Document)
+        Return Member(Of Document)(form, "m_Doc")
     End Function
 
     Private Shared Function Mark(doc As Document, id As Integer) As String
@@ -179,8 +149,8 @@ Public Class TablesOnSheetTests
             Assert.Empty(Click(form, "bbiEditSchedule", Sub(f)
                                                              If TypeOf f IsNot TableEditDialog Then Return
                                                              Using calc As New Wellalor.RevitAddin.Tables.CalculationAttributeEditDialog(Nothing, New List(Of ObjectAttribute))
-                                                                 CType(Member(calc, "beName"), Control).Text = "Copy"
-                                                                 CType(Member(calc, "beFormula"), Control).Text = "=[Mark]"
+                                                                 Member(Of Control)(calc, "beName").Text = "Copy"
+                                                                 Member(Of Control)(calc, "beFormula").Text = "=[Mark]"
                                                                  Invoke(calc, "kbtOK_Click", Nothing, EventArgs.Empty)
                                                                  Invoke(f, "AddSelectedField", calc.Attribute)
                                                              End Using
@@ -315,7 +285,7 @@ Public Class TablesOnSheetTests
 
             ' a refresh keeps the user's formula when the settings say so, and shows the model's value elsewhere
             Dim settings As Object = GetType(MainForm).Assembly.GetType("My.MySettings").GetProperty("Default").GetValue(Nothing)
-            Dim globals As Wellalor.RevitAddin.Tables.Configuration.GlobalSettings = CType(Member(settings, "GlobalSettings"), Wellalor.RevitAddin.Tables.Configuration.GlobalSettings)
+            Dim globals As Wellalor.RevitAddin.Tables.Configuration.GlobalSettings = Member(Of Wellalor.RevitAddin.Tables.Configuration.GlobalSettings)(settings, "GlobalSettings")
             globals.IgnoreCellWithFormulaOnUpdate = True
             Try
                 s.Selection = s.Range.FromLTRB(0, 0, 1, 5)
@@ -333,14 +303,14 @@ Public Class TablesOnSheetTests
         Dim saved As String = Path.GetTempFileName() & ".xlsx"
         Using form As MainForm = OpenMainForm()
             NewWallTable(form)
-            CType(Member(form, "sscMain"), DevExpress.XtraSpreadsheet.SpreadsheetControl).SaveDocument(saved, DocumentFormat.Xlsx)
+            Member(Of DevExpress.XtraSpreadsheet.SpreadsheetControl)(form, "sscMain").SaveDocument(saved, DocumentFormat.Xlsx)
             Dim xml As String = Sheet(form).Workbook.CustomXmlParts(0).CustomXmlPartDocument.InnerXml
             Assert.DoesNotContain("Wall User Height", xml)
         End Using
         Using form As MainForm = OpenMainForm()
-            Dim control As DevExpress.XtraSpreadsheet.SpreadsheetControl = CType(Member(form, "sscMain"), DevExpress.XtraSpreadsheet.SpreadsheetControl)
+            Dim control As DevExpress.XtraSpreadsheet.SpreadsheetControl = Member(Of DevExpress.XtraSpreadsheet.SpreadsheetControl)(form, "sscMain")
             control.LoadDocument(saved, DocumentFormat.Xlsx)
-            Store("LoadFromCustomXml", control.Document, Member(form, "m_uiDoc"))
+            Store("LoadFromCustomXml", control.Document, Member(Of Object)(form, "m_uiDoc"))
             Dim table As Table = Assert.IsType(Of Table)(Store("GetTable", Sheet(form)))
 
             Assert.Equal({"Mark", "Wall User Height", "UniqueId"}, table.Columns.Select(Function(c) c.BoundAttribute.Name))
@@ -373,7 +343,7 @@ Public Class TablesOnSheetTests
 
             Assert.Empty(Click(form, "bbiDeleteElements", Sub(f)
                                                                If TypeOf f IsNot Wellalor.RevitAddin.Tables.FormLogging Then Return
-                                                               log = Texts(f)
+                                                               log = Text(f)
                                                                f.DialogResult = DialogResult.Yes
                                                            End Sub))
             System.Windows.Forms.Application.DoEvents()
@@ -393,7 +363,7 @@ Public Class TablesOnSheetTests
 
             Assert.Empty(Click(form, "bbiSelectInRevit"))
 
-            Dim uiDoc As UIDocument = CType(Member(form, "m_uiDoc"), UIDocument)
+            Dim uiDoc As UIDocument = Member(Of UIDocument)(form, "m_uiDoc")
             Assert.Equal({22, 23}, uiDoc.Selection.GetElementIds().Select(Function(id) id.IntegerValue).OrderBy(Function(i) i))
             Assert.Equal({22, 23}, uiDoc.ShownElementIds.Select(Function(id) id.IntegerValue).OrderBy(Function(i) i))
         End Using
@@ -407,11 +377,11 @@ Public Class TablesOnSheetTests
 
             Assert.Empty(Click(form, "bbiPreview"))
 
-            Dim preview As ElementPreview = CType(Member(form, "ePreview"), ElementPreview)
+            Dim preview As ElementPreview = Member(Of ElementPreview)(form, "ePreview")
             Dim box As BoundingBoxXYZ = Document(form).GetElement(New ElementId(23)).BoundingBox(preview.RevitView)
-            Dim corners As IList(Of XYZ) = CType(Member(Member(preview, "ehElementPreviewHost"), "Child"), PreviewControl).UIView.GetZoomCorners()
+            Dim corners As IList(Of XYZ) = Member(Of PreviewControl)(Member(Of Object)(preview, "ehElementPreviewHost"), "Child").UIView.GetZoomCorners()
             Assert.True(preview.Visible)
-            Assert.Equal({23}, CType(Member(form, "m_uiDoc"), UIDocument).Selection.GetElementIds().Select(Function(id) id.IntegerValue))
+            Assert.Equal({23}, Member(Of UIDocument)(form, "m_uiDoc").Selection.GetElementIds().Select(Function(id) id.IntegerValue))
             Assert.True(corners(0).IsAlmostEqualTo(box.Min - (box.Max - box.Min) / 2) AndAlso corners(1).IsAlmostEqualTo(box.Max + (box.Max - box.Min) / 2))
         End Using
     End Sub
@@ -445,10 +415,10 @@ Public Class TablesOnSheetTests
             Dim menu As New DevExpress.XtraSpreadsheet.Menu.SpreadsheetPopupMenu()
             menu.Items.Add(New DevExpress.XtraSpreadsheet.Menu.SpreadsheetMenuItem("Copy", Nothing))
 
-            WithDialogs(form, Sub() Invoke(form, "sscMain_PopupMenuShowing", Member(form, "sscMain"), New DevExpress.XtraSpreadsheet.PopupMenuShowingEventArgs(menu, DevExpress.XtraSpreadsheet.Menu.SpreadsheetMenuType.Cell)))
+            WithDialogs(form, Sub() Invoke(form, "sscMain_PopupMenuShowing", Member(Of Object)(form, "sscMain"), New DevExpress.XtraSpreadsheet.PopupMenuShowingEventArgs(menu, DevExpress.XtraSpreadsheet.Menu.SpreadsheetMenuType.Cell)))
             menu.Items.Cast(Of DevExpress.Utils.Menu.DXMenuItem)().First(Function(i) TypeOf i.Tag Is Autodesk.Revit.DB.View).PerformClick()
 
-            Assert.Equal(41, CType(Member(form, "m_uiDoc"), UIDocument).ActiveView.Id.IntegerValue)
+            Assert.Equal(41, Member(Of UIDocument)(form, "m_uiDoc").ActiveView.Id.IntegerValue)
         End Using
     End Sub
 
@@ -463,7 +433,7 @@ Public Class TablesOnSheetTests
 
             Dim notes As List(Of String) = Click(form, "bbiCopyToProject", Sub(f)
                                                                                 If TypeOf f IsNot Wellalor.RevitAddin.Tables.DocumentsSelectionDialog Then Return
-                                                                                For Each item As Object In CType(Member(f, "Documents"), IEnumerable)
+                                                                                For Each item As Object In Member(Of IEnumerable)(f, "Documents")
                                                                                     item.GetType().GetProperty("IsSelected").SetValue(item, True)
                                                                                 Next
                                                                                 Invoke(f, "sbOK_Click", Nothing, EventArgs.Empty)
@@ -482,8 +452,8 @@ Public Class TablesOnSheetTests
 
             Assert.Empty(Click(form, "bbiShowValueList", Sub(f)
                                                               If TypeOf f IsNot SimpleElementDialog Then Return
-                                                              For Each row As Object In CType(Member(f, "m_oElementBList"), IEnumerable)
-                                                                  If CType(Member(row, "Element"), Element).Name = "New Construction" Then row.GetType().GetProperty("Selected").SetValue(row, True)
+                                                              For Each row As Object In Member(Of IEnumerable)(f, "m_oElementBList")
+                                                                  If Member(Of Element)(row, "Element").Name = "New Construction" Then row.GetType().GetProperty("Selected").SetValue(row, True)
                                                               Next
                                                               f.DialogResult = DialogResult.OK
                                                           End Sub))
