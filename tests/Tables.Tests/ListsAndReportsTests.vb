@@ -149,11 +149,7 @@ Public Class ListsAndReportsTests
     <Fact>
     Public Sub SharedParameterMatrixMarksTheChosenCategoriesEachParameterIsBoundTo()
         Using form As MainForm = OpenMainForm(), dialogs As IDisposable = Answer(Of Form)(Sub(d)
-                                                                                             If TypeOf d Is CategoriesDialog Then
-                                                                                                 For Each item As Object In Member(Of IEnumerable)(d, "_items")
-                                                                                                     If item.Name = "Walls" OrElse item.Name = "Rooms" Then item.Selected = True
-                                                                                                 Next
-                                                                                             End If
+                                                                                             NewTableAnswer({"Walls", "Rooms"}, {})(d)
                                                                                              d.DialogResult = DialogResult.OK
                                                                                          End Sub)
             Click(form, "bbiSharedParameterCategoryMatrix")
@@ -181,8 +177,8 @@ Public Class ListsAndReportsTests
     <Fact>
     Public Sub CreatedGridRowIsANewGridInTheModel()
         Using form As MainForm = OpenMainForm(), dialogs As IDisposable = Answer(Of TableEditDialog)(Sub(d)
-                                                                                                        Dim number As ObjectAttribute = Member(Of IEnumerable(Of ObjectAttribute))(d, "listAvailableAttributes").First(Function(a) a.Name = "Number")
-                                                                                                        GetType(TableEditDialog).GetMethod("AddSelectedField", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(ObjectAttribute)}, Nothing).Invoke(d, {number})
+                                                                                                        ' The grid's number is not an element-sourced attribute, so it is picked by name alone.
+                                                                                                        Invoke(d, "AddSelectedField", Member(Of IEnumerable(Of ObjectAttribute))(d, "listAvailableAttributes").First(Function(a) a.Name = "Number"))
                                                                                                         d.DialogResult = DialogResult.OK
                                                                                                     End Sub)
             Click(form, "bbiCreateGrids")

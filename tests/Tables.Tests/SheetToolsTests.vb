@@ -111,6 +111,29 @@ Friend Module MainFormDriver
         Press(dialog, If(dialog.Text = "Save As", "Save", "Open"))
     End Sub
 
+    ''' <summary> Calls the target's method of that name that takes as many arguments. </summary>
+    Public Function Invoke(target As Object, name As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethods(Any).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length).Invoke(target, args)
+    End Function
+
+    ''' <summary> Picks the categories in the categories dialog and the attributes in the table edit dialog, then OK. </summary>
+    Public Function NewTableAnswer(categories As String(), attributes As String()) As Action(Of Form)
+        Return Sub(f As Form)
+                   If TypeOf f Is CategoriesDialog Then
+                       For Each item As Object In Member(Of IEnumerable)(f, "_items")
+                           If categories.Contains(Member(Of String)(item, "Name")) Then item.GetType().GetProperty("Selected").SetValue(item, True)
+                       Next
+                       f.DialogResult = DialogResult.OK
+                   ElseIf TypeOf f Is TableEditDialog Then
+                       Dim available As IEnumerable(Of Data.ObjectAttribute) = Member(Of IEnumerable(Of Data.ObjectAttribute))(f, "listAvailableAttributes")
+                       For Each name As String In attributes
+                           Invoke(f, "AddSelectedField", available.First(Function(a) a.Name = name AndAlso a.Source = Data.AttributeSource.Element))
+                       Next
+                       f.DialogResult = DialogResult.OK
+                   End If
+               End Sub
+    End Function
+
     ''' <summary> The sheet ⇄ table binding of the add-in (WorkbookData.WorkbookDataStore). </summary>
     Public Function Store(method As String, ParamArray args As Object()) As Object
         Return GetType(MainForm).Assembly.GetType("WorkbookData.WorkbookDataStore").GetMethod(method, Any).Invoke(Nothing, args)

@@ -9,12 +9,6 @@ Imports Wellalor.RevitAddin.Tables.Dialogs
 
 ''' <summary> Tables on the sheet (issue 9): each job clicked in MainForm on the sample model, then the rules under them. </summary>
 Public Class TablesOnSheetTests
-    Private Const Flags As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
-
-    Private Shared Function Invoke(target As Object, name As String, ParamArray args() As Object) As Object
-        Return target.GetType().GetMethods(Flags).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length).Invoke(target, args)
-    End Function
-
     ''' <summary> The used cells of the sheet as text, a line a row, cells split by "|". </summary>
     Private Shared Function Cells(s As Worksheet) As String
         Dim used As Range = s.GetUsedRange()
@@ -49,24 +43,6 @@ Public Class TablesOnSheetTests
             work()
         End Using
         Return shown
-    End Function
-
-    ''' <summary> Picks the categories in the categories dialog and the attributes in the table edit dialog, then OK. </summary>
-    Private Shared Function NewTableAnswer(categories As String(), attributes As String()) As Action(Of Form)
-        Return Sub(f As Form)
-                   If TypeOf f Is CategoriesDialog Then
-                       For Each item As Object In Member(Of IEnumerable)(f, "_items")
-                           If categories.Contains(Member(Of String)(item, "Name")) Then item.GetType().GetProperty("Selected").SetValue(item, True)
-                       Next
-                       f.DialogResult = DialogResult.OK
-                   ElseIf TypeOf f Is TableEditDialog Then
-                       Dim available As IEnumerable(Of ObjectAttribute) = Member(Of IEnumerable(Of ObjectAttribute))(f, "listAvailableAttributes")
-                       For Each name As String In attributes
-                           Invoke(f, "AddSelectedField", available.First(Function(a) a.Name = name AndAlso a.Source = AttributeSource.Element))
-                       Next
-                       f.DialogResult = DialogResult.OK
-                   End If
-               End Sub
     End Function
 
     ''' <summary> Job 1 as the user does it: a table of the walls' Mark and height at A1. </summary>
