@@ -21,11 +21,6 @@ Public Class ListsAndReportsTests
         control.ActiveWorksheet = control.Document.Worksheets.Add()
     End Sub
 
-    ''' <summary> A handler that no designer field carries, run as a click would run it. </summary>
-    Private Shared Sub Run(form As MainForm, handler As String)
-        GetType(MainForm).GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(form, {Nothing, Nothing})
-    End Sub
-
     ''' <summary> Element dialog: notes its rows' names, then picks the named row with OK (or cancels). </summary>
     Private Shared Function Pick(name As String, Optional rows As List(Of String) = Nothing) As IDisposable
         Return Answer(Of SimpleElementDialog)(Sub(d)
@@ -197,7 +192,8 @@ Public Class ListsAndReportsTests
             End Using
             Sheet(form).Selection = Sheet(form)("A2:A3")
             Using dialogs As IDisposable = Pick(Nothing, shown)
-                Run(form, "ElementTypes_ItemClick")
+                ' No designer item carries this handler: it is run as a click would run it.
+                Invoke(form, "ElementTypes_ItemClick", Nothing, Nothing)
             End Using
         End Using
         Assert.Equal({"Generic 150", "Lining 90"}, shown)
