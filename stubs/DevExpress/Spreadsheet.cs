@@ -389,7 +389,7 @@ namespace DevExpress.Spreadsheet
         }
         public CellValue Value
         {
-            get => Worksheet.Data(TopRowIndex, LeftColumnIndex, false)?.Value ?? CellValue.Empty;
+            get { Worksheet.Book.CalculatePending(); return Worksheet.Data(TopRowIndex, LeftColumnIndex, false)?.Value ?? CellValue.Empty; }
             set { foreach (var (r, c) in Positions()) { var d = Worksheet.Data(r, c, true); d.Value = value ?? CellValue.Empty; d.Formula = null; } Worksheet.Touch(); }
         }
         public void SetValue(object value) => Value = CellValue.FromObject(value);
@@ -502,6 +502,7 @@ namespace DevExpress.Spreadsheet
         /// <summary>Sets the width to fit the longest text in the column.</summary>
         public void AutoFit()
         {
+            Worksheet.Book.CalculatePending();
             var texts = Worksheet.cells.Where(k => (int)(k.Key % Worksheet.MaxColumns) == Index).Select(k => k.Value.Value.ToString()).ToList();
             Width = texts.Count == 0 ? Worksheet.DefaultColumnWidth : Math.Max(12, texts.Max(t => t.Length) * 5.5 + 6);
         }
@@ -888,7 +889,7 @@ namespace DevExpress.Spreadsheet
             foreach (var k in cells.Keys) { int row = (int)(k / MaxColumns), col = (int)(k % MaxColumns); t = Math.Min(t, row); b = Math.Max(b, row); l = Math.Min(l, col); r = Math.Max(r, col); }
             return (t, l, b, r);
         }
-        internal void Touch() { Book.Modified = true; Book.RaiseContentChanged(this); }
+        internal void Touch() { Book.Modified = true; Book.Changed(); Book.RaiseContentChanged(this); }
         IEnumerable<(int r, int c, FormatData f)> IFormatHost.Formats(bool create) => ((IFormatHost)GetUsedRange()).Formats(create);
         int IFormatHost.Top => 0; int IFormatHost.Left => 0; int IFormatHost.Bottom => UsedBox().bottom; int IFormatHost.Right => UsedBox().right;
         void IFormatHost.Changed() => Touch();
@@ -1105,11 +1106,15 @@ namespace DevExpress.Spreadsheet
         internal int NextShapeId() => ++shapeId;
         public void BeginUpdate() { updates++; }
         public void EndUpdate() { if (updates > 0 && --updates == 0) ContentChanged?.Invoke(this, EventArgs.Empty); }
-        /// <summary>Formulas are kept as text and not evaluated here: a plain reference gives the referenced value, anything else keeps the cell's value empty.</summary>
+        bool calculationPending;
+        /// <summary>A plain reference or constant is evaluated at once; the rest waits until a value is read and is then calculated by ClosedXML's engine.</summary>
         public void Calculate()
         {
-            foreach (var s in Worksheets.list) foreach (var d in s.cells.Values) if (d.Formula != null) d.Value = TryEvaluate(d.Formula, s) ?? d.Value;
+            calculationPending = false;
+            if (Worksheets.list.Any(s => s.cells.Values.Any(d => d.Formula != null))) XlsxFile.Calculate(this);
         }
+        internal void CalculatePending() { if (calculationPending) Calculate(); }
+        internal void Changed() => calculationPending = true;
         internal CellValue Evaluate(string formula, Worksheet sheet = null) => TryEvaluate(formula, sheet) ?? CellValue.Empty;
         CellValue TryEvaluate(string formula, Worksheet sheet)
         {

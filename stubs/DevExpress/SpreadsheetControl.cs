@@ -144,6 +144,7 @@ namespace DevExpress.XtraSpreadsheet
         protected override void OnPaint(PaintEventArgs e)
         {
             var g = e.Graphics; var sheet = ActiveWorksheet; if (sheet == null) return;
+            sheet.Book.CalculatePending();
             var area = GridArea;
             bool lines = sheet.ActiveView.ShowGridlines;
             using (var gridPen = new Pen(Color.Gainsboro))

@@ -40,37 +40,8 @@ namespace DevExpress.Spreadsheet
 
         public static void Save(Workbook wb, Stream target)
         {
-            using (var xl = new XLWorkbook())
+            using (var xl = Build(wb))
             {
-                foreach (var s in wb.Worksheets)
-                {
-                    var ws = xl.Worksheets.Add(s.Name);
-                    if (!s.Visible) ws.Visibility = XLWorksheetVisibility.Hidden;
-                    ws.ShowGridLines = s.ActiveView.ShowGridlines;
-                    ws.ShowRowColHeaders = s.ActiveView.ShowHeadings;
-                    foreach (var kv in s.cells)
-                    {
-                        var cell = ws.Cell((int)(kv.Key / Worksheet.MaxColumns) + 1, (int)(kv.Key % Worksheet.MaxColumns) + 1);
-                        var d = kv.Value;
-                        var v = d.Value;
-                        if (v.IsNumeric) cell.Value = v.NumericValue;
-                        else if (v.IsBoolean) cell.Value = v.BooleanValue;
-                        else if (v.IsDateTime) cell.Value = v.DateTimeValue;
-                        else if (v.IsText) cell.Value = v.TextValue;
-                        if (!string.IsNullOrEmpty(d.Formula)) cell.FormulaA1 = d.Formula.TrimStart('=');
-                        if (d.Format != null) WriteFormat(cell.Style, d.Format);
-                    }
-                    foreach (var kv in s.columnWidths) ws.Column(kv.Key + 1).Width = kv.Value * 96 / 72 / 7.0;
-                    foreach (var kv in s.rowHeights) ws.Row(kv.Key + 1).Height = kv.Value;
-                    foreach (var c in s.hiddenColumns) ws.Column(c + 1).Hide();
-                    foreach (var r in s.hiddenRows) ws.Row(r + 1).Hide();
-                    foreach (var cm in s.Comments) { var xc = ws.Cell(cm.Reference.RowIndex + 1, cm.Reference.ColumnIndex + 1).CreateComment(); xc.Author = cm.Author ?? ""; xc.AddText(cm.Text ?? ""); xc.Visible = cm.Visible; }
-                    foreach (var n in s.DefinedNames) AddName(ws.DefinedNames, n);
-                    if (s.ActiveView.FrozenRows > 0 || s.ActiveView.FrozenColumns > 0) ws.SheetView.Freeze(s.ActiveView.FrozenRows, s.ActiveView.FrozenColumns);
-                }
-                foreach (var n in wb.DefinedNames) AddName(xl.DefinedNames, n);
-                var active = wb.Worksheets.ActiveWorksheet;
-                if (active != null) xl.Worksheet(active.Name).SetTabActive();
                 using (var ms = new MemoryStream())
                 {
                     xl.SaveAs(ms);
@@ -86,6 +57,55 @@ namespace DevExpress.Spreadsheet
                 }
             }
         }
+        static XLWorkbook Build(Workbook wb)
+        {
+            var xl = new XLWorkbook();
+            foreach (var s in wb.Worksheets)
+            {
+                var ws = xl.Worksheets.Add(s.Name);
+                if (!s.Visible) ws.Visibility = XLWorksheetVisibility.Hidden;
+                ws.ShowGridLines = s.ActiveView.ShowGridlines;
+                ws.ShowRowColHeaders = s.ActiveView.ShowHeadings;
+                foreach (var kv in s.cells)
+                {
+                    var cell = ws.Cell((int)(kv.Key / Worksheet.MaxColumns) + 1, (int)(kv.Key % Worksheet.MaxColumns) + 1);
+                    var d = kv.Value;
+                    var v = d.Value;
+                    if (v.IsNumeric) cell.Value = v.NumericValue;
+                    else if (v.IsBoolean) cell.Value = v.BooleanValue;
+                    else if (v.IsDateTime) cell.Value = v.DateTimeValue;
+                    else if (v.IsText) cell.Value = v.TextValue;
+                    if (!string.IsNullOrEmpty(d.Formula)) cell.FormulaA1 = d.Formula.TrimStart('=');
+                    if (d.Format != null) WriteFormat(cell.Style, d.Format);
+                }
+                foreach (var kv in s.columnWidths) ws.Column(kv.Key + 1).Width = kv.Value * 96 / 72 / 7.0;
+                foreach (var kv in s.rowHeights) ws.Row(kv.Key + 1).Height = kv.Value;
+                foreach (var c in s.hiddenColumns) ws.Column(c + 1).Hide();
+                foreach (var r in s.hiddenRows) ws.Row(r + 1).Hide();
+                foreach (var cm in s.Comments) { var xc = ws.Cell(cm.Reference.RowIndex + 1, cm.Reference.ColumnIndex + 1).CreateComment(); xc.Author = cm.Author ?? ""; xc.AddText(cm.Text ?? ""); xc.Visible = cm.Visible; }
+                foreach (var n in s.DefinedNames) AddName(ws.DefinedNames, n);
+                if (s.ActiveView.FrozenRows > 0 || s.ActiveView.FrozenColumns > 0) ws.SheetView.Freeze(s.ActiveView.FrozenRows, s.ActiveView.FrozenColumns);
+            }
+            foreach (var n in wb.DefinedNames) AddName(xl.DefinedNames, n);
+            var active = wb.Worksheets.ActiveWorksheet;
+            if (active != null) xl.Worksheet(active.Name).SetTabActive();
+            return xl;
+        }
+        /// <summary>Calculates the workbook's formulas with ClosedXML's formula engine and keeps their results as the cells' values.</summary>
+        public static void Calculate(Workbook wb)
+        {
+            using (var xl = Build(wb))
+            {
+                xl.RecalculateAllFormulas();
+                foreach (var s in wb.Worksheets)
+                {
+                    var ws = xl.Worksheet(s.Name);
+                    foreach (var kv in s.cells)
+                        if (kv.Value.Formula != null) kv.Value.Value = FromXL(ws.Cell((int)(kv.Key / Worksheet.MaxColumns) + 1, (int)(kv.Key % Worksheet.MaxColumns) + 1).CachedValue);
+                }
+            }
+        }
+        static CellValue FromXL(XLCellValue v) => v.IsNumber ? v.GetNumber() : v.IsBoolean ? v.GetBoolean() : v.IsDateTime ? v.GetDateTime() : v.IsText ? CellValue.FromObject(v.GetText()) : v.IsTimeSpan ? v.GetTimeSpan().TotalDays : v.IsError ? CellValue.Error(v.ToString()) : CellValue.Empty;
         static void AddName(IXLDefinedNames names, DefinedName n)
         {
             var x = names.Add(n.Name, n.RefersTo.TrimStart('='));
@@ -156,7 +176,7 @@ namespace DevExpress.Spreadsheet
                         var d = s.Data(cell.Address.RowNumber - 1, cell.Address.ColumnNumber - 1, true);
                         var v = cell.CachedValue;
                         if (cell.HasFormula) d.Formula = "=" + cell.FormulaA1;
-                        d.Value = v.IsNumber ? v.GetNumber() : v.IsBoolean ? v.GetBoolean() : v.IsDateTime ? v.GetDateTime() : v.IsText ? CellValue.FromObject(v.GetText()) : v.IsTimeSpan ? v.GetTimeSpan().TotalDays : CellValue.Empty;
+                        d.Value = FromXL(v);
                         ReadFormat(cell.Style, d.Format);
                         if (cell.HasComment) s.Comments.Add(s.Cells[d == null ? 0 : cell.Address.RowNumber - 1, cell.Address.ColumnNumber - 1], cell.GetComment().Author, cell.GetComment().Text);
                     }

@@ -148,7 +148,8 @@ Public Class ListsAndReportsTests
                                                                                              d.DialogResult = DialogResult.OK
                                                                                          End Sub)
             Click(form, "bbiSharedParameterCategoryMatrix")
-            Assert.Equal({"k_SHAREDPARAMETER|Rooms|Walls", "Fire Rating||X"}, Rows(form, 6).Take(2).Select(Function(r) String.Join("|", r.Split("|"c).Where(Function(c, i) i = 0 OrElse i > 3))))
+            ' The footer counts the parameters and, per category, the parameters bound to it.
+            Assert.Equal({"k_SHAREDPARAMETER|Rooms|Walls", "Fire Rating||X", "1|0|1"}, Rows(form, 6).Select(Function(r) String.Join("|", r.Split("|"c).Where(Function(c, i) i = 0 OrElse i > 3))))
         End Using
     End Sub
 
