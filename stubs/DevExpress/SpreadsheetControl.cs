@@ -262,6 +262,10 @@ namespace DevExpress.XtraSpreadsheet
         {
             base.OnKeyDown(e);
             if (e.Handled) return;
+            // The control's own file shortcuts run their commands through the command factory service, as the ribbon's items do.
+            var command = e.KeyData == (Keys.Control | Keys.N) ? SpreadsheetCommandId.FileNew : e.KeyData == (Keys.Control | Keys.O) ? SpreadsheetCommandId.FileOpen
+                : e.KeyData == (Keys.Control | Keys.S) ? SpreadsheetCommandId.FileSave : e.KeyData == Keys.F12 ? SpreadsheetCommandId.FileSaveAs : SpreadsheetCommandId.None;
+            if (command != SpreadsheetCommandId.None) { GetService<ISpreadsheetCommandFactoryService>()?.CreateCommand(command)?.Execute(); e.Handled = true; return; }
             var sel = ActiveWorksheet.Selection;
             int r = sel.TopRowIndex, c = sel.LeftColumnIndex;
             switch (e.KeyCode)
