@@ -193,8 +193,7 @@ Public Class ListsAndReportsTests
             End Using
             Sheet(form).Selection = Sheet(form)("A2:A3")
             Using dialogs As IDisposable = Pick(Nothing, shown)
-                ' No designer item carries this handler: it is run as a click would run it.
-                Invoke(form, "ElementTypes_ItemClick", Nothing, Nothing)
+                Click(form, "ElementTypes")
             End Using
         End Using
         Assert.Equal({"Generic 150", "Lining 90"}, shown)

@@ -25,6 +25,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         End Sub
 
         Friend WithEvents bbiSLLinePatterns, bbiCategoriesTable, bbiSharedParameterCategoryMatrix, bbiCreateGrids As DevExpress.XtraBars.BarButtonItem
+        Friend WithEvents ElementTypes, LoadedFamily, PreviewTypeProperty, TypeCatalog As DevExpress.XtraBars.BarButtonItem
 
         ''' <summary> Creates the designer fields, places the ribbon and the spreadsheet, and wires the handlers named after them. </summary>
         <System.Diagnostics.DebuggerStepThrough()>
@@ -195,6 +196,10 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Me.bbiSLLinePatterns = New DevExpress.XtraBars.BarButtonItem()
             Me.bbiCategoriesTable = New DevExpress.XtraBars.BarButtonItem()
             Me.bbiSharedParameterCategoryMatrix = New DevExpress.XtraBars.BarButtonItem()
+            Me.ElementTypes = New DevExpress.XtraBars.BarButtonItem()
+            Me.LoadedFamily = New DevExpress.XtraBars.BarButtonItem()
+            Me.PreviewTypeProperty = New DevExpress.XtraBars.BarButtonItem()
+            Me.TypeCatalog = New DevExpress.XtraBars.BarButtonItem()
             Me.bbiCreateWorksets = New DevExpress.XtraBars.BarButtonItem()
             Me.bbiCreateMaterials = New DevExpress.XtraBars.BarButtonItem()
             Me.bbiDeleteElements = New DevExpress.XtraBars.BarButtonItem()
@@ -1098,6 +1103,10 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             AddHandler Me.bbiPreview.ItemClick, AddressOf ShowPlanView_ItemClick
             AddHandler Me.bbiResetGraphicsOverrides.ItemClick, AddressOf bbiTestFormat_ItemClick
             AddHandler Me.bbiCopyToProject.ItemClick, AddressOf bbiCopyToProject_ItemClick
+            AddHandler Me.ElementTypes.ItemClick, AddressOf ElementTypes_ItemClick
+            AddHandler Me.LoadedFamily.ItemClick, AddressOf LoadedFamily_ItemClick
+            AddHandler Me.PreviewTypeProperty.ItemClick, AddressOf PreviewTypeProperty_ItemClick
+            AddHandler Me.TypeCatalog.ItemClick, AddressOf TypeCatalog_ItemClick
             AddHandler Me.bbiCreateSheets.ItemClick, AddressOf bbiCreateSheets_ItemClick
             AddHandler Me.bbiCreateViews.ItemClick, AddressOf bbiCreateViews_ItemClick
             AddHandler Me.bbiModelElements.ItemClick, AddressOf bbiModelElements_ItemClick

@@ -51,7 +51,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             AddLinks(BarSubItem4.ItemLinks, bbiCreateLevels, "Levels", bbiCreateViews, "Views", bbiCreateSheets, "Sheets", bbiCreateGrids, "Grids", bbiCreateRooms, "Rooms")
             AddLinks(RibbonPageGroup8.ItemLinks, BarSubItem4, "Create", bbiRenameElements, "Rename elements", bbiDeleteElements, "Delete elements",
                      bbiSelectInRevit, "Select in Revit", bbiPreview, "Preview", bbiShowValueList, "Show value list", bbiResetGraphicsOverrides, "Reset graphics overrides",
-                     bbiCopyToProject, "Copy to project")
+                     bbiCopyToProject, "Copy to project", ElementTypes, "Element types", LoadedFamily, "Loaded families", PreviewTypeProperty, "Preview type properties", TypeCatalog, "Type catalog")
 
             RibbonPageGroup9.Text = "Sheet tools"
             AddLinks(RibbonPageGroup9.ItemLinks, bbiNumberingDialog, "Numbering", bbiCopyToColumn, "Copy to column", bbiNewStyle, "New style",
