@@ -26,6 +26,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
         Friend WithEvents bbiSLLinePatterns, bbiCategoriesTable, bbiSharedParameterCategoryMatrix, bbiCreateGrids As DevExpress.XtraBars.BarButtonItem
         Friend WithEvents ElementTypes, LoadedFamily, PreviewTypeProperty, TypeCatalog As DevExpress.XtraBars.BarButtonItem
+        Friend WithEvents bbiRefreshTable, bbiRefreshSelectedColumns, bbiUpdateSelectedColumns As DevExpress.XtraBars.BarButtonItem
 
         ''' <summary> Creates the designer fields, places the ribbon and the spreadsheet, and wires the handlers named after them. </summary>
         <System.Diagnostics.DebuggerStepThrough()>
@@ -200,6 +201,9 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Me.LoadedFamily = New DevExpress.XtraBars.BarButtonItem()
             Me.PreviewTypeProperty = New DevExpress.XtraBars.BarButtonItem()
             Me.TypeCatalog = New DevExpress.XtraBars.BarButtonItem()
+            Me.bbiRefreshTable = New DevExpress.XtraBars.BarButtonItem()
+            Me.bbiRefreshSelectedColumns = New DevExpress.XtraBars.BarButtonItem()
+            Me.bbiUpdateSelectedColumns = New DevExpress.XtraBars.BarButtonItem()
             Me.bbiCreateWorksets = New DevExpress.XtraBars.BarButtonItem()
             Me.bbiCreateMaterials = New DevExpress.XtraBars.BarButtonItem()
             Me.bbiDeleteElements = New DevExpress.XtraBars.BarButtonItem()
@@ -1095,6 +1099,9 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             AddHandler Me.bbiPMApplyAllSheets.ItemClick, AddressOf bbiPMUpdateAll_ItemClick
             AddHandler Me.bbiPMApplySelectedColumns.ItemClick, AddressOf bbiPMUpdateSelectedColumns_ItemClick
             AddHandler Me.bbiApply.ItemClick, AddressOf OnApply
+            AddHandler Me.bbiRefreshTable.ItemClick, AddressOf bbiRefreshTable_ItemClick
+            AddHandler Me.bbiRefreshSelectedColumns.ItemClick, AddressOf bbiRefreshSelectedColumns_ItemClick
+            AddHandler Me.bbiUpdateSelectedColumns.ItemClick, AddressOf bbiUpdateSelectedColumns_ItemClick
             AddHandler Me.sbExit.Click, AddressOf OnApplyAndClose
             AddHandler Me.bbiRenameElements.ItemClick, AddressOf saveElementName_ItemClick
             AddHandler Me.bbiDeleteElements.ItemClick, AddressOf DeleteMultipleElements_ItemClick

@@ -23,7 +23,8 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             rpgSchedule.Text = "Model"
             AddLinks(PopupMenuRefresh.ItemLinks, bbiPMRefreshSelectedColumns, "Refresh selected columns", bbiPMRefreshAllSheets, "Refresh all sheets")
             AddLinks(PopupMenuApply.ItemLinks, bbiPMApplySelectedColumns, "Apply selected columns", bbiPMApplyAllSheets, "Apply all sheets")
-            AddLinks(rpgSchedule.ItemLinks, bbiRefreshCurrentSheet, "Refresh current sheet", bbiApplyChangesInCurrentSheet, "Apply changes in current sheet", bbiApply, "Apply")
+            AddLinks(rpgSchedule.ItemLinks, bbiRefreshCurrentSheet, "Refresh current sheet", bbiApplyChangesInCurrentSheet, "Apply changes in current sheet", bbiApply, "Apply",
+                     bbiRefreshTable, "Refresh table", bbiRefreshSelectedColumns, "Refresh selected columns", bbiUpdateSelectedColumns, "Apply selected columns")
             For Each menu As DevExpress.XtraBars.PopupMenu In {PopupMenuRefresh, PopupMenuApply}
                 menu.Ribbon = ribbonControl
             Next
