@@ -389,7 +389,7 @@ namespace DevExpress.Spreadsheet
         }
         public CellValue Value
         {
-            get { Worksheet.Book.CalculatePending(); return Worksheet.Data(TopRowIndex, LeftColumnIndex, false)?.Value ?? CellValue.Empty; }
+            get { var d = Worksheet.Data(TopRowIndex, LeftColumnIndex, false); if (d?.Formula != null) Worksheet.Book.CalculatePending(); return d?.Value ?? CellValue.Empty; }
             set { foreach (var (r, c) in Positions()) { var d = Worksheet.Data(r, c, true); d.Value = value ?? CellValue.Empty; d.Formula = null; } Worksheet.Touch(); }
         }
         public void SetValue(object value) => Value = CellValue.FromObject(value);
@@ -502,8 +502,9 @@ namespace DevExpress.Spreadsheet
         /// <summary>Sets the width to fit the longest text in the column.</summary>
         public void AutoFit()
         {
-            Worksheet.Book.CalculatePending();
-            var texts = Worksheet.cells.Where(k => (int)(k.Key % Worksheet.MaxColumns) == Index).Select(k => k.Value.Value.ToString()).ToList();
+            var cells = Worksheet.cells.Where(k => (int)(k.Key % Worksheet.MaxColumns) == Index).Select(k => k.Value).ToList();
+            if (cells.Any(d => d.Formula != null)) Worksheet.Book.CalculatePending();
+            var texts = cells.Select(d => d.Value.ToString()).ToList();
             Width = texts.Count == 0 ? Worksheet.DefaultColumnWidth : Math.Max(12, texts.Max(t => t.Length) * 5.5 + 6);
         }
         public void Group() { }
@@ -1107,7 +1108,7 @@ namespace DevExpress.Spreadsheet
         public void BeginUpdate() { updates++; }
         public void EndUpdate() { if (updates > 0 && --updates == 0) ContentChanged?.Invoke(this, EventArgs.Empty); }
         bool calculationPending;
-        /// <summary>A plain reference or constant is evaluated at once; the rest waits until a value is read and is then calculated by ClosedXML's engine.</summary>
+        /// <summary>A plain reference or constant is evaluated at once; the rest waits until a formula's value is read or drawn and is then calculated by ClosedXML's engine.</summary>
         public void Calculate()
         {
             calculationPending = false;

@@ -57,7 +57,8 @@ namespace DevExpress.Spreadsheet
                 }
             }
         }
-        static XLWorkbook Build(Workbook wb)
+        /// <summary>The workbook as ClosedXML's; without its layout (formats, sizes, comments, frozen panes) when only its formulas are to be calculated.</summary>
+        static XLWorkbook Build(Workbook wb, bool layout = true)
         {
             var xl = new XLWorkbook();
             foreach (var s in wb.Worksheets)
@@ -76,14 +77,15 @@ namespace DevExpress.Spreadsheet
                     else if (v.IsDateTime) cell.Value = v.DateTimeValue;
                     else if (v.IsText) cell.Value = v.TextValue;
                     if (!string.IsNullOrEmpty(d.Formula)) cell.FormulaA1 = d.Formula.TrimStart('=');
-                    if (d.Format != null) WriteFormat(cell.Style, d.Format);
+                    if (layout && d.Format != null) WriteFormat(cell.Style, d.Format);
                 }
+                foreach (var r in s.hiddenRows) ws.Row(r + 1).Hide();
+                foreach (var n in s.DefinedNames) AddName(ws.DefinedNames, n);
+                if (!layout) continue;
                 foreach (var kv in s.columnWidths) ws.Column(kv.Key + 1).Width = kv.Value * 96 / 72 / 7.0;
                 foreach (var kv in s.rowHeights) ws.Row(kv.Key + 1).Height = kv.Value;
                 foreach (var c in s.hiddenColumns) ws.Column(c + 1).Hide();
-                foreach (var r in s.hiddenRows) ws.Row(r + 1).Hide();
                 foreach (var cm in s.Comments) { var xc = ws.Cell(cm.Reference.RowIndex + 1, cm.Reference.ColumnIndex + 1).CreateComment(); xc.Author = cm.Author ?? ""; xc.AddText(cm.Text ?? ""); xc.Visible = cm.Visible; }
-                foreach (var n in s.DefinedNames) AddName(ws.DefinedNames, n);
                 if (s.ActiveView.FrozenRows > 0 || s.ActiveView.FrozenColumns > 0) ws.SheetView.Freeze(s.ActiveView.FrozenRows, s.ActiveView.FrozenColumns);
             }
             foreach (var n in wb.DefinedNames) AddName(xl.DefinedNames, n);
@@ -94,7 +96,7 @@ namespace DevExpress.Spreadsheet
         /// <summary>Calculates the workbook's formulas with ClosedXML's formula engine and keeps their results as the cells' values.</summary>
         public static void Calculate(Workbook wb)
         {
-            using (var xl = Build(wb))
+            using (var xl = Build(wb, false))
             {
                 xl.RecalculateAllFormulas();
                 foreach (var s in wb.Worksheets)
