@@ -42,6 +42,16 @@ Public Class ListsAndReportsTests
     End Sub
 
     <Fact>
+    Public Sub DebugPageImportTestPutsTheScheduleOnTheSheetWithOneStyleForAllRows()
+        Using form As MainForm = OpenMainForm(), dialogs As IDisposable = Pick("Wall Schedule")
+            Click(form, "bbiImportScheduleTest")
+            Dim table As Table = CType(Store("GetTable", Sheet(form)), Table)
+            Assert.Equal("W1|Generic 150|F90", Rows(form, 3)(1))
+            Assert.Equal({"AddToAlternateRowStyle", "AddToAlternateRowStyle"}, {table.FormatOptions.OddRowStyle.StyleName, table.FormatOptions.EvenRowStyle.StyleName})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScheduleFieldsFiltersAndSortsMapOntoTheTable()
         Using form As MainForm = OpenMainForm()
             Dim doc As Document = Utils.MyRegistry.ActiveUIDocument.Document

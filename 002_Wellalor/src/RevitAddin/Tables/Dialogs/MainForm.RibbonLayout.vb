@@ -130,7 +130,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             ' The debug page holds the debug items whose handlers are built.
             rpDebug.Text = "Debug"
             rpgDebug.Text = "Debug"
-            AddLinks(rpgDebug.ItemLinks, bbiTest1, "Test 1", bbiTesting_GetSelectedObjects, "Get selected objects")
+            AddLinks(rpgDebug.ItemLinks, bbiTest1, "Test 1", bbiTesting_GetSelectedObjects, "Get selected objects", bbiImportScheduleTest, "Import schedule test")
             rpDebug.Groups.Add(rpgDebug)
             ribbonControl.Pages.AddRange({rpRevit, HomeRibbonPage1, InsertRibbonPage1, PageLayoutRibbonPage1, FormulasRibbonPage1, DataRibbonPage1, ReviewRibbonPage1, ViewRibbonPage1, rpSkins, rpDebug})
         End Sub
