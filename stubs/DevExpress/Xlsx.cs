@@ -40,6 +40,7 @@ namespace DevExpress.Spreadsheet
 
         public static void Save(Workbook wb, Stream target)
         {
+            wb.CalculatePending();
             using (var xl = Build(wb))
             {
                 using (var ms = new MemoryStream())
@@ -58,7 +59,7 @@ namespace DevExpress.Spreadsheet
             }
         }
         /// <summary>The workbook as ClosedXML's; without its layout (formats, sizes, comments, frozen panes) when only its formulas are to be calculated.</summary>
-        static XLWorkbook Build(Workbook wb, bool layout = true)
+        static XLWorkbook Build(Workbook wb, bool layout = true, ICollection<CellData> refused = null)
         {
             var xl = new XLWorkbook();
             foreach (var s in wb.Worksheets)
@@ -76,7 +77,7 @@ namespace DevExpress.Spreadsheet
                     else if (v.IsBoolean) cell.Value = v.BooleanValue;
                     else if (v.IsDateTime) cell.Value = v.DateTimeValue;
                     else if (v.IsText) cell.Value = v.TextValue;
-                    if (!string.IsNullOrEmpty(d.Formula)) cell.FormulaA1 = d.Formula.TrimStart('=');
+                    if (!string.IsNullOrEmpty(d.Formula) && !(refused?.Contains(d) ?? false)) cell.FormulaA1 = d.Formula.TrimStart('=');
                     if (layout && d.Format != null) WriteFormat(cell.Style, d.Format);
                 }
                 foreach (var r in s.hiddenRows) ws.Row(r + 1).Hide();
@@ -93,19 +94,33 @@ namespace DevExpress.Spreadsheet
             if (active != null) xl.Worksheet(active.Name).SetTabActive();
             return xl;
         }
-        /// <summary>Calculates the workbook's formulas with ClosedXML's formula engine and keeps their results as the cells' values.</summary>
+        /// <summary>Calculates the workbook's formulas with ClosedXML's formula engine and keeps their results as the cells' values. One formula the engine can't read stops its whole calculation, so those formulas are found, left out and shown as #NAME?.</summary>
         public static void Calculate(Workbook wb)
         {
-            using (var xl = Build(wb, false))
-            {
-                xl.RecalculateAllFormulas();
-                foreach (var s in wb.Worksheets)
+            var refused = new HashSet<CellData>();
+            for (int attempt = 0; attempt < 2; attempt++)
+                using (var xl = Build(wb, false, refused))
                 {
-                    var ws = xl.Worksheet(s.Name);
-                    foreach (var kv in s.cells)
-                        if (kv.Value.Formula != null) kv.Value.Value = FromXL(ws.Cell((int)(kv.Key / Worksheet.MaxColumns) + 1, (int)(kv.Key % Worksheet.MaxColumns) + 1).CachedValue);
+                    try { xl.RecalculateAllFormulas(); }
+                    catch (Exception)
+                    {
+                        if (attempt > 0) return;
+                        using (var scratch = new XLWorkbook())
+                        {
+                            var sheet = scratch.AddWorksheet("Scratch");
+                            foreach (var d in wb.Worksheets.SelectMany(w => w.cells.Values).Where(d => d.Formula != null))
+                                try { sheet.Evaluate(d.Formula.TrimStart('=')); } catch (Exception) { refused.Add(d); }
+                        }
+                        continue;
+                    }
+                    foreach (var s in wb.Worksheets)
+                    {
+                        var ws = xl.Worksheet(s.Name);
+                        foreach (var kv in s.cells)
+                            if (kv.Value.Formula != null) kv.Value.Value = refused.Contains(kv.Value) ? CellValue.Error("#NAME?") : FromXL(ws.Cell((int)(kv.Key / Worksheet.MaxColumns) + 1, (int)(kv.Key % Worksheet.MaxColumns) + 1).CachedValue);
+                    }
+                    return;
                 }
-            }
         }
         static CellValue FromXL(XLCellValue v) => v.IsNumber ? v.GetNumber() : v.IsBoolean ? v.GetBoolean() : v.IsDateTime ? v.GetDateTime() : v.IsText ? CellValue.FromObject(v.GetText()) : v.IsTimeSpan ? v.GetTimeSpan().TotalDays : v.IsError ? CellValue.Error(v.ToString()) : CellValue.Empty;
         static void AddName(IXLDefinedNames names, DefinedName n)
