@@ -401,7 +401,7 @@ namespace DevExpress.Spreadsheet
                 foreach (var (r, c) in Positions())
                 {
                     var d = Worksheet.Data(r, c, true);
-                    if (!string.IsNullOrEmpty(value) && value.StartsWith("=")) { d.Formula = value; d.Value = Worksheet.Book.Evaluate(value, Worksheet); }
+                    if (!string.IsNullOrEmpty(value) && value.StartsWith("=")) { d.Formula = value; d.Value = CellValue.Empty; }
                     else { d.Formula = null; d.Value = CellValue.FromObject(value); }
                 }
                 Worksheet.Touch();
@@ -1108,7 +1108,7 @@ namespace DevExpress.Spreadsheet
         public void BeginUpdate() { updates++; }
         public void EndUpdate() { if (updates > 0 && --updates == 0) ContentChanged?.Invoke(this, EventArgs.Empty); }
         bool calculationPending;
-        /// <summary>A plain reference or constant is evaluated at once; the rest waits until a formula's value is read or drawn and is then calculated by ClosedXML's engine.</summary>
+        /// <summary>After a change, formulas wait until a formula's value is read, drawn or saved, and are then calculated by ClosedXML's engine.</summary>
         public void Calculate()
         {
             calculationPending = false;
@@ -1116,20 +1116,6 @@ namespace DevExpress.Spreadsheet
         }
         internal void CalculatePending() { if (calculationPending) Calculate(); }
         internal void Changed() => calculationPending = true;
-        internal CellValue Evaluate(string formula, Worksheet sheet = null) => TryEvaluate(formula, sheet) ?? CellValue.Empty;
-        CellValue TryEvaluate(string formula, Worksheet sheet)
-        {
-            var body = formula.TrimStart('=').Trim();
-            sheet = sheet ?? Worksheets.ActiveWorksheet;
-            if (A1.TryParse(body, out var sn, out var t, out var l, out var b, out var r) && t == b && l == r)
-            {
-                var s = sn == null ? sheet : Worksheets[sn];
-                return s?.Data(t, l, false)?.Value ?? CellValue.Empty;
-            }
-            if (body.StartsWith("\"") && body.EndsWith("\"") && body.Length >= 2) return CellValue.FromObject(body.Substring(1, body.Length - 2).Replace("\"\"", "\""));
-            if (double.TryParse(body, NumberStyles.Float, CultureInfo.InvariantCulture, out var num)) return num;
-            return null;
-        }
         public bool CreateNewDocument() { Reset(); Path = ""; return true; }
         public bool LoadDocument(string fileName) => LoadDocument(fileName, DocumentFormat.Xlsx);
         public bool LoadDocument(string fileName, DocumentFormat format)

@@ -70,7 +70,7 @@ namespace DevExpress.Spreadsheet
                 ws.ShowRowColHeaders = s.ActiveView.ShowHeadings;
                 foreach (var kv in s.cells)
                 {
-                    var cell = ws.Cell((int)(kv.Key / Worksheet.MaxColumns) + 1, (int)(kv.Key % Worksheet.MaxColumns) + 1);
+                    var cell = CellAt(ws, kv.Key);
                     var d = kv.Value;
                     var v = d.Value;
                     if (v.IsNumeric) cell.Value = v.NumericValue;
@@ -117,11 +117,13 @@ namespace DevExpress.Spreadsheet
                     {
                         var ws = xl.Worksheet(s.Name);
                         foreach (var kv in s.cells)
-                            if (kv.Value.Formula != null) kv.Value.Value = refused.Contains(kv.Value) ? CellValue.Error("#NAME?") : FromXL(ws.Cell((int)(kv.Key / Worksheet.MaxColumns) + 1, (int)(kv.Key % Worksheet.MaxColumns) + 1).CachedValue);
+                            if (kv.Value.Formula != null) kv.Value.Value = refused.Contains(kv.Value) ? CellValue.Error("#NAME?") : FromXL(CellAt(ws, kv.Key).CachedValue);
                     }
                     return;
                 }
         }
+        /// <summary>The ClosedXML cell of a worksheet's cell key (row * MaxColumns + column, zero-based).</summary>
+        static IXLCell CellAt(IXLWorksheet ws, long key) => ws.Cell((int)(key / Worksheet.MaxColumns) + 1, (int)(key % Worksheet.MaxColumns) + 1);
         static CellValue FromXL(XLCellValue v) => v.IsNumber ? v.GetNumber() : v.IsBoolean ? v.GetBoolean() : v.IsDateTime ? v.GetDateTime() : v.IsText ? CellValue.FromObject(v.GetText()) : v.IsTimeSpan ? v.GetTimeSpan().TotalDays : v.IsError ? CellValue.Error(v.ToString()) : CellValue.Empty;
         static void AddName(IXLDefinedNames names, DefinedName n)
         {
