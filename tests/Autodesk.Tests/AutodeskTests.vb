@@ -100,6 +100,14 @@ Public Class AutodeskTests
     End Sub
 
     <Fact>
+    Public Sub LongDescriptionStaysTheSameOverASave()
+        Dim file = WriteFile("long.addin", ManifestXml.Replace("<Text>Run</Text>", "<Text>Run</Text><LongDescription>a &amp; b<p>c</p></LongDescription>"))
+        Dim manifest = AddInManifestUtility.GetRevitAddInManifest(file)
+        manifest.Save()
+        Assert.Equal("a &amp; b<p>c</p>", AddInManifestUtility.GetRevitAddInManifest(file).AddInCommands.Single().LongDescription)
+    End Sub
+
+    <Fact>
     Public Sub ListsInstalledProducts()
         Dim products = RevitProductUtility.GetAllInstalledRevitProducts().OrderBy(Function(p) p.Version).ToList()
         Assert.Equal({"Revit2013 Autodesk Revit 2013 French", "Revit2018 Autodesk Revit 2018 German", "Revit2019 Autodesk Revit 2019 English_USA"},

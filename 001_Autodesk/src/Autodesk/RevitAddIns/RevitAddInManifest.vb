@@ -514,7 +514,7 @@ Namespace Autodesk.RevitAddIns
             'add longDescription if defined
             If Not (String.IsNullOrEmpty(addin.LongDescription)) Then
                 new_element = Me.m_xdoc.CreateElement(RevitAddInConstants.LONG_DESCRIPTION_NODE_NAME)
-                new_element.InnerText = addin.LongDescription
+                new_element.InnerXml = addin.LongDescription
                 parentNode.AppendChild(new_element)
             End If
 
