@@ -37,6 +37,7 @@ namespace Autodesk.Revit.DB
     public class ElementType : Element
     {
         internal override BuiltInParameter NameParam => BuiltInParameter.ALL_MODEL_TYPE_NAME;
+        internal override bool NameTaken(string n) => NameTakenBy<ElementType>(n, x => x.bic == bic && x.FamilyName == FamilyName);
         public virtual string FamilyName => Stored(BuiltInParameter.ALL_MODEL_FAMILY_NAME)?.AsString() ?? "";
         public bool CanBeDeleted => true;
         public bool CanBeRenamed => true;
@@ -142,6 +143,7 @@ namespace Autodesk.Revit.DB
     public class Level : Element
     {
         internal override BuiltInParameter NameParam => BuiltInParameter.LEVEL_NAME;
+        internal override bool NameTaken(string n) => NameTakenBy<Level>(n, x => true);
         public double Elevation
         {
             get => get_Parameter(BuiltInParameter.LEVEL_ELEV)?.AsDouble() ?? 0;
@@ -163,6 +165,8 @@ namespace Autodesk.Revit.DB
 
     public class Grid : Element
     {
+        internal override BuiltInParameter NameParam => BuiltInParameter.DATUM_TEXT;
+        internal override bool NameTaken(string n) => NameTakenBy<Grid>(n, x => true);
         public Curve Curve => (location as LocationCurve)?.Curve;
         public static Grid Create(Document d, Line line)
         {
@@ -188,6 +192,7 @@ namespace Autodesk.Revit.DB
         internal readonly Dictionary<int, OverrideGraphicSettings> overrides = new Dictionary<int, OverrideGraphicSettings>();
         internal readonly HashSet<int> hidden = new HashSet<int>();
         internal override BuiltInParameter NameParam => BuiltInParameter.VIEW_NAME;
+        internal override bool NameTaken(string n) => NameTakenBy<View>(n, x => !(x is ViewSheet) && x.viewType == viewType && x.template == template);
         public void HideElements(ICollection<ElementId> ids) { doc.CheckModifiable(); foreach (var i in ids) hidden.Add(i.IntegerValue); }
         public void UnhideElements(ICollection<ElementId> ids) { doc.CheckModifiable(); foreach (var i in ids) hidden.Remove(i.IntegerValue); }
         public bool AreGraphicsOverridesAllowed() => !(this is ViewSchedule) && !(this is ViewSheet) && !template;
@@ -267,6 +272,7 @@ namespace Autodesk.Revit.DB
     public class ViewSheet : View
     {
         internal override BuiltInParameter NameParam => BuiltInParameter.SHEET_NAME;
+        internal override bool NameTaken(string n) => false;
         public string SheetNumber
         {
             get => get_Parameter(BuiltInParameter.SHEET_NUMBER)?.AsString() ?? "";

@@ -70,11 +70,15 @@ namespace Autodesk.Revit.DB
 
         /// <summary>Built-in parameter that holds the name of elements of this class (INVALID: the name is a field).</summary>
         internal virtual BuiltInParameter NameParam => BuiltInParameter.INVALID;
+        /// <summary>True where Revit keeps names of this kind unique and another element has the name n.</summary>
+        internal virtual bool NameTaken(string n) => false;
+        internal bool NameTakenBy<T>(string n, Func<T, bool> sameKind) where T : Element => doc != null && doc.elems.Values.OfType<T>().Any(x => x != this && x.Name == n && sameKind(x));
         public virtual string Name
         {
             get { var p = NameParam == BuiltInParameter.INVALID ? null : Stored(NameParam); return p != null ? p.AsString() ?? "" : name; }
             set
             {
+                if (NameTaken(value)) throw new Autodesk.Revit.Exceptions.ArgumentException("name", "The name \"" + value + "\" is already in use.");
                 if (NameParam != BuiltInParameter.INVALID) { Param(NameParam, StorageType.String, ParameterType.Text).Set(value); return; }
                 doc?.CheckModifiable(); name = value ?? "";
             }

@@ -181,16 +181,14 @@ Public Class ListsAndReportsTests
     End Sub
 
     <Fact>
-    Public Sub CreatedGridRowIsANewGridInTheModel()
-        Using form As MainForm = OpenMainForm(), dialogs As IDisposable = Answer(Of TableEditDialog)(Sub(d)
-                                                                                                        ' The grid's number is not an element-sourced attribute, so it is picked by name alone.
-                                                                                                        Invoke(d, "AddSelectedField", Member(Of IEnumerable(Of ObjectAttribute))(d, "listAvailableAttributes").First(Function(a) a.Name = "Number"))
-                                                                                                        d.DialogResult = DialogResult.OK
-                                                                                                    End Sub)
+    Public Sub CreatedGridRowIsANewGridNamedAsTheRow()
+        Using form As MainForm = OpenMainForm(), dialogs As IDisposable = Answer(Of Form)(NewTableAnswer({}, {"Datum Text"}))
             Click(form, "bbiCreateGrids")
             Sheet(form)("A2").SetValue("C")
             Click(form, "bbiApplyChangesInCurrentSheet")
-            Assert.Equal({"A", "1", "2"}, New FilteredElementCollector(Utils.MyRegistry.ActiveUIDocument.Document).OfClass(GetType(Grid)).Select(Function(g) g.Name))
+            Dim doc As Document = Utils.MyRegistry.ActiveUIDocument.Document
+            Assert.Equal({"A", "1", "C"}, New FilteredElementCollector(doc).OfClass(GetType(Grid)).Select(Function(g) g.Name))
+            Assert.Equal("2026-001", doc.ProjectInformation.LookupParameter("Number").AsString())
         End Using
     End Sub
 
