@@ -340,6 +340,9 @@ namespace DevExpress.XtraBars
             // Dock controls without a dock side take Top, Bottom, Left, Right in the order they were added.
             var sides = new[] { DockStyle.Top, DockStyle.Bottom, DockStyle.Left, DockStyle.Right };
             var plain = DockControls.Where(d => !(d is StandaloneBarDockControl)).ToList();
+            // A manager given none makes its own four on its form, added after the form's content (behind it) as designers add them.
+            if (plain.Count == 0 && form != null)
+                foreach (var side in new[] { DockStyle.Left, DockStyle.Right, DockStyle.Bottom, DockStyle.Top }) { var d = new BarDockControl { Dock = side }; DockControls.Add(d); form.Controls.Add(d); plain.Add(d); }
             for (int i = 0; i < plain.Count && i < 4; i++) if (plain[i].Dock == DockStyle.None) plain[i].Dock = sides[i];
             foreach (var d in DockControls) d.Fit();
             foreach (var bar in Bars)
@@ -375,8 +378,16 @@ namespace DevExpress.XtraBars
         internal void Fit()
         {
             var strips = Controls.OfType<ToolStrip>().Where(s => (s.Tag as Bar)?.Visible ?? true).ToList();
-            if (IsVertical) Width = strips.Count == 0 ? 0 : strips.Max(s => s.PreferredSize.Width);
-            else Height = strips.Sum(s => s.PreferredSize.Height);
+            if (IsVertical) { Width = strips.Count == 0 ? 0 : strips.Max(s => s.PreferredSize.Width); return; }
+            // The bars of one dock row sit side by side, the rows one under another.
+            int y = 0;
+            foreach (var row in strips.GroupBy(s => (s.Tag as Bar)?.DockRow ?? 0).OrderBy(r => r.Key).Select(r => r.ToList()))
+            {
+                int x = 0;
+                foreach (var s in row) { s.Dock = DockStyle.None; s.Bounds = new Rectangle(new Point(x, y), s.PreferredSize); x += s.Width; }
+                y += row.Max(s => s.Height);
+            }
+            Height = y;
         }
     }
     public class StandaloneBarDockControl : BarDockControl

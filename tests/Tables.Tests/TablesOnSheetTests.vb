@@ -106,32 +106,59 @@ Public Class TablesOnSheetTests
     End Sub
 
     <Fact>
-    Public Sub EditTableRewritesTheSheetWithTheChosenFields()
+    Public Sub EditTableRewritesTheSheetWithTheChosenFieldsAndKeepsTheRowsJoined()
         Using form As MainForm = OpenMainForm()
             NewWallTable(form)
             Sheet(form).Selection = Sheet(form)(2, 0)
 
             Assert.Empty(Click(form, "bbiEditSchedule", NewTableAnswer({}, {"Elem Level"})))
 
-            Assert.Equal("Mark|Wall User Height|Elem Level|W1|3.05|Level 1", Cells(Sheet(form)).Split(CChar(vbLf)).Take(2).Select(Function(l) String.Join("|", l.Split("|"c).Take(3))).Aggregate(Function(a, b) a & "|" & b))
+            ' One key column stays, so the rows still write into their elements.
+            Assert.StartsWith("Mark|Wall User Height|Elem Level|UniqueId" & vbLf & "W1|3.05|Level 1|", Cells(Sheet(form)))
+            Sheet(form)(1, 0).SetValue("edited")
+            Assert.Empty(Click(form, "bbiApplyChangesInCurrentSheet"))
+            Assert.Equal("edited", Mark(Document(form), 22))
         End Using
     End Sub
 
     <Fact>
-    Public Sub ACalculationAttributeAddedInTheEditDialogBecomesAFormulaColumn()
+    Public Sub OpeningOneTablesEditDialogLeavesAnotherTablesColumnsAsTheyAre()
+        Using form As MainForm = OpenMainForm()
+            Click(form, "bbiNewTypeSchedule", NewTableAnswer({"Walls"}, {"Type Comments"}))
+            Dim types As Worksheet = Sheet(form)
+            Sheet(form).Workbook.Worksheets.ActiveWorksheet = Sheet(form).Workbook.Worksheets.Add()
+            NewWallTable(form)
+
+            Assert.Empty(Click(form, "bbiEditSchedule", Sub(f) f.DialogResult = DialogResult.Cancel))
+
+            Sheet(form).Workbook.Worksheets.ActiveWorksheet = types
+            Assert.Empty(Click(form, "bbiRefreshCurrentSheet"))
+            Assert.Contains("load bearing", Cells(types))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ACalculationAttributeAddedThroughTheEditDialogsBarBecomesAFormulaColumn()
         Using form As MainForm = OpenMainForm()
             NewWallTable(form)
-            ' The edit dialog's "add calculation attribute" as it runs behind its button: the calculation dialog's OK, then the field added.
-            Assert.Empty(Click(form, "bbiEditSchedule", Sub(f)
-                                                             If TypeOf f IsNot TableEditDialog Then Return
-                                                             Using calc As New Wellalor.RevitAddin.Tables.CalculationAttributeEditDialog(Nothing, New List(Of ObjectAttribute))
-                                                                 Member(Of Control)(calc, "beName").Text = "Copy"
-                                                                 Member(Of Control)(calc, "beFormula").Text = "=[Mark]"
-                                                                 Invoke(calc, "kbtOK_Click", Nothing, EventArgs.Empty)
-                                                                 Invoke(f, "AddSelectedField", calc.Attribute)
-                                                             End Using
-                                                             f.DialogResult = DialogResult.OK
-                                                         End Sub))
+            Using calculation As IDisposable = Answer(Of Wellalor.RevitAddin.Tables.CalculationAttributeEditDialog)(Sub(calc)
+                                                                                                                    Member(Of Control)(calc, "beName").Text = "Copy"
+                                                                                                                    Member(Of Control)(calc, "beFormula").Text = "=[Mark]"
+                                                                                                                    Member(Of Button)(calc, "kbtOK").PerformClick()
+                                                                                                                End Sub),
+                  edit As IDisposable = Answer(Of TableEditDialog)(Sub(d)
+                                                                       ' The bars sit behind the dialog's first row; the top edge of their row shows above it.
+                                                                       Try
+                                                                           Dim at As New System.Drawing.Point(20, 2)
+                                                                           Dim dock As Control = d.GetChildAtPoint(at)
+                                                                           Dim strip As ToolStrip = CType(dock.GetChildAtPoint(dock.PointToClient(d.PointToScreen(at))), ToolStrip)
+                                                                           strip.GetItemAt(strip.PointToClient(d.PointToScreen(at))).PerformClick()
+                                                                       Finally
+                                                                           d.DialogResult = DialogResult.OK
+                                                                       End Try
+                                                                   End Sub)
+                MainFormDriver.Click(form, "bbiEditSchedule")
+            End Using
 
             Dim s As Worksheet = Sheet(form)
             Dim copy As Integer = Enumerable.Range(0, 4).First(Function(c) s(0, c).Value.ToString() = "Copy")
@@ -296,17 +323,20 @@ Public Class TablesOnSheetTests
     End Sub
 
     <Fact>
-    Public Sub RenameGivesTheSelectedRowsElementsTheNamesInTheirCells()
+    Public Sub RenameGivesTheSelectedRowsElementsTheNamesInTheirCellsAndRefusesATakenName()
         Using form As MainForm = OpenMainForm()
             Click(form, "bbiNewInstanceSchedule", NewTableAnswer({"Levels"}, {"Level Name"}))
             Dim s As Worksheet = Sheet(form)
             s(1, 0).SetValue("Ground")
+            s(2, 0).SetValue("Ground")
             s.Selection = s.Range.FromLTRB(0, 1, 0, 2)
 
-            Assert.Empty(Click(form, "bbiRenameElements"))
+            ' Levels keep unique names: the second row's rename is refused and the handler says so.
+            Dim shown As List(Of String) = Click(form, "bbiRenameElements")
 
             Assert.Equal("Ground", Document(form).GetElement(New ElementId(11)).Name)
             Assert.Equal("Level 2", Document(form).GetElement(New ElementId(12)).Name)
+            Assert.Single(shown, Function(n) n.StartsWith("MessageBoxForm: "))
         End Using
     End Sub
 

@@ -330,8 +330,8 @@ Namespace Wellalor.RevitAddin.Tables.Data
         ''' <summary>
         ''' Results are cached per category, separately for types and instances. The first element
         ''' seen for a category decides which parameters every later element of that category gets.
-        ''' Cached instances are shared, so Source and IsRequired are overwritten in place on each
-        ''' call.
+        ''' Each call hands out copies of the cached attributes with its own Source and IsRequired,
+        ''' so one lookup does not change the attributes that another table holds.
         ''' </summary>
         Public Shared Function GetAvailableAttributes(elem As Element, source As AttributeSource, includeAllSources As Boolean) As List(Of ObjectAttribute)
 
@@ -348,12 +348,12 @@ Namespace Wellalor.RevitAddin.Tables.Data
                 If TypeOf elem Is ElementType AndAlso
                    MyRegistry.AvailableTypeAttributePerCategory.ContainsKey(bic) Then
 
-                    result.AddRange(MyRegistry.AvailableTypeAttributePerCategory(bic))
+                    result.AddRange(MyRegistry.AvailableTypeAttributePerCategory(bic).Select(Function(it As ObjectAttribute) DirectCast(it.Clone(), ObjectAttribute)))
 
                 ElseIf Not TypeOf elem Is ElementType AndAlso
                   MyRegistry.AvailableAttributePerCategory.ContainsKey(bic) Then
 
-                    result.AddRange(MyRegistry.AvailableAttributePerCategory(bic))
+                    result.AddRange(MyRegistry.AvailableAttributePerCategory(bic).Select(Function(it As ObjectAttribute) DirectCast(it.Clone(), ObjectAttribute)))
 
                 End If
 

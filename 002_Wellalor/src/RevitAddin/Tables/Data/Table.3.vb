@@ -59,7 +59,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 					Dim column As TableColumn = Columns _
 						.FirstOrDefault(
 						Function(col As TableColumn)
-							Return col Is tblcol
+							Return col.ID = tblcol.ID
 						End Function)
 
 					If column IsNot Nothing Then
