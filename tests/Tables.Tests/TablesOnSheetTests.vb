@@ -88,6 +88,18 @@ Public Class TablesOnSheetTests
     End Sub
 
     <Fact>
+    Public Sub RefreshKeepsOneRowPerElementWhereTheRowsFieldsAreEmpty()
+        Using form As MainForm = OpenMainForm()
+            ' Lining 90 has no type comments: its row holds only its key.
+            Click(form, "bbiNewTypeSchedule", NewTableAnswer({"Walls"}, {"Type Comments"}))
+
+            Assert.Empty(Click(form, "bbiRefreshCurrentSheet"))
+
+            Assert.Equal(3, Cells(Sheet(form)).Split(CChar(vbLf)).Length)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WriteBackPutsEditedCellsIntoTheElementsAndTheSavedModel()
         Using form As MainForm = OpenMainForm()
             NewWallTable(form)

@@ -226,7 +226,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
         End Function
 
         Private Function IsValueColumn(column As TableColumn) As Boolean
-            Return column.IsDataLinked AndAlso Not column.IsKey
+            Return column.IsDataLinked
         End Function
 
         Private Function IsTableEnd(rowIndex As Integer) As Boolean
