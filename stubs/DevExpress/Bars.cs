@@ -357,7 +357,7 @@ namespace DevExpress.XtraBars
                 host.Visible = true;
                 if (bar.Strip == null)
                 {
-                    bar.Strip = new ToolStrip { Dock = DockStyle.Top, GripStyle = ToolStripGripStyle.Hidden, Text = bar.Text, Stretch = true, Tag = bar };
+                    bar.Strip = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Text = bar.Text, Tag = bar };
                     if (bar.DockStyle == BarDockStyle.Left || bar.DockStyle == BarDockStyle.Right) { bar.Strip.Dock = DockStyle.Fill; bar.Strip.LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow; }
                 }
                 if (bar.Strip.Parent != host) host.Controls.Add(bar.Strip);
