@@ -454,12 +454,16 @@ namespace DevExpress.Spreadsheet
             }
             Worksheet.Touch();
         }
-        /// <summary>Moves the cells' content and formats to the range starting at the target's top-left cell.</summary>
+        /// <summary>Moves the cells' content and formats to the range starting at the target's top-left cell, as cut and paste does; a defined name within the moved cells moves with them.</summary>
         public void MoveTo(Range target)
         {
             var cells = Positions().Select(p => (p.r - TopRowIndex, p.c - LeftColumnIndex, Worksheet.Data(p.r, p.c, false))).ToList();
             foreach (var (r, c) in Positions().ToList()) Worksheet.Remove(r, c);
             foreach (var (dr, dc, d) in cells) if (d != null) target.Worksheet.Put(target.TopRowIndex + dr, target.LeftColumnIndex + dc, d);
+            int rows = target.TopRowIndex - TopRowIndex, columns = target.LeftColumnIndex - LeftColumnIndex;
+            foreach (var n in Worksheet.Book.AllDefinedNames())
+                if (n.Range is Range named && named.Worksheet == Worksheet && Intersect(named)?.Equals(named) == true)
+                    n.Range = new Range(target.Worksheet, named.TopRowIndex + rows, named.LeftColumnIndex + columns, named.BottomRowIndex + rows, named.RightColumnIndex + columns);
             Worksheet.Touch(); target.Worksheet.Touch();
         }
         public IEnumerator<Cell> GetEnumerator() { foreach (var (r, c) in Positions()) yield return Worksheet.Cells[r, c]; }

@@ -31,6 +31,8 @@ Friend Module MainFormDriver
         Dim uiDoc As UIDocument = New UIApplication(revit).ActiveUIDocument
         Utils.MyRegistry.Initialize(uiDoc)
         If Settings("GlobalSettings") Is Nothing Then Settings("GlobalSettings") = New Wellalor.RevitAddin.Tables.Configuration.GlobalSettings()
+        ' Each test opens the form as on a first run: a layout that an earlier, failed run stored can make the form's load fail.
+        Settings("LastGUILayout") = Nothing
         Dim form As New MainForm(uiDoc)
         form.Show()
         System.Windows.Forms.Application.DoEvents()

@@ -120,13 +120,22 @@ Public Class TablesOnSheetTests
     <Fact>
     Public Sub EditTableRewritesTheSheetWithTheChosenFieldsAndKeepsTheRowsJoined()
         Using form As MainForm = OpenMainForm()
-            NewWallTable(form)
+            Click(form, "bbiNewInstanceSchedule", NewTableAnswer({"Walls"}, {"Wall User Height", "Mark"}))
             Sheet(form).Selection = Sheet(form)(2, 0)
 
-            Assert.Empty(Click(form, "bbiEditSchedule", NewTableAnswer({}, {"Elem Level"})))
+            ' Wall User Height is removed, so the Mark column moves one place left.
+            Assert.Empty(Click(form, "bbiEditSchedule", Sub(f)
+                                                            If TypeOf f IsNot TableEditDialog Then Return
+                                                            Dim chosen As IEnumerable(Of ObjectAttribute) = Member(Of IEnumerable(Of ObjectAttribute))(f, "listSortGroupAttributes")
+                                                            Dim height As ObjectAttribute = chosen.FirstOrDefault(Function(a) a.Name = "Wall User Height")
+                                                            ' Removed already: the dialog refused OK and stays open, so it is closed.
+                                                            If height Is Nothing Then f.DialogResult = DialogResult.Cancel : f.Close() : Return
+                                                            Invoke(f, "RemoveSelectedField", height)
+                                                            NewTableAnswer({}, {"Elem Level"})(f)
+                                                        End Sub))
 
-            ' One key column stays, so the rows still write into their elements.
-            Assert.StartsWith("Mark|Wall User Height|Elem Level|UniqueId" & vbLf & "W1|3.05|Level 1|", Cells(Sheet(form)))
+            ' The columns it leaves are emptied, not removed. One key column stays, so the rows still write into their elements.
+            Assert.StartsWith("Mark|Elem Level|||UniqueId" & vbLf & "W1|Level 1|||", Cells(Sheet(form)))
             Sheet(form)(1, 0).SetValue("edited")
             Assert.Empty(Click(form, "bbiApplyChangesInCurrentSheet"))
             Assert.Equal("edited", Mark(Document(form), 22))
