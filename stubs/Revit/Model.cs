@@ -78,6 +78,7 @@ namespace Autodesk.Revit.DB
             get { var p = NameParam == BuiltInParameter.INVALID ? null : Stored(NameParam); return p != null ? p.AsString() ?? "" : name; }
             set
             {
+                if (string.IsNullOrWhiteSpace(value)) throw new Autodesk.Revit.Exceptions.ArgumentException("name", "The name is empty.");
                 if (NameTaken(value)) throw new Autodesk.Revit.Exceptions.ArgumentException("name", "The name \"" + value + "\" is already in use.");
                 if (NameParam != BuiltInParameter.INVALID) { Param(NameParam, StorageType.String, ParameterType.Text).Set(value); return; }
                 doc?.CheckModifiable(); name = value ?? "";

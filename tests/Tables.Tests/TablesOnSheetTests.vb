@@ -344,7 +344,7 @@ Public Class TablesOnSheetTests
     End Sub
 
     <Fact>
-    Public Sub RenameGivesTheSelectedRowsElementsTheNamesInTheirCellsAndRefusesATakenName()
+    Public Sub RenameGivesTheSelectedRowsElementsTheNamesInTheirCellsAndRefusesATakenOrEmptyName()
         Using form As MainForm = OpenMainForm()
             Click(form, "bbiNewInstanceSchedule", NewTableAnswer({"Levels"}, {"Level Name"}))
             Dim s As Worksheet = Sheet(form)
@@ -356,6 +356,15 @@ Public Class TablesOnSheetTests
             Dim shown As List(Of String) = Click(form, "bbiRenameElements")
 
             Assert.Equal("Ground", Document(form).GetElement(New ElementId(11)).Name)
+            Assert.Equal("Level 2", Document(form).GetElement(New ElementId(12)).Name)
+            Assert.Single(shown, Function(n) n.StartsWith("MessageBoxForm: "))
+
+            ' An empty name is refused the same way.
+            System.Windows.Forms.Application.DoEvents()
+            s(2, 0).SetValue("")
+            s.Selection = s(2, 0)
+            shown = Click(form, "bbiRenameElements")
+
             Assert.Equal("Level 2", Document(form).GetElement(New ElementId(12)).Name)
             Assert.Single(shown, Function(n) n.StartsWith("MessageBoxForm: "))
         End Using
