@@ -81,7 +81,7 @@ namespace Autodesk.Revit.DB
                 if (string.IsNullOrWhiteSpace(value)) throw new Autodesk.Revit.Exceptions.ArgumentException("name", "The name is empty.");
                 if (NameTaken(value)) throw new Autodesk.Revit.Exceptions.ArgumentException("name", "The name \"" + value + "\" is already in use.");
                 if (NameParam != BuiltInParameter.INVALID) { Param(NameParam, StorageType.String, ParameterType.Text).Set(value); return; }
-                doc?.CheckModifiable(); name = value ?? "";
+                doc?.CheckModifiable(); name = value;
             }
         }
 
