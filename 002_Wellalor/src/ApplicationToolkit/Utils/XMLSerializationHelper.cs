@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Text;
 using System.Xml.Serialization;
@@ -12,6 +13,28 @@ namespace Wellalor.ApplicationToolkit.Utils
         /// from T are known. The field is static, so a change affects all later calls.
         /// </summary>
         public static Type[] ExtraType = null;
+
+        private static readonly Dictionary<string, XmlSerializer> SerializerCache = new Dictionary<string, XmlSerializer>();
+
+        private static XmlSerializer GetSerializer(Type type)
+        {
+            Type[] extra = ExtraType;
+            StringBuilder key = new StringBuilder(type.AssemblyQualifiedName);
+            if (extra != null)
+            {
+                foreach (Type t in extra) key.Append('|').Append(t == null ? string.Empty : t.AssemblyQualifiedName);
+            }
+            lock (SerializerCache)
+            {
+                XmlSerializer serializer;
+                if (!SerializerCache.TryGetValue(key.ToString(), out serializer))
+                {
+                    serializer = new XmlSerializer(type, extra);
+                    SerializerCache[key.ToString()] = serializer;
+                }
+                return serializer;
+            }
+        }
 
         /// <summary>
         /// A plain StringWriter reports UTF-16, so the XML declaration would say utf-16. This
@@ -36,7 +59,7 @@ namespace Wellalor.ApplicationToolkit.Utils
             {
                 // FileMode.Truncate fails on a missing file, so an empty file is created first.
                 if (!File.Exists(filename)) File.Create(filename).Close();
-                XmlSerializer serializer = new XmlSerializer(typeof(T), ExtraType);
+                XmlSerializer serializer = GetSerializer(typeof(T));
                 // The file is emptied before serializing, so a failure leaves it empty or partly
                 // written. Other readers may open it meanwhile.
                 stream = File.Open(filename, FileMode.Truncate, FileAccess.Write, FileShare.Read);
@@ -69,7 +92,7 @@ namespace Wellalor.ApplicationToolkit.Utils
             {
                 using (Utf8StringWriter sw = new Utf8StringWriter())
                 {
-                    XmlSerializer serializer = new XmlSerializer(typeof(T), ExtraType);
+                    XmlSerializer serializer = GetSerializer(typeof(T));
                     serializer.Serialize(sw, obj);
                     return sw.ToString();
                 }
@@ -86,7 +109,7 @@ namespace Wellalor.ApplicationToolkit.Utils
             StreamReader reader = null;
             try
             {
-                XmlSerializer serializer = new XmlSerializer(typeof(T), ExtraType);
+                XmlSerializer serializer = GetSerializer(typeof(T));
                 // ReadWrite sharing allows reading while another handle has the file open for
                 // writing.
                 stream = File.Open(filename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite);
@@ -119,7 +142,7 @@ namespace Wellalor.ApplicationToolkit.Utils
                 // A null source makes StringReader throw, which surfaces as the wrapped
                 // ApplicationException.
                 reader = new StringReader(source);
-                T result = (T)new XmlSerializer(typeof(T), ExtraType).Deserialize(reader);
+                T result = (T)GetSerializer(typeof(T)).Deserialize(reader);
                 return result;
             }
             catch (Exception ex)
