@@ -160,9 +160,15 @@ namespace Wellalor.Geometry
 			if (Math.Abs(_center.Distance(pt) - _radius) < bufferSize)
 			{
 				double a = new PointXY(pt.X - _center.X, pt.Y - _center.Y).GetAngle();
+				double s = _startAngle;
+				double w = _sweepAngle;
+				if (w < 0)
+				{
+					s = (s + w + 360) % 360;
+					w = -w;
+				}
 
-
-				return _startAngle + _sweepAngle > 360 + a | (_startAngle < a & _startAngle + _sweepAngle > a);
+				return s + w > 360 + a | (s < a & s + w > a);
 			}
 			return false;
 		}
@@ -225,7 +231,7 @@ namespace Wellalor.Geometry
 			base.Reverse();
 			// The old end angle becomes the start and the sweep flips, so the same points are
 			// traced backwards.
-			_startAngle = (_startAngle + _sweepAngle) % 360;
+			_startAngle = (_startAngle + _sweepAngle + 360) % 360;
 			_sweepAngle = -_sweepAngle;
 			_area = -_area;
 		}
