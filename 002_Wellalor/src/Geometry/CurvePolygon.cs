@@ -146,6 +146,7 @@ namespace Wellalor.Geometry
             foreach (PointXY pt in _nodes)
                 pt.Translate(dx, dy);
             _boundingBox.Translate(dx, dy);
+            Update();
         }
 
         public virtual void Reverse()
