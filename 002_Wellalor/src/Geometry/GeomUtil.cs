@@ -309,7 +309,7 @@ namespace Wellalor.Geometry
 						// For 11 points, Math.Round(5.5) rounds to even, giving index 6.
 						Arc arc = new Arc(points.First(), points.Last(), points[Conversions.ToInteger(Math.Round((double)points.Count / 2.0))]);
 						bool onArc = true;
-						for (int index = 3; index <= points.Count - 1; index++)
+						for (int index = 1; index <= points.Count - 1; index++)
 						{
 							if (Math.Abs(points[index].Distance(arc.Center) - arc.Radius) > 0.001)
 							{
