@@ -66,9 +66,9 @@ namespace Wellalor.Geometry
             set
             {
                 _id = value;
-                // Assigning an ID above the counter moves the counter past it. Example: with the
-                // counter at 3, setting ID 10 makes the next new object get 11.
-                if (value > GeometryID) GeometryID = value + 1;
+                // Assigning an ID at or above the counter moves the counter past it. Example: with
+                // the counter at 3, setting ID 3 makes the next new object get 4.
+                if (value >= GeometryID) GeometryID = value + 1;
             }
         }
 
