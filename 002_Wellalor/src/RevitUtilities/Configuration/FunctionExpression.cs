@@ -145,6 +145,7 @@ namespace Wellalor.RevitUtilities.Configuration
                 var sValue = expression.Substring(expression.IndexOf("(") + 1).TrimEnd(')');
                 var sArg = string.Empty;
                 var sLen = sValue.Length - 1;
+                var iKeep = 0;
                 for (var i = 0; i <= sLen; i += 1)
                 {
 
@@ -159,7 +160,8 @@ namespace Wellalor.RevitUtilities.Configuration
                         if (iEndString >= 0)
                         {
 
-                            sArg = sArg + sValue.Substring(i + 1, iEndString - i - 1).Trim();
+                            sArg = sArg.TrimStart() + sValue.Substring(i + 1, iEndString - i - 1);
+                            iKeep = sArg.Length;
                             i = iEndString;
                             continue;
                         }
@@ -167,15 +169,16 @@ namespace Wellalor.RevitUtilities.Configuration
                     else if (sValue[i].ToString().CompareTo(",") == 0)
                     {
 
-                        sFunc._arguments.Add(sArg.Trim());
+                        sFunc._arguments.Add(iKeep == 0 ? sArg.Trim() : sArg.Substring(0, iKeep) + sArg.Substring(iKeep).TrimEnd());
                         sArg = string.Empty;
+                        iKeep = 0;
                         continue;
                     }
 
                     sArg += sValue[i];
                 }
 
-                sFunc._arguments.Add(sArg.Trim());
+                sFunc._arguments.Add(iKeep == 0 ? sArg.Trim() : sArg.Substring(0, iKeep) + sArg.Substring(iKeep).TrimEnd());
 
                 sFunc._expression = expression;
 
