@@ -115,8 +115,8 @@ namespace Wellalor.RevitUtilities
                 {
                   GeometryInstance geomInstance = (GeometryInstance)(geoObj);
                   // Instance geometry comes back in model coordinates. It is searched with the
-                  // default flag, so only positive-volume solids come from instances.
-                  solidList.AddRange(GetSolids(geomInstance.GetInstanceGeometry()));
+                  // same includeNegativeVolume flag as the outer geometry.
+                  solidList.AddRange(GetSolids(geomInstance.GetInstanceGeometry(), includeNegativeVolume));
                 }
               }
               }
@@ -562,7 +562,7 @@ namespace Wellalor.RevitUtilities
                     // xyzList已经是根据 edge.GetCurve().Reference为face的坐标,当face相反时 skipi
                     if (!(string.Compare(localFace.GetType().FullName, edge.GetFace(0).GetType().FullName, false) == 0) || !AreFacesCoincident(localFace, edge.GetFace(0)))
                     {
-                        xyzList.Reverse();
+                        xyzList = xyzList.Reverse().ToList();
                     }
                     foreach (var xyz in xyzList)
                     {
@@ -759,14 +759,14 @@ namespace Wellalor.RevitUtilities
             if ((revitFace is PlanarFace))
             {
                 var planarFace = (PlanarFace)revitFace;
-                var xyz =  planarFace.Origin + uv.U * planarFace.XVector+ uv.V * planarFace.YVector;
+                return planarFace.Origin + uv.U * planarFace.XVector+ uv.V * planarFace.YVector;
 
             }
             else if ((revitFace is CylindricalFace))
             {
                 var cylindricalFace = (CylindricalFace)revitFace;
                 var vv = uv.U / cylindricalFace.get_Radius(0).GetLength();
-                var xyz = cylindricalFace.Origin + cylindricalFace.get_Radius(0) * Math.Cos(vv) + cylindricalFace.get_Radius(1) * Math.Sin(vv) + cylindricalFace.Axis * uv.V;         
+                return cylindricalFace.Origin + cylindricalFace.get_Radius(0) * Math.Cos(vv) + cylindricalFace.get_Radius(1) * Math.Sin(vv) + cylindricalFace.Axis * uv.V;
             }
             else
             {
@@ -813,7 +813,7 @@ namespace Wellalor.RevitUtilities
                     var z = new XYZ(0, 0, 1);
                     var cosz = Math.Acos(cylindricalFace.Axis.DotProduct(z));
                     var rot = Transform.CreateRotation(cylindricalFace.Axis.CrossProduct(new XYZ(0, 0, 1)), cosz);
-                    trsf = inv.Multiply(rot);
+                    trsf = rot.Multiply(inv);
                 }
                 var p1 = trsf.OfPoint(xyz);
                 // U is arc length r × angle and V is height along the axis, so the surface unrolls
@@ -821,7 +821,7 @@ namespace Wellalor.RevitUtilities
                 // the axis has r = 0 and yields NaN.
                 var r = Math.Sqrt(p1.X * p1.X + p1.Y * p1.Y);
                 var v = Math.Acos(p1.X / r);
-                v = v + (p1.Y >= 0 ? 0 : Math.PI);
+                v = p1.Y >= 0 ? v : 2 * Math.PI - v;
                 var u = r * v;
                 var v_z = p1.Z;
                 uv = new UV(u, v_z);
@@ -870,7 +870,7 @@ namespace Wellalor.RevitUtilities
             IList<XYZ> xyzList = edge.Tessellate();
             if (!(string.Compare(localFace.GetType().FullName, edge.GetFace(0).GetType().FullName, false) == 0) || !AreFacesCoincident(localFace, edge.GetFace(0)))
             {
-                xyzList.Reverse();
+                xyzList = xyzList.Reverse().ToList();
             }
             foreach (var xyz in xyzList)
             {
@@ -943,7 +943,7 @@ namespace Wellalor.RevitUtilities
                                 // the normals are compared.
                                 var pnt = rs.Boundary[0][0];
                                 var normal1 = face1.ComputeNormal(face1.Project(pnt).UVPoint);
-                                var normal2 = face2.ComputeNormal(face1.Project(pnt).UVPoint);
+                                var normal2 = face2.ComputeNormal(face2.Project(pnt).UVPoint);
                                 // A solid with negative volume has inward normals, so its normal
                                 // is flipped to point outward before comparing.
                                 if (solid1.Volume < 0)
@@ -1135,7 +1135,7 @@ namespace Wellalor.RevitUtilities
                         curve1.MakeBound(curve1.GetEndParameter(0), curve2.GetEndParameter(0));
                     }
                 }
-                else if (rs == SetComparisonResult.Subset)
+                else if (rs == SetComparisonResult.Subset || (rs == SetComparisonResult.Overlap && !curve1.GetEndPoint(0).IsAlmostEqualTo(curve2.GetEndPoint(1))))
                 {
                     // ri[0], the first intersection returned, becomes the new start of the first
                     // curve and the new end of the last curve.
@@ -1364,7 +1364,7 @@ namespace Wellalor.RevitUtilities
             // equal or opposite. The origins must be equal or offset along either axis, so they
             // lie on one axis line. The first radius vectors must be equal or opposite, and so
             // must the second. Every | operand is evaluated, even after an earlier one is true.
-            if (f1.Axis.IsAlmostEqualTo(f2.Axis) | f1.Axis.IsAlmostEqualTo(-f2.Axis) && f1.Origin.IsAlmostEqualTo(f2.Origin) | (f1.Origin - f2.Origin).Normalize().IsAlmostEqualTo(f1.Axis) | (f1.Origin - f2.Origin).Normalize().IsAlmostEqualTo(f2.Axis) && f1.get_Radius(0).IsAlmostEqualTo(f2.get_Radius(0)) | f1.get_Radius(0).IsAlmostEqualTo(-f2.get_Radius(0)) && f1.get_Radius(1).IsAlmostEqualTo(f2.get_Radius(1)) | f1.get_Radius(1).IsAlmostEqualTo(-f2.get_Radius(1)))
+            if (f1.Axis.IsAlmostEqualTo(f2.Axis) | f1.Axis.IsAlmostEqualTo(-f2.Axis) && f1.Origin.IsAlmostEqualTo(f2.Origin) | (f1.Origin - f2.Origin).Normalize().IsAlmostEqualTo(f1.Axis) | (f1.Origin - f2.Origin).Normalize().IsAlmostEqualTo(f2.Axis) | (f1.Origin - f2.Origin).Normalize().IsAlmostEqualTo(-f1.Axis) && f1.get_Radius(0).IsAlmostEqualTo(f2.get_Radius(0)) | f1.get_Radius(0).IsAlmostEqualTo(-f2.get_Radius(0)) && f1.get_Radius(1).IsAlmostEqualTo(f2.get_Radius(1)) | f1.get_Radius(1).IsAlmostEqualTo(-f2.get_Radius(1)))
             {
                 Trace.WriteLine("[Cylindrical faces coincident found]");
                 return true;
