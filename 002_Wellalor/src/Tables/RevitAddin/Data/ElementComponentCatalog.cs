@@ -57,7 +57,7 @@ namespace Wellalor.Tables.RevitAddin.Data
             foreach (var checker in checkers)
             {
                 var objLine = GetCheckLine(checker as FamilyInstance, false);
-                if (objLine == null) continue;
+                if (objLine == null || ids.Count == 0) continue;
                 var tmpList = new List<ElementComponentObject>();
                 using (FilteredElementCollector intersects = new FilteredElementCollector(doc, ids))
                 {
