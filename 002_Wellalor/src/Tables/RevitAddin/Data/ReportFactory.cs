@@ -553,10 +553,10 @@ namespace Wellalor.Tables.RevitAddin.Data
                 }
 
                 CellRange totalRange;
-                // range of the first column, summed in the total row.
+                // range of the first column, counted in the total row.
                 totalRange = Worksheet.Range.FromLTRB(HeadingsNameColIndex, iTopRowForHeadings, HeadingsNameColIndex, categoriesLastRow);
 
-                Worksheet[totalRowIndex, HeadingsNameColIndex].SetFormula(Formulas.Sum, totalRange);
+                Worksheet[totalRowIndex, HeadingsNameColIndex].Formula = "=COUNTA(" + totalRange.GetReferenceA1() + ")";
 
                 // The total row is labelled in the GUID column.
                 Worksheet[totalRowIndex, HeadingsNameColIndex + 1].SetValue("(total)");       // respective cell is set with "total" title.
@@ -565,7 +565,7 @@ namespace Wellalor.Tables.RevitAddin.Data
                 {
                     totalRange = Worksheet.Range.FromLTRB(col, iTopRowForHeadings, col, categoriesLastRow);
 
-                    Worksheet[totalRowIndex, col].SetFormula(Formulas.Sum, totalRange);
+                    Worksheet[totalRowIndex, col].Formula = "=COUNTA(" + totalRange.GetReferenceA1() + ")";
                 }
 
                 // The total row is italicized so it is differentiated from other cells.
