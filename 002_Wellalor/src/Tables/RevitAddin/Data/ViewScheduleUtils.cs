@@ -47,8 +47,8 @@ namespace Wellalor.Tables.RevitAddin.Data
         /// These are mapped to column calculation types in GetColumnFromField.
         /// </summary>
         private const ScheduleFieldDisplayType SummaryDisplayType = (ScheduleFieldDisplayType)2;
-        private const ScheduleFieldDisplayType MinDisplayType = (ScheduleFieldDisplayType)3;
-        private const ScheduleFieldDisplayType MaxDisplayType = (ScheduleFieldDisplayType)4;
+        private const ScheduleFieldDisplayType MinDisplayType = (ScheduleFieldDisplayType)4;
+        private const ScheduleFieldDisplayType MaxDisplayType = (ScheduleFieldDisplayType)3;
 
         /// <summary>
         /// Create a new Table from the ViewSchedule.
