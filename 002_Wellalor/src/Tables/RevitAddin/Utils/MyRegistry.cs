@@ -217,15 +217,15 @@ namespace Wellalor.Tables.RevitAddin.Utils
             if (MyRegistry.UIApplication != null && MyRegistry.UIApplication.IsValidObject)
             {
                 MyRegistry.CurrentRevitWindow = RevitWindow.Create(MyRegistry.UIApplication);
-                MyRegistry._activeUIDocument = MyRegistry.UIApplication.ActiveUIDocument;
-                UIDocument activeUidocument = MyRegistry._activeUIDocument;
+                UIDocument activeUidocument = MyRegistry.UIApplication.ActiveUIDocument;
                 if (activeUidocument != null && activeUidocument.IsValidObject)
                 {
                     // Family documents make Initialize return false and leave all session state
                     // untouched. Only project documents are loaded.
-                    flag = !MyRegistry._activeUIDocument.Document.IsFamilyDocument;
+                    flag = !activeUidocument.Document.IsFamilyDocument;
                     if (flag)
                     {
+                        MyRegistry._activeUIDocument = activeUidocument;
                         MyRegistry.SelectedElmenetIds = MyRegistry._activeUIDocument.Selection.GetElementIds();
                         using (FilteredElementCollector elementCollector = new FilteredElementCollector(MyRegistry._activeUIDocument.Document))
                         {
