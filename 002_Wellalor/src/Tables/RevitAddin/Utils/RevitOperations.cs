@@ -164,6 +164,11 @@ namespace Wellalor.Tables.RevitAddin.Utils
                                         parameterBindings.Remove(element3.GetDefinition());
                                         revitdoc.Delete(element3.Id);
                                     }
+                                    List<ElementId> list5 = list2.Where(it => revitdoc.GetElement(it) != null).ToList<ElementId>();
+                                    if (list5.Count > 0)
+                                    {
+                                        revitdoc.Delete(list5);
+                                    }
                                     transaction.Commit();
                                     return true;
                                 }
