@@ -127,6 +127,18 @@ public class GeometryTests
     }
 
     [Fact]
+    public void ManyPointsOnACircleMakeAnArcThatFindsItsPoints()
+    {
+        // Eleven points running clockwise from (1,0) through (0,-1) to (-1,0).
+        List<PointXY> points = Enumerable.Range(0, 11).Select(i => new PointXY(System.Math.Cos(-i * System.Math.PI / 10), System.Math.Sin(-i * System.Math.PI / 10))).ToList();
+        Arc arc = Assert.IsType<Arc>(GeomUtil.GetCurveFromPoints(points));
+        Assert.True(arc.IsPointInBuffer(new PointXY(0, -1), 0.01));
+        Assert.False(arc.IsPointInBuffer(new PointXY(0, 1), 0.01));
+        points[1] = new PointXY(points[1].X, points[1].Y - 0.1);
+        Assert.IsType<Polyline>(GeomUtil.GetCurveFromPoints(points));
+    }
+
+    [Fact]
     public void BoundaryDrawsItsOutline()
     {
         using (Bitmap bmp = new Bitmap(20, 20, System.Drawing.Imaging.PixelFormat.Format32bppArgb))

@@ -158,6 +158,7 @@ public class RevitUtilitiesTests : IDisposable
         Assert.Throws<ConfigurationErrorsException>(() => ValueStringParser.Eval("[project:NoSuchParameter]", doc));
         Assert.Throws<ConfigurationErrorsException>(() => ValueStringParser.Eval("{UPPER(abc)}", doc));
         Assert.Equal("00042", FunctionExpression.CreateFunction("FIXLEN(42,5,L,0)").Eval());
+        Assert.Equal("  7", FunctionExpression.CreateFunction("FIXLEN(7,3,L,' ')").Eval());
         Assert.Equal("cde", FunctionExpression.CreateFunction("MID('abcdef',3,3)").Eval());
         Assert.Throws<ConfigurationErrorsException>(() => AppSettings.LoadConfiguration(doc, Write("empty.config", Config())));
     }
@@ -252,6 +253,13 @@ public class RevitUtilitiesTests : IDisposable
         Assert.Equal(4, loop.Count);
         Assert.False(CurveLoop.Create(loop).IsOpen());
         Assert.Equal(14, loop.Sum(c => c.Length), 9);
+        // The last and the first line stop short of the corner where their extensions cross.
+        var gap = GeomUtil.RepairCurveArray(new List<Curve>
+        {
+            Line.CreateBound(P(0.5, 0), P(4, 0)), Line.CreateBound(P(4, 0), P(4, 3)), Line.CreateBound(P(4, 3), P(0, 3)), Line.CreateBound(P(0, 3), P(0, 0.5)),
+        });
+        Assert.False(CurveLoop.Create(gap).IsOpen());
+        Assert.Equal(14, gap.Sum(c => c.Length), 9);
         Assert.Throws<ApplicationException>(() => GeomUtil.RepairCurveArray(new List<Curve> { Line.CreateBound(P(0, 0), P(1, 0)), Line.CreateBound(P(5, 5), P(6, 5)) }));
         Assert.Throws<ArgumentException>(() => GeomUtil.CalcDistanceBetweenCurve(loop[0], loop[1], 2));
         Assert.True(GeomUtil.AreCurveParallel(Line.CreateBound(P(0, 0), P(1, 1)), Line.CreateBound(P(3, 3), P(2, 2))));
