@@ -5,7 +5,7 @@ Imports Wellalor.RevitAddin.Tables
 Imports Wellalor.RevitAddin.Tables.Data
 Imports Wellalor.RevitAddin.Tables.Dialogs
 
-''' <summary> Schedule import, special lists, reports, element creation and type dialogs (issue 10), on the sample model. </summary>
+''' <summary> Schedule import, special lists, reports, element creation and type dialogs, on the sample model. </summary>
 Public Class ListsAndReportsTests
 
     ''' <summary> The active sheet's used rows, each as its first columns' texts joined by "|". </summary>

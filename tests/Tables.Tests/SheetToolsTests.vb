@@ -154,7 +154,7 @@ Friend Module MainFormDriver
 
 End Module
 
-''' <summary> Sheet tools of MainForm (issue 11, job 1). </summary>
+''' <summary> Sheet tools of MainForm. </summary>
 Public Class SheetToolsTests
 
     <Fact>
@@ -333,7 +333,7 @@ Public Class SheetToolsTests
 
 End Class
 
-''' <summary> Files of MainForm (issue 11, job 3): New, Open, Save, Save As, recent files, the close question. </summary>
+''' <summary> Files of MainForm: New, Open, Save, Save As, recent files, the close question. </summary>
 Public Class WorkbookFileTests
 
     <Fact>
@@ -447,7 +447,7 @@ Public Class WorkbookFileTests
 
 End Class
 
-''' <summary> Table presets of MainForm (issue 11, job 2). </summary>
+''' <summary> Table presets of MainForm. </summary>
 Public Class TablePresetTests
 
     Private Shared Function Preset(table As Data.Table, name As String, category As String) As ShortcutTable
@@ -526,7 +526,7 @@ Public Class TablePresetTests
 
 End Class
 
-''' <summary> Settings, About and Help of MainForm (issue 11, job 4). </summary>
+''' <summary> Settings, About and Help of MainForm. </summary>
 Public Class SettingsTests
 
     <Fact>

@@ -7,7 +7,7 @@ Imports DevExpress.Spreadsheet
 Imports Wellalor.RevitAddin.Tables.Data
 Imports Wellalor.RevitAddin.Tables.Dialogs
 
-''' <summary> Tables on the sheet (issue 9): each job clicked in MainForm on the sample model, then the rules under them. </summary>
+''' <summary> Tables on the sheet: each job clicked in MainForm on the sample model, then the rules under them. </summary>
 Public Class TablesOnSheetTests
     ''' <summary> The used cells of the sheet as text, a line a row, cells split by "|". </summary>
     Private Shared Function Cells(s As Worksheet) As String
@@ -45,7 +45,7 @@ Public Class TablesOnSheetTests
         Return shown
     End Function
 
-    ''' <summary> Job 1 as the user does it: a table of the walls' Mark and height at A1. </summary>
+    ''' <summary> As the user does it: a new table of the walls' Mark and height at A1. </summary>
     Private Shared Function NewWallTable(form As MainForm) As List(Of String)
         Return Click(form, "bbiNewInstanceSchedule", NewTableAnswer({"Walls"}, {"Mark", "Wall User Height"}))
     End Function

@@ -1088,7 +1088,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             AddHandler Me.sscMain.SheetInserted, AddressOf sscMain_SheetInserted
             AddHandler Me.sscMain.PopupMenuShowing, AddressOf sscMain_PopupMenuShowing
             AddHandler Me.appMenu.CloseUp, AddressOf appMenu_CloseUp
-            ' tables on the sheet (issue 9): new, edit, delete, refresh, write back, element operations
+            ' tables on the sheet: new, edit, delete, refresh, write back, element operations
             AddHandler Me.bbiNewTypeSchedule.ItemClick, AddressOf bbiNewCategoryInstance_ItemClick
             AddHandler Me.bbiNewSchedule.ItemClick, AddressOf bbiNewCategorySchedule_ItemClick
             AddHandler Me.bbiEditSchedule.ItemClick, AddressOf bbiTableProperty_ItemClick
