@@ -34,17 +34,17 @@ namespace Wellalor.Tables.RevitAddin.Utils
         /// </summary>
         public static bool DeleteElements(Document revitdoc, IEnumerable<SmartObject> objects)
         {
-            List<DeletingLogItem> set = new List<DeletingLogItem>();
+            List<DeletingLogItem> deleteLog = new List<DeletingLogItem>();
             Transaction transaction = new Transaction(revitdoc, string.Format(Resources.MainForm_R009, MyProject.Application.Info.Title));
             try
             {
                 transaction.Start();
-                List<ElementId> list2 = new List<ElementId>();
-                List<ParameterElement> list3 = new List<ParameterElement>();
+                List<ElementId> elementIds = new List<ElementId>();
+                List<ParameterElement> boundParameters = new List<ParameterElement>();
                 foreach (object objectValue in objects.Select<SmartObject, object>(it => it.GetObject()))
                 {
                     Element element = null;
-                    bool flag2 = false;
+                    bool isBoundParameter = false;
                     if (objectValue is Category)
                     {
                         Category category = (Category)objectValue;
@@ -61,12 +61,12 @@ namespace Wellalor.Tables.RevitAddin.Utils
                         ParameterBindingInProject project = (ParameterBindingInProject)objectValue;
                         element = revitdoc.GetElement(project.UniqueId);
                         // A parameter that is still bound to categories is held back for a second
-                        // confirmation. Setting flag2 also skips the sub-transaction preview for
-                        // it.
+                        // confirmation. Setting isBoundParameter also skips the sub-transaction
+                        // preview for it.
                         if ((project.BoundCategoryCount > 0) && (element != null))
                         {
-                            list3.Add((ParameterElement)element);
-                            flag2 = true;
+                            boundParameters.Add((ParameterElement)element);
+                            isBoundParameter = true;
                         }
                     }
                     else
@@ -75,11 +75,11 @@ namespace Wellalor.Tables.RevitAddin.Utils
                     }
                     if (element != null)
                     {
-                        list2.Add(element.Id);
-                        set.Add(new DeletingLogItem(element, null));
-                        if (!flag2)
+                        elementIds.Add(element.Id);
+                        deleteLog.Add(new DeletingLogItem(element, null));
+                        if (!isBoundParameter)
                         {
-                            List<ElementId> list4 = new List<ElementId>();
+                            List<ElementId> dependentIds = new List<ElementId>();
                             // Each element is deleted inside a sub-transaction and then rolled
                             // back. This lists the dependents Revit would delete along with it,
                             // for the preview dialog, without removing anything yet.
@@ -87,7 +87,7 @@ namespace Wellalor.Tables.RevitAddin.Utils
                             try
                             {
                                 subTransaction.Start();
-                                list4 = (List<ElementId>)revitdoc.Delete(element.Id);
+                                dependentIds = (List<ElementId>)revitdoc.Delete(element.Id);
                                 subTransaction.RollBack();
                             }
                             finally
@@ -100,22 +100,22 @@ namespace Wellalor.Tables.RevitAddin.Utils
                             // Delete returns the element's own id as well, so a count of 1 means
                             // there are no dependents. The own id is skipped below so it is not
                             // listed twice.
-                            if (list4.Count > 1)
+                            if (dependentIds.Count > 1)
                             {
-                                using (List<ElementId>.Enumerator enumerator3 = list4.GetEnumerator())
+                                using (List<ElementId>.Enumerator enumerator = dependentIds.GetEnumerator())
                                 {
-                                    while (enumerator3.MoveNext())
+                                    while (enumerator.MoveNext())
                                     {
-                                        ElementId id = enumerator3.Current;
+                                        ElementId id = enumerator.Current;
                                         if (element.Id.GetValue() != id.GetValue())
                                         {
-                                            Element element2 = revitdoc.GetElement(id);
-                                            if (element2 != null)
+                                            Element dependent = revitdoc.GetElement(id);
+                                            if (dependent != null)
                                             {
                                                 // Dependents are logged with the selected element as
                                                 // their parent, so the dialog can show why each one
                                                 // is deleted.
-                                                set.Add(new DeletingLogItem(element2, element));
+                                                deleteLog.Add(new DeletingLogItem(dependent, element));
                                             }
                                         }
                                     }
@@ -126,48 +126,48 @@ namespace Wellalor.Tables.RevitAddin.Utils
                 }
                 // If none of the objects resolved to a deletable element, nothing is shown and the
                 // method returns false.
-                if (list2.Count > 0)
+                if (elementIds.Count > 0)
                 {
-                    string str = string.Format(Resources.MainForm_R001, list2.Count);
-                    if (list3.Count == 0)
+                    string message = string.Format(Resources.MainForm_R001, elementIds.Count);
+                    if (boundParameters.Count == 0)
                     {
                         // The real deletion runs before the dialog opens, inside the still-open
                         // transaction, so the message can report the true number of deleted
                         // elements. If the user declines, the rollback at the end undoes it.
-                        List<ElementId> list = (List<ElementId>)revitdoc.Delete(list2);
-                        str = string.Format(Resources.MainForm_R001, list.Count);
+                        List<ElementId> deletedIds = (List<ElementId>)revitdoc.Delete(elementIds);
+                        message = string.Format(Resources.MainForm_R001, deletedIds.Count);
                         // More ids deleted than were selected means dependents went too. Example:
                         // 3 selected and 7 deleted gives R002 with 7 and 4.
-                        if (list.Count > list2.Count)
+                        if (deletedIds.Count > elementIds.Count)
                         {
-                            str = string.Format(Resources.MainForm_R002, list.Count, list.Count - list2.Count);
+                            message = string.Format(Resources.MainForm_R002, deletedIds.Count, deletedIds.Count - elementIds.Count);
                         }
                     }
-                    FormDeletion deletion = new FormDeletion(set);
+                    FormDeletion deletion = new FormDeletion(deleteLog);
                     try
                     {
-                        deletion.LabelControl1.Text = str;
+                        deletion.LabelControl1.Text = message;
                         // Any answer other than Yes falls through to the rollback below.
                         if (deletion.ShowDialog() == DialogResult.Yes)
                         {
-                            if (list3.Count > 0)
+                            if (boundParameters.Count > 0)
                             {
-                                string str2 = string.Join(";", list3.Select<ParameterElement, string>(it => it.Name));
+                                string parameterNames = string.Join(";", boundParameters.Select<ParameterElement, string>(it => it.Name));
                                 // This second prompt appears only when bound parameters are
                                 // selected, because deleting them discards their values on every
                                 // element.
-                                if (XtraMessageBox.Show("Are you sure you want to delete the following parameters? All data associated with these parameters will be lost.\r\n" + str2, "Delete Parameter", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) == DialogResult.Yes)
+                                if (XtraMessageBox.Show("Are you sure you want to delete the following parameters? All data associated with these parameters will be lost.\r\n" + parameterNames, "Delete Parameter", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) == DialogResult.Yes)
                                 {
                                     BindingMap parameterBindings = MyRegistry.ActiveUIDocument.Document.ParameterBindings;
-                                    foreach (ParameterElement element3 in list3)
+                                    foreach (ParameterElement parameter in boundParameters)
                                     {
-                                        parameterBindings.Remove(element3.GetDefinition());
-                                        revitdoc.Delete(element3.Id);
+                                        parameterBindings.Remove(parameter.GetDefinition());
+                                        revitdoc.Delete(parameter.Id);
                                     }
-                                    List<ElementId> list5 = list2.Where(it => revitdoc.GetElement(it) != null).ToList<ElementId>();
-                                    if (list5.Count > 0)
+                                    List<ElementId> remainingIds = elementIds.Where(it => revitdoc.GetElement(it) != null).ToList<ElementId>();
+                                    if (remainingIds.Count > 0)
                                     {
-                                        revitdoc.Delete(list5);
+                                        revitdoc.Delete(remainingIds);
                                     }
                                     transaction.Commit();
                                     return true;
@@ -223,8 +223,8 @@ namespace Wellalor.Tables.RevitAddin.Utils
             worksheet.Workbook.BeginUpdate();
             try
             {
-                bool flag = false;
-                bool flag2 = false;
+                bool renamed = false;
+                bool failed = false;
                 using (Transaction transaction = new Transaction(revitdoc, string.Format(Resources.MainForm_R003, MyProject.Application.Info.Title)))
                 {
                     transaction.Start();
@@ -239,15 +239,15 @@ namespace Wellalor.Tables.RevitAddin.Utils
                             if (element != null)
                             {
                                 Cell cell = worksheet[key, leftColumnIndex];
-                                string str = cell.Value.ToString();
+                                string newName = cell.Value.ToString();
                                 // This is a binary, case-sensitive comparison, so a change in
                                 // letter case alone still counts as a rename.
-                                if (Operators.CompareString(element.Name, str, false) != 0)
+                                if (Operators.CompareString(element.Name, newName, false) != 0)
                                 {
                                     try
                                     {
-                                        element.Name = str;
-                                        flag = true;
+                                        element.Name = newName;
+                                        renamed = true;
                                         // The row is rebuilt from the renamed element, so the
                                         // sheet shows the name Revit actually stored.
                                         table.UpdateDataRow(worksheet, key, new ElementObject(element, null), true, true);
@@ -259,7 +259,7 @@ namespace Wellalor.Tables.RevitAddin.Utils
                                         ProjectData.SetProjectError(exception1);
                                         Exception ex = exception1;
                                         cell.AddException(ex);
-                                        flag2 = true;
+                                        failed = true;
                                         ProjectData.ClearProjectError();
                                     }
                                 }
@@ -268,7 +268,7 @@ namespace Wellalor.Tables.RevitAddin.Utils
                     }
                     // The transaction is committed only if at least one name was set. Rows that
                     // only failed leave the model untouched.
-                    if (flag)
+                    if (renamed)
                     {
                         transaction.Commit();
                     }
@@ -277,7 +277,7 @@ namespace Wellalor.Tables.RevitAddin.Utils
                         transaction.RollBack();
                     }
                 }
-                if (flag2)
+                if (failed)
                 {
                     MessageBox.Show(Resources.RevitOperations_R003, MyProject.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 }
@@ -299,10 +299,10 @@ namespace Wellalor.Tables.RevitAddin.Utils
             using (Transaction transaction = new Transaction(revituidoc.Document, string.Format(Resources.MainForm_R013, MyProject.Application.Info.Title)))
             {
                 transaction.Start();
-                int num = 0;
-                foreach (object obj2 in objects)
+                int resetCount = 0;
+                foreach (object item in objects)
                 {
-                    Element element = obj2 as Element;
+                    Element element = item as Element;
                     // Elements owned by a view are skipped; only model elements get their
                     // overrides in the active view cleared.
                     if ((element != null) && (element.OwnerViewId == ElementId.InvalidElementId))
@@ -311,13 +311,13 @@ namespace Wellalor.Tables.RevitAddin.Utils
                         // all of the element's overrides in this view.
                         OverrideGraphicSettings ogs = new OverrideGraphicSettings();
                         activeGraphicalView.SetElementOverrides(element.Id, ogs);
-                        num = checked(num + 1);
+                        resetCount = checked(resetCount + 1);
                     }
                 }
                 // The commit happens even when nothing changed. The return value tells whether any
                 // element was reset.
                 transaction.Commit();
-                return (num > 0);
+                return (resetCount > 0);
             }
         }
 
