@@ -119,12 +119,12 @@ namespace Wellalor.Tables.RevitAddin.Data
                 Caption = vs.Name,
                 Datasource = (Datasource)ds
             };
-            List<ScheduleField> list = new List<ScheduleField>();
-            // With zero fields, num is -1 and the loop doesn't run. Every field then stays
+            List<ScheduleField> unimportedFields = new List<ScheduleField>();
+            // With zero fields, lastFieldIndex is -1 and the loop doesn't run. Every field then stays
             // unimported and Create returns null.
-            int num = checked(vs.Definition.GetFieldCount() - 1);
+            int lastFieldIndex = checked(vs.Definition.GetFieldCount() - 1);
             int i = 0;
-            for (; i <= num; i++)
+            for (; i <= lastFieldIndex; i++)
             {
                 var scheduleField = vs.Definition.GetField(i);
                 TableColumn tableColumn = GetColumnFromField(vs.Document, allAttributes, scheduleField);
@@ -137,18 +137,18 @@ namespace Wellalor.Tables.RevitAddin.Data
                 }
                 else
                 {
-                    list.Add(scheduleField);
+                    unimportedFields.Add(scheduleField);
                 }
             }
             //If there are fields that couldn't be imported, log a message about it.
-            if (list.Count > 0)
+            if (unimportedFields.Count > 0)
             {
                 // The two header lines are written only when some field is missing. Each field
                 // then gets a line such as "Name (FieldType)".
                 message.AppendLine(Wellalor.Tables.RevitAddin.My.Resources.Resources.ViewScheduleUtils_R001);
                 message.AppendLine(Wellalor.Tables.RevitAddin.My.Resources.Resources.ViewScheduleUtils_R002);
 
-                foreach (var item in list)
+                foreach (var item in unimportedFields)
                 {
                     message.AppendLine($"{item.GetName()} ({item.FieldType})");
                 }
@@ -164,7 +164,7 @@ namespace Wellalor.Tables.RevitAddin.Data
             //If we have at least 1 column, add the key column as the first column.
             table.AddKeyColumn(false);
             //Create the filters.
-            List<SmartObjectFilter> list2 = new List<SmartObjectFilter>();
+            List<SmartObjectFilter> filters = new List<SmartObjectFilter>();
             var enumerator = vs.Definition.GetFilters().GetEnumerator();
             // The try/finally disposes the enumerator even if a filter throws.
             try
@@ -276,7 +276,7 @@ namespace Wellalor.Tables.RevitAddin.Data
                                 continue;
                             }
                         }
-                        list2.Add((SmartObjectFilter)attributeFilter);
+                        filters.Add((SmartObjectFilter)attributeFilter);
                     }
                 }
             }
@@ -289,18 +289,18 @@ namespace Wellalor.Tables.RevitAddin.Data
             }
             // All imported filters are combined with AND. When none could be imported, the data
             // source filter is left as it is.
-            if (list2.Count > 0)
+            if (filters.Count > 0)
             {
-                ds.Filter = (SmartObjectFilter)new LogicalAndFilter((IEnumerable<SmartObjectFilter>)list2);
+                ds.Filter = (SmartObjectFilter)new LogicalAndFilter((IEnumerable<SmartObjectFilter>)filters);
             }
             //Create sort/group fields (and set the sort order and footer enabled properties).
-            var enumerator2 = vs.Definition.GetSortGroupFields().GetEnumerator();
+            var sortGroupEnumerator = vs.Definition.GetSortGroupFields().GetEnumerator();
             // The enumerator is disposed here the same way as for the filters.
             try
             {
-                while (enumerator2.MoveNext())
+                while (sortGroupEnumerator.MoveNext())
                 {
-                    ScheduleSortGroupField scheduleSortGroupField = enumerator2.Current;
+                    ScheduleSortGroupField scheduleSortGroupField = sortGroupEnumerator.Current;
                     SortGroupColumn sortGroupColumn = new SortGroupColumn();
                     var tableColumn2 = FindColumnFromFieldID(table, scheduleSortGroupField.FieldId);
                     if (tableColumn2 != null)
@@ -329,9 +329,9 @@ namespace Wellalor.Tables.RevitAddin.Data
             }
             finally
             {
-                if (enumerator2 != null)
+                if (sortGroupEnumerator != null)
                 {
-                    enumerator2.Dispose();
+                    sortGroupEnumerator.Dispose();
                 }
             }
             //Copy other properties
