@@ -206,9 +206,9 @@ namespace Wellalor.Tables.RevitAddin.Utils
             // stored unevaluated, so each enumeration reads the document's categories again and
             // creates new CategoryObject instances.
             if (MyRegistry._boundableCategoryList == null)
-                MyRegistry._boundableCategoryList = MyRegistry._activeUIDocument.Document.Settings.Categories.Cast<Category>().Where<Category>((Func<Category, bool>)(it => it.AllowsBoundParameters))
-                                                         .Select<Category, Wellalor.Tables.RevitAddin.Data.CategoryObject>((Func<Category, Wellalor.Tables.RevitAddin.Data.CategoryObject>)(it => new
-                                                                                                                                        Wellalor.Tables.RevitAddin.Data.CategoryObject(it)));
+                MyRegistry._boundableCategoryList = MyRegistry._activeUIDocument.Document.Settings.Categories.Cast<Category>().Where<Category>(it => it.AllowsBoundParameters)
+                                                         .Select<Category, Wellalor.Tables.RevitAddin.Data.CategoryObject>(it => new
+                                                                                                                                        Wellalor.Tables.RevitAddin.Data.CategoryObject(it));
             return MyRegistry._boundableCategoryList;
         }
 
@@ -233,19 +233,19 @@ namespace Wellalor.Tables.RevitAddin.Utils
                             // Each ToList below runs this binding check again over the
                             // materialised elements.
                             IEnumerable<ParameterElement> boundParameterElements = elementCollector.OfClass(typeof(ParameterElement)).ToElements().Cast<ParameterElement>()
-                                                                                           .Where<ParameterElement>((Func<ParameterElement, bool>)(it => MyRegistry._activeUIDocument.Document.ParameterBindings.Contains(it.GetDefinition())));
+                                                                                           .Where<ParameterElement>(it => MyRegistry._activeUIDocument.Document.ParameterBindings.Contains(it.GetDefinition()));
                             // The exact type check keeps only plain ParameterElement instances.
                             // SharedParameterElement goes to the other list, and any other
                             // subclass ends up in neither list.
                             List<ParameterElement> parameterElementList1 = boundParameterElements
-                                                                                           .Where<ParameterElement>((Func<ParameterElement, bool>)(it => it.GetType() == typeof(ParameterElement))).ToList<ParameterElement>();
+                                                                                           .Where<ParameterElement>(it => it.GetType() == typeof(ParameterElement)).ToList<ParameterElement>();
                             MyRegistry.ProjectParameterElements = parameterElementList1;
-                            List<SharedParameterElement> sharedParameterElementList = boundParameterElements.Where<ParameterElement>((Func<ParameterElement, bool>)(it => it.GetType() == typeof(SharedParameterElement))).Cast<SharedParameterElement>()
+                            List<SharedParameterElement> sharedParameterElementList = boundParameterElements.Where<ParameterElement>(it => it.GetType() == typeof(SharedParameterElement)).Cast<SharedParameterElement>()
                                                                                                                 .ToList<SharedParameterElement>();
                             MyRegistry.SharedParameterElements = sharedParameterElementList;
                         }
-                        List<PhaseFilter> list = MyRegistry._activeUIDocument.Document.GetElements<PhaseFilter>().OrderBy<PhaseFilter, string>((Func<PhaseFilter, string>)(it =>
-                                                                                                                                               ((Element)it).Name)).ToList<PhaseFilter>();
+                        List<PhaseFilter> list = MyRegistry._activeUIDocument.Document.GetElements<PhaseFilter>().OrderBy<PhaseFilter, string>(it =>
+                                                                                                                                               ((Element)it).Name).ToList<PhaseFilter>();
                         MyRegistry.PhaseFilters = list;
                         // These caches belong to the previous document and must be emptied before
                         // the new one is used.
@@ -324,7 +324,7 @@ namespace Wellalor.Tables.RevitAddin.Utils
                 }catch (Exception ex){
                     ProjectData.SetProjectError(ex);
                     Exception exception = ex;
-                    MyRegistry.logger.Error((object)"Failed to load the configuration", exception);
+                    MyRegistry.logger.Error("Failed to load the configuration", exception);
                     ProjectData.ClearProjectError();
                 }
             }
@@ -355,7 +355,7 @@ namespace Wellalor.Tables.RevitAddin.Utils
             }catch (Exception ex){
                 ProjectData.SetProjectError(ex);
                 Exception exception = ex;
-                MyRegistry.logger.Error((object)"Failed to save the configuration", exception);
+                MyRegistry.logger.Error("Failed to save the configuration", exception);
                 ProjectData.ClearProjectError();
             }
         }
