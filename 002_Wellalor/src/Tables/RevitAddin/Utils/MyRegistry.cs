@@ -237,16 +237,13 @@ namespace Wellalor.Tables.RevitAddin.Utils
                             // The exact type check keeps only plain ParameterElement instances.
                             // SharedParameterElement goes to the other list, and any other
                             // subclass ends up in neither list.
-                            List<ParameterElement> parameterElementList1 = boundParameterElements
+                            MyRegistry.ProjectParameterElements = boundParameterElements
                                                                                            .Where<ParameterElement>(it => it.GetType() == typeof(ParameterElement)).ToList<ParameterElement>();
-                            MyRegistry.ProjectParameterElements = parameterElementList1;
-                            List<SharedParameterElement> sharedParameterElementList = boundParameterElements.Where<ParameterElement>(it => it.GetType() == typeof(SharedParameterElement)).Cast<SharedParameterElement>()
+                            MyRegistry.SharedParameterElements = boundParameterElements.Where<ParameterElement>(it => it.GetType() == typeof(SharedParameterElement)).Cast<SharedParameterElement>()
                                                                                                                 .ToList<SharedParameterElement>();
-                            MyRegistry.SharedParameterElements = sharedParameterElementList;
                         }
-                        List<PhaseFilter> list = MyRegistry._activeUIDocument.Document.GetElements<PhaseFilter>().OrderBy<PhaseFilter, string>(it =>
-                                                                                                                                               ((Element)it).Name).ToList<PhaseFilter>();
-                        MyRegistry.PhaseFilters = list;
+                        MyRegistry.PhaseFilters = MyRegistry._activeUIDocument.Document.GetElements<PhaseFilter>().OrderBy<PhaseFilter, string>(it =>
+                                                                                                                                               it.Name).ToList<PhaseFilter>();
                         // These caches belong to the previous document and must be emptied before
                         // the new one is used.
                         MyRegistry.AvailableAttributePerCategory.Clear();
@@ -254,10 +251,10 @@ namespace Wellalor.Tables.RevitAddin.Utils
                         MyRegistry.ElementTypePreviewImages.Clear();
                         // Resetting to null makes the next MapWarningToRating access read the
                         // mapping file again.
-                        MyRegistry._mapWarningToRating = (Dictionary<Guid, string>)null;
+                        MyRegistry._mapWarningToRating = null;
                         // Category objects come from the active document, so the list is rebuilt
                         // for each document.
-                        MyRegistry._boundableCategoryList = (IEnumerable<Wellalor.Tables.RevitAddin.Data.CategoryObject>)null;
+                        MyRegistry._boundableCategoryList = null;
                         MyRegistry.LoadLoggerConfig();
                         flag = true;
                     }
