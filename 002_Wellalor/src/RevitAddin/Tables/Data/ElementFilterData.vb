@@ -162,7 +162,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                     End Using
 
                 Case FilterScope.Project
-                    elements = WheelsPassed(uidoc.Document, filter, Me.ViewUniqueID, Me.IncludeLinkedElement)
+                    elements = ElementsPassing(uidoc.Document, filter, Me.ViewUniqueID, Me.IncludeLinkedElement)
 
                 Case Else
                     Throw New NotImplementedException
@@ -215,7 +215,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
             End If
         End Sub
 
-        Private Function WheelsPassed(doc As Document, filter As ElementFilter, viewuid As String, includeLinkeElement As Boolean) As ICollection(Of Element)
+        Private Function ElementsPassing(doc As Document, filter As ElementFilter, viewuid As String, includeLinkeElement As Boolean) As ICollection(Of Element)
             Dim elements As New List(Of Element)
             ' An empty UniqueId, or one that resolves to no element, falls back to collecting the
             ' whole document.
@@ -236,7 +236,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                     If linkdoc IsNot Nothing Then
                         ' The recursion passes no view and no links, so each linked model is
                         ' searched whole and only one link level deep.
-                        elements.AddRange(WheelsPassed(link.GetLinkDocument, filter, Nothing, False))
+                        elements.AddRange(ElementsPassing(link.GetLinkDocument, filter, Nothing, False))
                     End If
                 Next
             End If
