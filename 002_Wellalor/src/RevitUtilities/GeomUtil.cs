@@ -768,10 +768,6 @@ namespace Wellalor.RevitUtilities
                 var vv = uv.U / cylindricalFace.get_Radius(0).GetLength();
                 return cylindricalFace.Origin + cylindricalFace.get_Radius(0) * Math.Cos(vv) + cylindricalFace.get_Radius(1) * Math.Sin(vv) + cylindricalFace.Axis * uv.V;
             }
-            else
-            {
-                revitFace.Evaluate(uv);
-            }
            return revitFace.Evaluate(uv);
         }
 
@@ -1106,16 +1102,14 @@ namespace Wellalor.RevitUtilities
             // depth bounds the RightEmpty recursion, so at most list.Count + 1 levels do work.
             if (depth <= list.Count)
             {
-                object tmp = list.First();
-                var curve1 = (Curve)tmp;
+                var curve1 = list.First();
                 var curve1binf = curve1.Clone();
                 // Unbound copies are intersected so that curves which stop short of, or overshoot,
                 // each other still meet where their extensions cross. The originals are then
                 // re-bounded in place.
                 curve1binf.MakeUnbound();
 
-                object tmp1 = list.Last();
-                var curve2 = (Curve)tmp1;
+                var curve2 = list.Last();
                 var curve2binf = curve2.Clone();
                 curve2binf.MakeUnbound();
                 IntersectionResultArray ri = null;
