@@ -19,18 +19,19 @@ namespace Wellalor.ApplicationToolkit.Utils
         private static XmlSerializer GetSerializer(Type type)
         {
             Type[] extra = ExtraType;
-            StringBuilder key = new StringBuilder(type.AssemblyQualifiedName);
+            StringBuilder keyBuilder = new StringBuilder(type.AssemblyQualifiedName);
             if (extra != null)
             {
-                foreach (Type t in extra) key.Append('|').Append(t == null ? string.Empty : t.AssemblyQualifiedName);
+                foreach (Type t in extra) keyBuilder.Append('|').Append(t == null ? string.Empty : t.AssemblyQualifiedName);
             }
+            string key = keyBuilder.ToString();
             lock (SerializerCache)
             {
                 XmlSerializer serializer;
-                if (!SerializerCache.TryGetValue(key.ToString(), out serializer))
+                if (!SerializerCache.TryGetValue(key, out serializer))
                 {
                     serializer = new XmlSerializer(type, extra);
-                    SerializerCache[key.ToString()] = serializer;
+                    SerializerCache[key] = serializer;
                 }
                 return serializer;
             }
