@@ -127,6 +127,15 @@ namespace Wellalor.RevitUtilities.Configuration
         }
 
         /// <summary>
+        /// The argument without the spaces around it. The first iKeep characters end with quoted
+        /// text, whose own spaces stay; with iKeep 0 the whole argument is trimmed.
+        /// </summary>
+        private static string ArgumentText(string sArg, int iKeep)
+        {
+            return iKeep == 0 ? sArg.Trim() : sArg.Substring(0, iKeep) + sArg.Substring(iKeep).TrimEnd();
+        }
+
+        /// <summary>
         /// Creates a function from an expression.
         /// </summary>
         /// <param name="expression"></param>
@@ -169,7 +178,7 @@ namespace Wellalor.RevitUtilities.Configuration
                     else if (sValue[i].ToString().CompareTo(",") == 0)
                     {
 
-                        sFunc._arguments.Add(iKeep == 0 ? sArg.Trim() : sArg.Substring(0, iKeep) + sArg.Substring(iKeep).TrimEnd());
+                        sFunc._arguments.Add(ArgumentText(sArg, iKeep));
                         sArg = string.Empty;
                         iKeep = 0;
                         continue;
@@ -178,7 +187,7 @@ namespace Wellalor.RevitUtilities.Configuration
                     sArg += sValue[i];
                 }
 
-                sFunc._arguments.Add(iKeep == 0 ? sArg.Trim() : sArg.Substring(0, iKeep) + sArg.Substring(iKeep).TrimEnd());
+                sFunc._arguments.Add(ArgumentText(sArg, iKeep));
 
                 sFunc._expression = expression;
 
