@@ -134,6 +134,8 @@ namespace Wellalor.Geometry
 		
 		public override void Translate(double dx, double dy)
 		{
+			_startPoint.Translate(dx, dy);
+			_endPoint.Translate(dx, dy);
 			_center.Translate(dx, dy);
 			_boundingBox.Translate(dx, dy);
 		}

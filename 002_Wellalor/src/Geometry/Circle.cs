@@ -31,12 +31,13 @@ namespace Wellalor.Geometry
             }
 
             // Radii must differ by under 0.1% of arc1's radius, and the sweeps must total ±360°
-            // within 0.1%; 180° and 180.3° pass. The centre is taken from arc1 only.
+            // within 0.1%; 180° and 180.3° pass. The centre is a copy of arc1's, which moves with
+            // arc1.
             if ((Math.Abs(arc1.Radius - arc2.Radius) / arc1.Radius >= 0.001) || (Math.Abs(Math.Abs(arc1.SweepAngle + arc2.SweepAngle) - 360) / 360 >= 0.001))
             {
                 throw new ArgumentException("Invalid Arguments");
             }
-            _center = arc1.Center;
+            _center = new PointXY(arc1.Center.X, arc1.Center.Y);
             _radius = arc1.Radius;
             _segments.Add(arc1);
             _segments.Add(arc2);

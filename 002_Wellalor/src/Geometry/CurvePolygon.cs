@@ -141,11 +141,19 @@ namespace Wellalor.Geometry
 
         public override void Translate(double dx, double dy)
         {
+            // Curves that share an end point would each move it, so a point that an earlier curve
+            // moved is moved back first. _nodes are the curves' start points and Update rebuilds
+            // the box, so neither is moved again.
+            List<PointXY> moved = new List<PointXY>();
             foreach (Curve curve in _segments)
+            {
+                foreach (PointXY pt in new[] { curve.StartPoint, curve.EndPoint })
+                {
+                    if (moved.Exists(p => ReferenceEquals(p, pt))) pt.Translate(-dx, -dy);
+                    else moved.Add(pt);
+                }
                 curve.Translate(dx, dy);
-            foreach (PointXY pt in _nodes)
-                pt.Translate(dx, dy);
-            _boundingBox.Translate(dx, dy);
+            }
             Update();
         }
 

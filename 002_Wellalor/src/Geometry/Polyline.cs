@@ -60,8 +60,9 @@ namespace Wellalor.Geometry
                 pt.Translate(dx, dy);
             }
 
-            this._boundary.Translate(dx, dy);
-            this._boundingBox.Translate(dx, dy);
+            // The boundary runs through these same points, so it is rebuilt, not moved again.
+            this._boundary.Update();
+            this._boundingBox = this._boundary.BoundingBox;
         }
 
         /// <summary>
