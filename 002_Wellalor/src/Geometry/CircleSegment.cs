@@ -38,7 +38,7 @@ namespace Wellalor.Geometry
         public override string GetAreaFormula()
         {
             // The sweep is converted from degrees to radians; 90° becomes 1.5708 before rounding.
-            return (string.Format("{0:g}^2 * ({1:g} - sin{1:g})", Math.Round(_arc.Radius, MassPercision),
+            return (string.Format("{0:g}^2 * ({1:g} - sin{1:g}) / 2", Math.Round(_arc.Radius, MassPercision),
                                     Math.Round(Math.Abs(_arc.SweepAngle) * Math.PI / 180, MassPercision)));
         }
 
