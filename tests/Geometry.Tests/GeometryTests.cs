@@ -139,6 +139,46 @@ public class GeometryTests
     }
 
     [Fact]
+    public void TranslateMovesEachShapeOnce()
+    {
+        Polygon rect = P(0, 0, 4, 0, 4, 3, 0, 3);
+        rect.Translate(1, 0);
+        Assert.Equal(new[] { 1.0, 5, 5, 1 }, rect.Segments.Select(s => s.StartPoint.X));
+        Assert.Equal(new[] { 1.0, 5 }, new[] { rect.BoundingBox.MinPoint.X, rect.BoundingBox.MaxPoint.X });
+        Assert.Equal(12, rect.GetArea());
+
+        // Four lines sharing their corner objects, one line to the next.
+        PointXY[] c = { new PointXY(0, 0), new PointXY(0, 4), new PointXY(4, 4), new PointXY(4, 0) };
+        CurvePolygon square = new CurvePolygon(Enumerable.Range(0, 4).Select(i => (Curve)new Line(c[i], c[(i + 1) % 4])).ToList());
+        square.Translate(10, 0);
+        Assert.Equal(new[] { 10.0, 10, 14, 14 }, c.Select(p => p.X));
+        Assert.Equal(1, square.ContainsPoint(new PointXY(12, 2)));
+        Assert.Equal(-1, square.ContainsPoint(new PointXY(2, 2)));
+
+        Arc upper = new Arc(new PointXY(-1, 0), new PointXY(1, 0), new PointXY(0, 1));
+        Circle circle = Assert.IsType<Circle>(CurvePolygon.Create(new List<Curve> { upper, new Arc(new PointXY(1, 0), new PointXY(-1, 0), new PointXY(0, -1)) }));
+        circle.Translate(5, 0);
+        Assert.Equal(new PointXY(5, 0), circle.Center);
+        Assert.Equal(1, circle.ContainsPoint(new PointXY(5, 0)));
+        Assert.Equal(new PointXY(4, 0), upper.StartPoint);
+        Assert.Equal(new PointXY(6, 0), upper.EndPoint);
+
+        Polyline polyline = new Polyline(new List<PointXY> { new PointXY(0, 0), new PointXY(1, 1), new PointXY(2, 0) });
+        polyline.Translate(1, 0);
+        Assert.Equal(new[] { 1.0, 2, 3 }, polyline.Points.Select(p => p.X));
+        Assert.Equal(new[] { 1.0, 3 }, new[] { polyline.BoundingBox.MinPoint.X, polyline.BoundingBox.MaxPoint.X });
+    }
+
+    [Fact]
+    public void CircleSegmentFormulaComesToItsArea()
+    {
+        CircleSegment segment = new CircleSegment(new Arc(new PointXY(2, 0), new PointXY(0, 2), new PointXY(System.Math.Sqrt(2), System.Math.Sqrt(2))));
+        Assert.Equal(1.1416, segment.GetArea(), 4);
+        Assert.EndsWith(" / 2", segment.GetAreaFormula());
+        Assert.EndsWith(" / 2", B(segment).GetAreaFormula());
+    }
+
+    [Fact]
     public void BoundaryDrawsItsOutline()
     {
         using (Bitmap bmp = new Bitmap(20, 20, System.Drawing.Imaging.PixelFormat.Format32bppArgb))
