@@ -105,6 +105,8 @@ namespace Wellalor.RevitUtilities
                                 {
                                     connectedWalls.Add(probableWall);
                                     freshedWalls.Add(probableWall);
+                                    // Found once, so the round's other base walls are not tested.
+                                    break;
                                 }
                             }
                         }
