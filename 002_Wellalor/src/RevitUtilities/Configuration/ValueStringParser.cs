@@ -215,7 +215,7 @@ namespace Wellalor.RevitUtilities.Configuration
                                     sFuncValue = "\"" + sFuncValue + "\"";
                                 }
 
-                                sInput = sInput.Replace( sInput.Substring( iFuncStart, j - iFuncStart + 1 ), sFuncValue );
+                                sInput = sInput.Remove( iFuncStart, j - iFuncStart + 1 ).Insert( iFuncStart, sFuncValue );
                                 // Scanning resumes right after the inserted result.
                                 j = iFuncStart + sFuncValue.Length - 1;
 
