@@ -96,6 +96,17 @@ public class RevitUtilitiesTests : IDisposable
         Assert.Equal(new[] { 23 }, Ids(WallUtil.GetJoinedWalls(null, wall, true)));
         Assert.Equal(new[] { 23, 24 }, Ids(WallUtil.GetJoinedWalls((View)doc.GetElement(new ElementId(40)), wall)));
         Assert.Empty(WallUtil.GetJoinedWalls(null, (Wall)doc.GetElement(new ElementId(26))));
+
+        // 23 and 24 split the touching run in two; 25 runs along both of them.
+        void Place(int id, double x0, double y, double x1) =>
+            ((LocationCurve)doc.GetElement(new ElementId(id)).Location).Curve = Line.CreateBound(new XYZ(x0, y, 0), new XYZ(x1, y, 0));
+        Tx(doc, () =>
+        {
+            Place(23, 0, 0.4, 10); Place(24, 10, 0.4, 20); Place(25, 0, 0.7, 20);
+            doc.GetElement(new ElementId(25)).ChangeTypeId(new ElementId(21));
+        });
+        Assert.Equal(new[] { 23, 24, 25 }, Ids(WallUtil.GetJoinedWalls(null, wall)));
+        Assert.Equal(new[] { 23, 24 }, Ids(WallUtil.GetJoinedWalls(null, wall, true)));
     }
 
     public class Note { public string Text; public int Count; }
@@ -315,5 +326,8 @@ public class RevitUtilitiesTests : IDisposable
         // double-quoted text is not scanned for functions; a } with no { stays as text
         Assert.Equal("{x},", ValueStringParser.Eval("{LEFT(\"{x},y\",4)}", doc));
         Assert.Equal("a}bA", ValueStringParser.Eval("a}b{LEFT(ABC,1)}", doc));
+        // a nested function's quoted value stays inside its outer function
+        Assert.Equal("00_001", ValueStringParser.Eval("{LEFT({RIGHT([project:Number],3)},2)}_{RIGHT([project:Number],3)}", doc));
+        Assert.Equal("001_00", ValueStringParser.Eval("{RIGHT([project:Number],3)}_{LEFT({RIGHT([project:Number],3)},2)}", doc));
     }
 }
