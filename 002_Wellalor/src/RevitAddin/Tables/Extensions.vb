@@ -64,11 +64,11 @@ Namespace Wellalor.RevitAddin.Tables
             Return New FilteredElementCollector(doc).OfClass(GetType(T)).Cast(Of T)().ToList()
         End Function
 
-        ''' <summary> The document's types (isElementType) or instances of the category. </summary>
+        ''' <summary> The document's instances (instances True) or types of the category. </summary>
         <System.Runtime.CompilerServices.Extension>
-        Function GetElementsOfCategory(doc As Document, category As BuiltInCategory, isElementType As Boolean) As List(Of Element)
+        Function GetElementsOfCategory(doc As Document, category As BuiltInCategory, instances As Boolean) As List(Of Element)
             Dim collector As FilteredElementCollector = New FilteredElementCollector(doc).OfCategory(category)
-            Return If(isElementType, collector.WhereElementIsElementType(), collector.WhereElementIsNotElementType()).ToElements().ToList()
+            Return If(instances, collector.WhereElementIsNotElementType(), collector.WhereElementIsElementType()).ToElements().ToList()
         End Function
 
         ''' <summary> The title block placed on the sheet, or Nothing. </summary>

@@ -465,7 +465,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                     If analyticalModel Is Nothing And Constants.CategoriesWithAnalyticalModel.Contains(
                                                         CType(elem.Category.Id.IntegerValue, BuiltInCategory)) Then
 
-                        Dim hostElem As Element = elem.Document.GetElementsOfCategory(CType(elem.Category.Id.IntegerValue, BuiltInCategory), False) _
+                        Dim hostElem As Element = elem.Document.GetElementsOfCategory(CType(elem.Category.Id.IntegerValue, BuiltInCategory), True) _
                                                                   .FirstOrDefault(Function(it As Element) it.GetAnalyticalModel() IsNot Nothing)
 
                         If Not hostElem Is Nothing Then
@@ -743,7 +743,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
         Private Overloads Shared Function LookupAvailableAttributes(doc As Document, category As BuiltInCategory, isElementType As Boolean, includeAllSources As Boolean) As List(Of ObjectAttribute)
 
             Dim result As New List(Of ObjectAttribute)()
-            Dim elem As Element = doc.GetElementsOfCategory(category, isElementType).FirstOrDefault()
+            Dim elem As Element = doc.GetElementsOfCategory(category, Not isElementType).FirstOrDefault()
 
             If elem Is Nothing Then
 
@@ -774,7 +774,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                     If isElementType Then
                         ' One symbol per family name is enough to collect that family's own
                         ' parameters. Distinct relies on the equality of ObjectAttribute.
-                        Dim symbols As List(Of FamilySymbol) = doc.GetElementsOfCategory(category, True) _
+                        Dim symbols As List(Of FamilySymbol) = doc.GetElementsOfCategory(category, False) _
                                                                                .Where(Function(it As Element) TypeOf it Is FamilySymbol) _
                                                                                .Cast(Of FamilySymbol)() _
                                                                                .GroupBy(Function(it As FamilySymbol) it.FamilyName) _
@@ -788,7 +788,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                             familyAttrs = familyAttrs.Distinct().ToList()
                         End If
                     Else
-                        Dim instances As List(Of FamilyInstance) = doc.GetElementsOfCategory(category, False) _
+                        Dim instances As List(Of FamilyInstance) = doc.GetElementsOfCategory(category, True) _
                                                                                    .Where(Function(it As Element) TypeOf it Is FamilyInstance) _
                                                                                    .Cast(Of FamilyInstance)() _
                                                                                    .GroupBy(Function(it As FamilyInstance) it.Symbol.FamilyName) _
@@ -1088,7 +1088,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
             ' The title block entry may be empty. When no title block type matches, the sheet is
             ' created without a title block.
             Dim tbName As ObjectAttributeData = GetAttributeData(elementlist, "TitleBlock", CType(-1002050, BuiltInParameter), AttributeSource.TitleBlock, True, True)
-            Dim titleblock As ElementType = document.GetElementsOfCategory(CType(-2000280, BuiltInCategory), True).OfType(Of ElementType)().FirstOrDefault(Function(t) t.Name = CType(tbName.Value, String))
+            Dim titleblock As ElementType = document.GetElementsOfCategory(CType(-2000280, BuiltInCategory), False).OfType(Of ElementType)().FirstOrDefault(Function(t) t.Name = CType(tbName.Value, String))
             Dim vs As ViewSheet = ViewSheet.Create(document, If(titleblock Is Nothing, ElementId.InvalidElementId, titleblock.Id))
 
             Return vs
