@@ -364,10 +364,11 @@ Namespace Wellalor.RevitAddin.Tables.Data
                                    End Sub)
                 Else
                     result.AddRange(GetAvailableParameter(elem, source))
+                    ' Cached as a copy: the related elements' attributes added below are not its own.
                     If TypeOf elem Is ElementType Then
-                        MyRegistry.AvailableTypeAttributePerCategory.Add(bic, result)
+                        MyRegistry.AvailableTypeAttributePerCategory.Add(bic, result.ToList())
                     Else
-                        MyRegistry.AvailableAttributePerCategory.Add(bic, result)
+                        MyRegistry.AvailableAttributePerCategory.Add(bic, result.ToList())
                     End If
                 End If
             Else
