@@ -241,7 +241,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
             If TypeOf Me Is ClassProperty Then
                 Dim prop = New ClassProperty() With {
                     .FullTypeName = CType(Me, ClassProperty).FullTypeName,
-                    .PropertyType = CType(Me, ClassProperty).FullTypeName
+                    .PropertyType = CType(Me, ClassProperty).PropertyType
                 }
                 res = prop
             ElseIf TypeOf Me Is InternParameter Then
