@@ -7,8 +7,8 @@ Public Class FormLogging
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
         Me.TreeListDeleteLog.KeyFieldName = "ID"
-        ' Each item nests under the item whose ID matches its ParentID.
-        Me.TreeListDeleteLog.ParentFieldName = "ParentID"
+        ' Each item nests under the item whose ID matches its HostID.
+        Me.TreeListDeleteLog.ParentFieldName = "HostID"
         Me.TreeListDeleteLog.DataSource = LoggingData
     End Sub
     ''' <summary>
