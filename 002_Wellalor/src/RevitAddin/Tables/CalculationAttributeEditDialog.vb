@@ -122,11 +122,11 @@ Public Class CalculationAttributeEditDialog
             Dim attrText As String = CalculationAttribute.GetTokenFromAttribute(attr)
 
             If curText.EndsWith("]") Then
-                attrText = "]" & attrText
+                attrText = CalculationAttribute.TextConnector & attrText
             End If
 
             If restText.StartsWith("[") Then
-                attrText &= "]"
+                attrText &= CalculationAttribute.TextConnector
             End If
 
             Me.beFormula.Text = curText & attrText & restText
