@@ -189,6 +189,27 @@ Public Class TablesOnSheetTests
     End Sub
 
     <Fact>
+    Public Sub DoubleClickingAFieldBesideAnotherTokenJoinsThemWithTheTextConnector()
+        Using form As MainForm = OpenMainForm()
+            Dim doc As Document = Document(form)
+            Using calc As New Wellalor.RevitAddin.Tables.CalculationAttributeEditDialog(Nothing, New List(Of ObjectAttribute) From {WallAttribute(doc, "Mark"), WallAttribute(doc, "Wall User Height")})
+                calc.Show()
+                System.Windows.Forms.Application.DoEvents()
+                Dim formula As TextBoxBase = Member(Of TextBoxBase)(calc, "beFormula")
+                Dim grid As DataGridView = Member(Of DataGridView)(calc, "gcAttributes")
+                Dim cell As System.Drawing.Rectangle = grid.GetCellDisplayRectangle(0, 1, False)
+                For Each caret As Integer In {6, 0}
+                    formula.Text = "[Mark]"
+                    formula.SelectionStart = caret
+                    Cursor.Position = grid.PointToScreen(New System.Drawing.Point(cell.X + 5, cell.Y + cell.Height \ 2))
+                    Invoke(grid, "OnDoubleClick", EventArgs.Empty)
+                    Assert.Equal(If(caret = 0, "[Wall User Height] & [Mark]", "[Mark] & [Wall User Height]"), formula.Text)
+                Next
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SingleFieldShowsTheProjectInformationValueInItsCell()
         Using form As MainForm = OpenMainForm()
             Dim doc As Document = Document(form)
@@ -246,6 +267,35 @@ Public Class TablesOnSheetTests
             Assert.Equal(6.1 / 0.3048, wall.get_Parameter(BuiltInParameter.WALL_USER_HEIGHT_PARAM).AsDouble(), 6)
             Assert.Equal(3, wall.CreatedPhaseId.IntegerValue)
             Assert.Equal(0, level.get_Parameter(BuiltInParameter.LEVEL_IS_BUILDING_STORY).AsInteger())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PickListsOfATypeOrALevelParameterHoldTheModelsTypesOrLevels()
+        Using form As MainForm = OpenMainForm()
+            Dim doc As Document = Document(form)
+            Dim type As ElementParameter = CType(WallAttribute(doc, "Elem Type"), ElementParameter)
+            Dim level As ElementParameter = InternParameter.Create(CType(-1001107, BuiltInParameter), ParameterType.Text, AttributeSource.Element, False)
+
+            Assert.Equal({20, 21}, type.GetSelectionList(doc, BuiltInCategory.OST_Walls).Select(Function(e) e.Id.IntegerValue).OrderBy(Function(i) i))
+            Assert.Equal({11, 12}, level.GetSelectionList(doc, BuiltInCategory.OST_Walls).Select(Function(e) e.Id.IntegerValue).OrderBy(Function(i) i))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASecondWallsTableOffersTheSameFieldsAsTheFirst()
+        Using form As MainForm = OpenMainForm()
+            Dim offered As New List(Of String())
+            For Each table As Integer In {1, 2}
+                Sheet(form).Workbook.Worksheets.ActiveWorksheet = Sheet(form).Workbook.Worksheets.Add()
+                Click(form, "bbiNewInstanceSchedule", Sub(f)
+                                                          If TypeOf f Is TableEditDialog Then offered.Add(Member(Of IEnumerable(Of ObjectAttribute))(f, "listAvailableAttributes").Select(Function(a) a.Source.ToString() & " " & a.ToString()).ToArray())
+                                                          NewTableAnswer({"Walls"}, {"Mark"})(f)
+                                                      End Sub)
+            Next
+
+            ' the second list is made of clones of the category's own fields, a class property's type included
+            Assert.Equal(offered(0), offered(1))
         End Using
     End Sub
 
@@ -388,6 +438,26 @@ Public Class TablesOnSheetTests
             Assert.Null(Document(form).GetElement(New ElementId(23)))
             Assert.Null(Document(form).GetElement(New ElementId(24)))
             Assert.NotNull(Document(form).GetElement(New ElementId(22)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheDeleteLogNestsTheDependentsUnderTheElementThatTakesThemAlong()
+        Using form As MainForm = OpenMainForm()
+            NewWallTable(form)
+            Sheet(form).Selection = Sheet(form)(1, 0)
+            Dim tree As TreeView = Nothing
+
+            Click(form, "bbiDeleteElements", Sub(f)
+                                                 If TypeOf f IsNot Wellalor.RevitAddin.Tables.FormLogging Then Return
+                                                 tree = Member(Of TreeView)(f, "TreeListDeleteLog")
+                                                 f.DialogResult = DialogResult.Cancel
+                                             End Sub)
+
+            ' wall 22 hosts door 33, which carries tag 77
+            Assert.Equal(1, tree.Nodes.Count)
+            Assert.Equal(22, Member(Of Wellalor.RevitAddin.Tables.DeletingLogItem)(tree.Nodes(0).Tag, "Row").ID)
+            Assert.Equal(2, tree.Nodes(0).Nodes.Count)
         End Using
     End Sub
 
