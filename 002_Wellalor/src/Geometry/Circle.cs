@@ -31,8 +31,8 @@ namespace Wellalor.Geometry
             }
 
             // Radii must differ by under 0.1% of arc1's radius, and the sweeps must total ±360°
-            // within 0.1%; 180° and 180.3° pass. The centre is a copy of arc1's, which moves with
-            // arc1.
+            // within 0.1%; 180° and 180.3° pass. The centre is a copy of arc1's, so Translate
+            // moves each of the two once.
             if ((Math.Abs(arc1.Radius - arc2.Radius) / arc1.Radius >= 0.001) || (Math.Abs(Math.Abs(arc1.SweepAngle + arc2.SweepAngle) - 360) / 360 >= 0.001))
             {
                 throw new ArgumentException("Invalid Arguments");
