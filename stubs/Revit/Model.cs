@@ -182,8 +182,9 @@ namespace Autodesk.Revit.DB
             var t = doc.GetElement(GetTypeId());
             return t == null ? new List<ElementId>() : doc.elems.Values.Where(e => e.GetType() == t.GetType() && e.bic == t.bic).Select(e => e.Id).ToList();
         }
-        public static ICollection<ElementId> GetValidTypes(Document d, ICollection<ElementId> categoryIds) =>
-            d.elems.Values.OfType<ElementType>().Where(e => categoryIds.Any(c => c.IntegerValue == (int)e.bic)).Select(e => e.Id).ToList();
+        /// <summary>The types valid for every one of the elements (none if one of them takes no type).</summary>
+        public static ICollection<ElementId> GetValidTypes(Document d, ICollection<ElementId> elementIds) =>
+            elementIds.Select(i => d.GetElement(i).GetValidTypes().Select(t => t.IntegerValue)).Aggregate((a, b) => a.Intersect(b)).Select(i => new ElementId(i)).ToList();
 
         public IList<ElementId> GetDependentElements(ElementFilter f) =>
             doc.Dependents(id).Where(i => f == null || f.PassesElement(doc.elems[i])).Select(i => new ElementId(i)).ToList();
