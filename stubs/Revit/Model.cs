@@ -104,13 +104,14 @@ namespace Autodesk.Revit.DB
         public Parameter LookupParameter(string n) => parms.FirstOrDefault(x => x.Definition.Name == n);
         public IList<Parameter> GetParameters(string n) => parms.Where(x => x.Definition.Name == n).ToList();
 
-        /// <summary>Read-only parameters the host computes from the element (type, family, category, id).</summary>
+        /// <summary>Parameters the host computes from the element (type, family, category, id); read-only but for an instance's type.</summary>
         internal virtual Parameter Derived(BuiltInParameter p)
         {
             var t = doc?.GetElement(GetTypeId()) as ElementType;
             switch (p)
             {
-                case BuiltInParameter.ELEM_TYPE_PARAM: case BuiltInParameter.SYMBOL_ID_PARAM: return typeId < 0 ? null : Computed(p, GetTypeId());
+                case BuiltInParameter.ELEM_TYPE_PARAM: if (typeId < 0) return null; var tp = Computed(p, GetTypeId()); tp.IsReadOnly = this is ElementType; return tp;
+                case BuiltInParameter.SYMBOL_ID_PARAM: return typeId < 0 ? null : Computed(p, GetTypeId());
                 case BuiltInParameter.ELEM_FAMILY_AND_TYPE_PARAM: return typeId < 0 ? null : Computed(p, GetTypeId());
                 case BuiltInParameter.ELEM_FAMILY_PARAM: return t == null ? null : Computed(p, t.Id);
                 case BuiltInParameter.ALL_MODEL_FAMILY_NAME: return this is ElementType et ? Computed(p, et.FamilyName) : null;
@@ -350,6 +351,11 @@ namespace Autodesk.Revit.DB
             if (IsReadOnly) throw new Autodesk.Revit.Exceptions.InvalidOperationException("The parameter is read-only.");
             if (st != StorageType) throw new Autodesk.Revit.Exceptions.ArgumentException("The value does not fit the parameter's storage type " + StorageType + ".");
             owner.doc?.CheckModifiable();
+            if (Definition is InternalDefinition d && d.BuiltInParameter == BuiltInParameter.ELEM_TYPE_PARAM)
+            {
+                if (!owner.GetValidTypes().Any(t => t.IntegerValue == (int)v)) throw new Autodesk.Revit.Exceptions.ArgumentException("The type is not valid for this element.");
+                owner.ChangeTypeId(new ElementId((int)v));
+            }
             value = v;
             return true;
         }
