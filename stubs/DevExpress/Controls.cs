@@ -263,6 +263,8 @@ namespace DevExpress.XtraTreeList
         public TreeListNode FocusedNode { get => SelectedNode?.Tag as TreeListNode; set => SelectedNode = value?.Node; }
         public void BeginInit() { }
         public void EndInit() { Fill(); }
+        /// <summary>With no columns a node shows each public property of its row, as the columns made for them would.</summary>
+        static string RowText(object row) => string.Join(" | ", TypeDescriptor.GetProperties(row).Cast<PropertyDescriptor>().Select(p => Convert.ToString(p.GetValue(row))));
         static object Get(object row, string field) => string.IsNullOrEmpty(field) ? null : TypeDescriptor.GetProperties(row)[field]?.GetValue(row);
         void Fill()
         {
@@ -276,7 +278,7 @@ namespace DevExpress.XtraTreeList
                 var byKey = new Dictionary<object, TreeNode>();
                 foreach (var r in rows)
                 {
-                    var text = DisplayFieldName != null ? Get(r, DisplayFieldName) : Columns.Count > 0 ? Get(r, Columns[0].FieldName) : r;
+                    var text = DisplayFieldName != null ? Get(r, DisplayFieldName) : Columns.Count > 0 ? Get(r, Columns[0].FieldName) : RowText(r);
                     var tn = new TreeNode(Convert.ToString(text));
                     tn.Tag = new TreeListNode(r, tn);
                     var k = Get(r, keyField);
