@@ -457,6 +457,9 @@ Public Class TablesOnSheetTests
             ' wall 22 hosts door 33, which carries tag 77
             Assert.Equal(1, tree.Nodes.Count)
             Assert.Equal(22, Member(Of Wellalor.RevitAddin.Tables.DeletingLogItem)(tree.Nodes(0).Tag, "Row").ID)
+            ' with no columns a node shows its row's values
+            Assert.Contains(" | Walls | ", tree.Nodes(0).Text)
+            Assert.Contains(" | 22 | ", tree.Nodes(0).Text)
             Assert.Equal(2, tree.Nodes(0).Nodes.Count)
         End Using
     End Sub
@@ -547,6 +550,29 @@ Public Class TablesOnSheetTests
                                                                             End Sub)
 
             Assert.Equal(7, New FilteredElementCollector(target).OfClass(GetType(Wall)).GetElementCount())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ATypeColumnsValueListOffersTheWallTypesAndThePickedTypeIsWrittenBack()
+        Using form As MainForm = OpenMainForm()
+            Click(form, "bbiNewInstanceSchedule", NewTableAnswer({"Walls"}, {"Mark", "Elem Type"}))
+            Sheet(form).Selection = Sheet(form)(2, 1)
+            Dim offered As New List(Of String)
+
+            Assert.Empty(Click(form, "bbiShowValueList", Sub(f)
+                                                              If TypeOf f IsNot SimpleElementDialog Then Return
+                                                              For Each row As Object In Member(Of IEnumerable)(f, "m_oElementBList")
+                                                                  offered.Add(Member(Of Element)(row, "Element").Name)
+                                                                  If offered.Last() = "Generic 150" Then row.GetType().GetProperty("Selected").SetValue(row, True)
+                                                              Next
+                                                              f.DialogResult = DialogResult.OK
+                                                          End Sub))
+            Assert.Empty(Click(form, "bbiUpdateSelectedColumns"))
+
+            ' wall 23 was of type Lining 90
+            Assert.Equal({"Generic 150", "Lining 90"}, offered.OrderBy(Function(n) n))
+            Assert.Equal(20, Document(form).GetElement(New ElementId(23)).GetTypeId().IntegerValue)
         End Using
     End Sub
 
