@@ -185,7 +185,7 @@ namespace Autodesk.Revit.DB
         }
         /// <summary>The types valid for every one of the elements (none if one of them takes no type).</summary>
         public static ICollection<ElementId> GetValidTypes(Document d, ICollection<ElementId> elementIds) =>
-            elementIds.Select(i => d.GetElement(i).GetValidTypes().Select(t => t.IntegerValue)).Aggregate((a, b) => a.Intersect(b)).Select(i => new ElementId(i)).ToList();
+            elementIds.Select(i => d.GetElement(i).GetValidTypes().AsEnumerable()).Aggregate((a, b) => a.Intersect(b)).ToList();
 
         public IList<ElementId> GetDependentElements(ElementFilter f) =>
             doc.Dependents(id).Where(i => f == null || f.PassesElement(doc.elems[i])).Select(i => new ElementId(i)).ToList();
@@ -353,8 +353,9 @@ namespace Autodesk.Revit.DB
             owner.doc?.CheckModifiable();
             if (Definition is InternalDefinition d && d.BuiltInParameter == BuiltInParameter.ELEM_TYPE_PARAM)
             {
-                if (!owner.GetValidTypes().Any(t => t.IntegerValue == (int)v)) throw new Autodesk.Revit.Exceptions.ArgumentException("The type is not valid for this element.");
-                owner.ChangeTypeId(new ElementId((int)v));
+                var type = new ElementId((int)v);
+                if (!owner.GetValidTypes().Contains(type)) throw new Autodesk.Revit.Exceptions.ArgumentException("The type is not valid for this element.");
+                owner.ChangeTypeId(type);
             }
             value = v;
             return true;
