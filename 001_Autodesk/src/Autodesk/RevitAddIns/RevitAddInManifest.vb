@@ -432,6 +432,31 @@ Namespace Autodesk.RevitAddIns
                 new_element.InnerText = addin.VendorDescription
                 parentNode.AppendChild(new_element)
             End If
+
+            If (Not String.IsNullOrEmpty(addin.ProductImage)) Then
+                new_element = Me.m_xdoc.CreateElement(RevitAddInConstants.PRODUCT_IMAGE_NAME)
+                new_element.InnerText = addin.ProductImage
+                parentNode.AppendChild(new_element)
+            End If
+
+            If (Not String.IsNullOrEmpty(addin.ProductDescription)) Then
+                new_element = Me.m_xdoc.CreateElement(RevitAddInConstants.PRODUCT_DESCRIPTION_NAME)
+                new_element.InnerText = addin.ProductDescription
+                parentNode.AppendChild(new_element)
+            End If
+
+            If (Not String.IsNullOrEmpty(addin.ProductVersion)) Then
+                new_element = Me.m_xdoc.CreateElement(RevitAddInConstants.PRODUCT_VERSION_NAME)
+                new_element.InnerText = addin.ProductVersion
+                parentNode.AppendChild(new_element)
+            End If
+
+            ' Only False is written: a manifest without the element reads as True.
+            If (Not addin.AllowLoadingIntoExistingSession) Then
+                new_element = Me.m_xdoc.CreateElement(RevitAddInConstants.ALLOW_LOAD_INTO_EXISTING_SESSION)
+                new_element.InnerText = "FALSE"
+                parentNode.AppendChild(new_element)
+            End If
         End Sub
 
         ''' <summary>
