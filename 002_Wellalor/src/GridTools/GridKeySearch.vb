@@ -47,6 +47,7 @@ Module GridKeySearch
                 Dim str As String = CStr(ChrW(keyValue))
                 Dim isFound As Boolean = False
                 Dim startRowHandle As Integer = gridView.FocusedRowHandle
+                Dim checkedRows As Integer = 0
                 Dim visibleRowHandle As Integer = gridView.GetNextVisibleRow(startRowHandle)
                 Do
                     ' Integer.MinValue is treated as the end of the visible rows, and the search
@@ -56,8 +57,9 @@ Module GridKeySearch
                     End If
                     ' Returning to the starting row ends the loop after one full pass, so the
                     ' starting row itself is never tested.
-                    If visibleRowHandle = startRowHandle Then Exit Do
-                    If gridView.GetRowCellValue(visibleRowHandle, gridView.Columns(colIndex)).ToString().StartsWith(str) Then
+                    If visibleRowHandle = startRowHandle OrElse checkedRows >= gridView.RowCount Then Exit Do
+                    checkedRows += 1
+                    If Convert.ToString(gridView.GetRowCellValue(visibleRowHandle, gridView.Columns(colIndex))).StartsWith(str) Then
                         isFound = True
                         gridView.FocusedRowHandle = visibleRowHandle
                         If boolSearchFromFirstRow Then
@@ -73,8 +75,8 @@ Module GridKeySearch
                 End If
             Catch ex As Exception
             End Try
+            e.Handled = True
         End If
-        e.Handled = True
     End Sub
 
 End Module
