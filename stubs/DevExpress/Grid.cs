@@ -481,6 +481,7 @@ namespace DevExpress.XtraGrid.Views.Base
         }
         public bool IsNewItemRow(int rowHandle) => rowHandle == GridControl.NewItemRowHandle || (Grid != null && rowHandle >= 0 && rowHandle < Grid.Rows.Count && Grid.Rows[rowHandle].IsNewRow);
         public bool IsValidRowHandle(int rowHandle) => Grid != null && rowHandle >= 0 && rowHandle < Grid.Rows.Count;
+        public bool IsDataRow(int rowHandle) => IsValidRowHandle(rowHandle) && !IsNewItemRow(rowHandle);
         public int GetRowHandle(int listSourceRowIndex)
         {
             var list = List();

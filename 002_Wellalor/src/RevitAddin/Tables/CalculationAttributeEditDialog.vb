@@ -98,7 +98,7 @@ Public Class CalculationAttributeEditDialog
 
         pt = gcAttributes.PointToClient(MousePosition)
         vi = gvAttributes.CalcHitInfo(pt)
-        If vi.InRow Or vi.InRowCell Then
+        If (vi.InRow Or vi.InRowCell) AndAlso gvAttributes.IsDataRow(vi.RowHandle) Then
             Dim attr = CType(gvAttributes.GetRow(vi.RowHandle), ObjectAttribute)
             ' Any selected text is replaced by the inserted token.
             Dim curText As String = CStr(Me.beFormula.Text).Substring(0, Me.beFormula.SelectionStart)
