@@ -7,9 +7,9 @@ Namespace Wellalor.RevitAddin.Tables.Data
         Implements IDataErrorInfo, ICloneable
 
 #Region "Member variables & properties"
-        Private _IDataError_Error As String
-        Private _IDataError_Item_ColumnName As String
-        Private _IDataError_Item_Value As String
+        Private _IDataError_Error As String = StringTable.AttributeErrorMsg
+        Private _IDataError_Item_ColumnName As String = StringTable.AttributeTypeMismatchErrorMsg
+        Private _IDataError_Item_Value As String = StringTable.AttributeTypeMismatchErrorMsg
 
         Public Const PropertyNameFilterAttribute As String = "ObjAttribute"
         Public Const PropertyNameFilterType As String = "FilterType"
