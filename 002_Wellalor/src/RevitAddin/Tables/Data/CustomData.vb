@@ -42,7 +42,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 						If (Not collection.FilterData Is Nothing) AndAlso (collection.FilterData.ClassNames.Count > collection.FilterData.Classes.Count) Then
 							For Each cls As String In collection.FilterData.ClassNames
 								Try
-									Dim classType As System.Type = System.Type.GetType(cls)
+									Dim classType As System.Type = System.Type.GetType(cls, True)
 									If Not collection.FilterData.Classes.Contains(classType) Then
 										collection.FilterData.Classes.Add(classType)
 									End If
