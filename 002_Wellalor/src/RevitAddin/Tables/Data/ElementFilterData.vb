@@ -101,7 +101,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
             If Me.ClassNames.Count > Me.Classes.Count Then
                 For Each strClass As String In Me.ClassNames
                     Try
-                        Dim classtype As Type = Type.GetType(strClass)
+                        Dim classtype As Type = Type.GetType(strClass, True)
                         If Not Me.Classes.Contains(classtype) Then Me.Classes.Add(classtype)
                     Catch ex As Exception
                         ' Any failure to resolve a name is rethrown as InvalidDataException
@@ -192,11 +192,20 @@ Namespace Wellalor.RevitAddin.Tables.Data
                             st.Add(status)
                         End If
                     Next
-                    ' The current result is re-collected by id so the phase-status filter can run
-                    ' on it.
-                    Using clcl As New Autodesk.Revit.DB.FilteredElementCollector(uidoc.Document, elements.Select(Function(l) l.Id).ToList)
-                        elements = clcl.WherePasses(New Autodesk.Revit.DB.ElementPhaseStatusFilter(phase.Id, st)).ToElements()
-                    End Using
+                    ' The current result is re-collected by id in each owning document so the
+                    ' phase-status filter can run on it.
+                    Dim phased As New List(Of Element)
+                    For Each grp As IGrouping(Of Document, Element) In elements.GroupBy(Function(l) l.Document)
+                        Dim docphase As Autodesk.Revit.DB.Phase = grp.Key.Phases.Cast(Of Autodesk.Revit.DB.Phase)().FirstOrDefault(Function(it) it.Name = Me.PhaseName)
+                        If docphase Is Nothing Then
+                            phased.AddRange(grp)
+                            Continue For
+                        End If
+                        Using clcl As New Autodesk.Revit.DB.FilteredElementCollector(grp.Key, grp.Select(Function(l) l.Id).ToList)
+                            phased.AddRange(clcl.WherePasses(New Autodesk.Revit.DB.ElementPhaseStatusFilter(docphase.Id, st)).ToElements())
+                        End Using
+                    Next
+                    elements = phased
                 End If
             End If
             Return elements
