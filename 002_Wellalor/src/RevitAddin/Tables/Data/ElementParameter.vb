@@ -306,17 +306,17 @@ Namespace Wellalor.RevitAddin.Tables.Data
                         End If
                     Else
                         Dim intValue As Integer
-                        If Integer.TryParse(c.ToString(), intValue) Then
+                        If Integer.TryParse(Convert.ToString(c), intValue) Then
                             Return parameter.[Set](intValue)
                         End If
                     End If
-                    Return parameter.SetValueString(c.ToString())
+                    Return c IsNot Nothing AndAlso parameter.SetValueString(c.ToString())
 
                 Case StorageType.Double
                     Dim d As Double
                     If TypeOf c Is Double Then
                         d = CDbl(c)
-                    ElseIf Not Double.TryParse(c.ToString(), d) Then
+                    ElseIf Not Double.TryParse(Convert.ToString(c), d) Then
                         Throw New InvalidArgumentException("Invalid numeric value.")
                     End If
                     If UseDisplayUnit Then
