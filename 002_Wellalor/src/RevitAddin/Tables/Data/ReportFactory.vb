@@ -489,7 +489,7 @@ Public Class ReportFactory
 
         'https://www.devexpress.com/Support/Center/Question/Details/T228270
 
-        For ColumnIndex As Integer = ColumnIndexTopLeftCell To ColumnIndexTopLeftCell + NumColumnsBetween + RevitCategories.Count
+        For ColumnIndex As Integer = ColumnIndexTopLeftCell To NumColumns
             'Set the font to bold in Cells(Row, Column)
             Worksheet(RowIndexTopLeftCell, ColumnIndex).Font.Bold = True
             Worksheet.Columns(ColumnIndex).AutoFit()
