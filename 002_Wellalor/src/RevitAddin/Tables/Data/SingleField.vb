@@ -74,9 +74,8 @@ Namespace Wellalor.RevitAddin.Tables.Data
 
                 If tr.Start() = TransactionStatus.Started Then
                     SetValue(doc, value)
+                    tr.Commit()
                 End If
-
-                tr.Commit()
 
             End Using
 
