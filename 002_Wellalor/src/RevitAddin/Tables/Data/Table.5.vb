@@ -56,7 +56,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
          Catch ex As Exception
             ' Any failure while writing a picture, colour or formatted value falls back to the
             ' value's plain text, so one bad value never stops the row.
-            cell.SetValue(data.ToString())
+            If data IsNot Nothing Then cell.SetValue(data.ToString())
          End Try
       End Sub
 
@@ -179,7 +179,13 @@ Namespace Wellalor.RevitAddin.Tables.Data
                Return boundData.Min()
             Case CalculationType.Max
                Return boundData.Max
-            Case CalculationType.Average, CalculationType.Sum
+            Case CalculationType.Average
+               If dataType Is GetType(Double) Then
+                  Return boundData.Cast(Of Double?).Average()
+               Else
+                  Return boundData.Cast(Of Integer?).Average()
+               End If
+            Case CalculationType.Sum
                If dataType Is GetType(Double) Then
                   ' The nullable casts let Sum skip rows whose value is Nothing.
                   Return boundData.Cast(Of Double?).Sum()
@@ -248,7 +254,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                ' e.g. 3 rows give 5, 12 give 12 and 50 give 20.
                Dim serieRangeSpan As Integer = Math.Min(Math.Max(endRowIndex - startRowIndex + 1, 5), 20)
 
-               Chart.BottomRightCell = Me.Worksheet(Chart.TopLeftCell.RowIndex + serieRangeSpan, Chart.BottomRightCell.ColumnIndex + 12)
+               Chart.BottomRightCell = Me.Worksheet(Chart.TopLeftCell.RowIndex + serieRangeSpan, Chart.TopLeftCell.ColumnIndex + 12)
                Chart.Style = DevExpress.Spreadsheet.Charts.ChartStyle.Color
                Chart.Outline.SetNoFill()
                Chart.Outline.SetNoFill()
