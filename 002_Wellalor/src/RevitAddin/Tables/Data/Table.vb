@@ -309,8 +309,11 @@ Partial Public Class Table
     Public Overrides Sub RefreshData(onlyvisible As Boolean, Optional updaterows As IList(Of Int32) = Nothing, _
             Optional updatecolumns As IList(Of Int32) = Nothing)
         Worksheet.Workbook.BeginUpdate()
+        Dim column_visibilities As New Dictionary(Of Int32, Boolean)
+        Dim splitsSet As Boolean = False
         Try
             SetSplits(True, True)
+            splitsSet = True
             Dim keycolumn As TableColumn = GetKeyColumn()
             If keycolumn Is Nothing Then
                 Return
@@ -320,7 +323,6 @@ Partial Public Class Table
                 Return
             End If
 
-            Dim column_visibilities As New Dictionary(Of Int32, Boolean)
             If updatecolumns IsNot Nothing Then
                 For Each column As TableColumn In Columns
                     If column_visibilities.ContainsKey(column.ID) Then
@@ -369,16 +371,23 @@ Partial Public Class Table
                 ProgressMonitor.Instance().UpdateWorkProgress(Nothing)
             Next
 
-            If updatecolumns IsNot Nothing Then
-                Columns.ForEach(Sub(col) col.Visible = column_visibilities(col.ID))
-            End If
-
-            RestoreSplits()
         Catch ex As OperationCanceledException
             Throw ex
         Catch ex As Exception
             Throw New ApplicationException(Resources.E_RefreshTableFailed, ex)
         Finally
+            If updatecolumns IsNot Nothing Then
+                For Each col As TableColumn In Columns
+                    If column_visibilities.ContainsKey(col.ID) Then
+                        col.Visible = column_visibilities(col.ID)
+                    End If
+                Next
+            End If
+
+            If splitsSet Then
+                RestoreSplits()
+            End If
+
             ' EndUpdate runs even on the early Return paths and on exceptions, so BeginUpdate is
             ' always balanced.
             Worksheet.Workbook.EndUpdate()
@@ -406,6 +415,8 @@ Partial Public Class Table
                                         Optional writecolumns As IList(Of Int32) = Nothing) As Integer
 
         Worksheet.Workbook.BeginUpdate()
+        Dim addedKeyRows As New List(Of Int32)
+        Dim committed As Boolean = False
 
         Try
             Dim wb = Worksheet.Workbook
@@ -461,13 +472,14 @@ Partial Public Class Table
                                     Dim obj As Object = Me.Datasource.AddNew(data)
 
                                     If obj IsNot Nothing Then
-                                        SetObjectAttributes(obj, data, True)
-
                                         Dim value = Me.GetKeyColumn.BoundAttribute.GetValue(obj)
                                         ' The generated key is written back into the key cell, so
                                         ' a later write finds this row by key and edits it instead
                                         ' of adding it again.
                                         Worksheet(rowIndex, Me.GetKeyColumn.GetColumnIndex).SetValue(value)
+                                        addedKeyRows.Add(rowIndex)
+
+                                        SetObjectAttributes(obj, data, True)
                                         count += 1
                                     End If
                                 Catch ae As AttributeException
@@ -507,6 +519,7 @@ Partial Public Class Table
                 Loop
 
                 tran.Commit()
+                committed = True
 
                 ' The splits and format are reapplied only after a successful commit.
                 SetSplits(False, True)
@@ -522,6 +535,11 @@ Partial Public Class Table
         Catch ex As Exception
             Throw New ApplicationException(Resources.E_WriteTableFailed, ex)
         Finally
+            If Not committed Then
+                For Each addedRow As Int32 In addedKeyRows
+                    Worksheet(addedRow, Me.GetKeyColumn.GetColumnIndex).Value = CellValue.Empty
+                Next
+            End If
             Worksheet.Workbook.EndUpdate()
         End Try
     End Function
