@@ -40,8 +40,8 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 				Return
 			End If
 
-			spreadsheetControl.EndUpdate()
 			spreadsheetControl.BeginUpdate()
+			Try
 			' Only A1:S1000 is cleared, so any content outside that block stays on the sheet under
 			' the new report.
 			activeWorksheet.Clear(activeWorksheet("A1:S1000"))
@@ -68,6 +68,9 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 					ReportFactory.CreateReportViewsOnSheets(activeWorksheet, activeProject)
 					Exit Select
 			End Select
+			Finally
+				spreadsheetControl.EndUpdate()
+			End Try
 		End Sub
 
 		''' <summary>
@@ -78,8 +81,11 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 			my_frmLogging = New FormLogging()
 			my_frmLogging.LabelControl1.Text = "Loading Views..."
 			my_frmLogging.Show(Me)
-			OnViewReports(Nothing, Nothing)
-			my_frmLogging.Close()
+			Try
+				OnViewReports(Nothing, Nothing)
+			Finally
+				my_frmLogging.Close()
+			End Try
 			ribbonControl.SelectedPage = ribbonPageReport
 		End Sub
 	End Class
