@@ -93,11 +93,11 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
             Dim tbl As Data.Table = Nothing
             If sscMain.ActiveWorksheet.Name <> m_schedulesheet_name Then
-                ' The active sheet itself qualifies here, so this never yields Nothing. It does
-                ' yield the first such sheet in document order, which need not be the active one.
+                ' The active sheet itself qualifies here, so this never yields Nothing. It
+                ' yields the active sheet, matched by its unique name.
                 Dim wksht As DevExpress.Spreadsheet.Worksheet = (From ws As DevExpress.Spreadsheet.Worksheet In
                              sscMain.Document.Worksheets
-                                                        Where ws.Name <> m_schedulesheet_name).FirstOrDefault()
+                                                        Where ws.Name = sscMain.ActiveWorksheet.Name).FirstOrDefault()
                 Dim cds As CustomData = ThisApp.TheApp.ActiveCustomData(ThisApp.TheApp.ThisDrawing.Document)
                 tbl = cds.GetTableFromSheet(wksht)
             Else
