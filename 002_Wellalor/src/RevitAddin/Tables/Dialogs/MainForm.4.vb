@@ -16,8 +16,8 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
             ' Auto-save is checked after the settings are reloaded, so the value current at
             ' close-up decides whether the document is saved as Xlsx.
-            If IsAutoSaveEnabled(Me) Then
-                sscMain.SaveDocument(sender.ToString(), DocumentFormat.Xlsx)
+            If IsAutoSaveEnabled(Me) AndAlso Not String.IsNullOrEmpty(sscMain.Document.Path) Then
+                sscMain.SaveDocument(sscMain.Document.Path, DocumentFormat.Xlsx)
             End If
         End Sub
 
