@@ -73,7 +73,19 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 For Each otherColumn As TableColumn In column.Table.Columns
                   ' Hidden columns are deliberately left untouched.
                   If Not otherColumn.Visible Then
-                  ElseIf otherColumn.BoundAttribute.Source = AttributeSource.TypeElement Then
+                  ElseIf otherColumn.BoundAttribute IsNot Nothing AndAlso otherColumn.BoundAttribute.Source = AttributeSource.TypeElement AndAlso dialog.PasteSpecial Then
+                    ' Paste-special fills one row per picked element, so each of those rows takes the
+                    ' values of its own type.
+                    Dim pasteColumnIndex As Integer = otherColumn.GetColumnIndex()
+                    Dim pasteRowIndex As Integer = ws.SelectedCell.TopRowIndex
+                    For Each elem As Element In dialog.SelectedElements
+                      Dim pasteValue As String = GetTypeParameterValue(elem, otherColumn.BoundAttribute.Name)
+                      If Not String.IsNullOrEmpty(pasteValue) Then
+                        ws(pasteRowIndex, pasteColumnIndex).SetValue(pasteValue)
+                      End If
+                      pasteRowIndex = Utils.Helpers.NextVisibleRowIndex(pasteRowIndex, ws)
+                    Next
+                  ElseIf otherColumn.BoundAttribute IsNot Nothing AndAlso otherColumn.BoundAttribute.Source = AttributeSource.TypeElement Then
                     ' The lookup is by the column's attribute name, so a column whose name matches
                     ' no parameter on the picked type is passed over.
                     Dim param As Parameter = dialog.SelectedElement.LookupParameter(otherColumn.BoundAttribute.Name)
@@ -117,6 +129,13 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         End If
       End Try
     End Sub
+
+    Private Function GetTypeParameterValue(elem As Element, name As String) As String
+      Dim param As Parameter = elem.LookupParameter(name)
+      If param Is Nothing Then Return String.Empty
+      If param.StorageType = StorageType.String Then Return param.AsString()
+      Return param.AsValueString()
+    End Function
 
     Private Sub bbiCreateSheets_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
 
