@@ -21,6 +21,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 If (uceDialog.ShowDialog(Me) = DialogResult.OK) Then
                     Dim ws As Worksheet = sscMain.ActiveWorksheet
                     sscMain.BeginUpdate()
+                    Try
                     ' Only visible rows are written, so rows hidden by a filter keep their values.
                     For Each c As Cell In ws.Selection
                         If ws.Rows(c.RowIndex).Visible Then
@@ -68,7 +69,9 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                             Next column
                         End If
                     End If
+                    Finally
                     sscMain.EndUpdate()
+                    End Try
                 End If
             End Using
         End Sub
@@ -207,7 +210,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Dim activeRange As Range = sscMain.SelectedCell
             Dim selectedCellAddress As String = selectedCell.GetReferenceA1(ReferenceElement.IncludeSheetName)
             Trace.TraceInformation(selectedCellAddress)
-            Dim c As Cell = CType(selectedCell, Cell)
+            Dim c As Cell = selectedCell(0)
             Dim rowIndex As Integer = c.RowIndex
             Dim column As Integer = c.ColumnIndex
             ws.Cells(rowIndex, column).Value = "Hello"
