@@ -242,7 +242,8 @@ namespace DevExpress.XtraGrid.Views.Base
     {
         internal bool binding;
         int updates;
-        public ColumnView() { Columns = new GridColumnCollection(this); }
+        public ColumnView() { Columns = new GridColumnCollection(this); DataController = new DevExpress.Data.BaseGridController(List); }
+        public DevExpress.Data.BaseGridController DataController { get; }
         public GridColumnCollection Columns { get; }
         public event CustomColumnDisplayTextEventHandler CustomColumnDisplayText;
         public event CustomColumnDataEventHandler CustomUnboundColumnData;

@@ -243,6 +243,13 @@ namespace DevExpress.Data
         public int ControllerRow { get; }
     }
     public delegate void SelectionChangedEventHandler(object sender, SelectionChangedEventArgs e);
+    /// <summary>A view's data: its rows as the data source lists them, whatever the view's sort or filter.</summary>
+    public class BaseGridController
+    {
+        readonly Func<System.Collections.IList> list;
+        public BaseGridController(Func<System.Collections.IList> list) { this.list = list; }
+        public object GetListSourceRow(int listSourceRow) { var l = list(); return l == null || listSourceRow < 0 || listSourceRow >= l.Count ? null : l[listSourceRow]; }
+    }
 }
 
 namespace DevExpress.Skins

@@ -136,7 +136,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         Private Sub GridViewAvailableFields_CustomRowFilter(sender As Object, e As RowFilterEventArgs) Handles GridViewAvailableFields.CustomRowFilter
             Try
                 Dim sh As SourceHolder = CType(LookUpEditSourceFilter.EditValue, SourceHolder)
-                Dim att As ObjectAttribute = TryCast(GridViewAvailableFields.GetRow(e.ListSourceRow), ObjectAttribute)
+                Dim att As ObjectAttribute = TryCast(GridViewAvailableFields.DataController.GetListSourceRow(e.ListSourceRow), ObjectAttribute)
                 ' With no source chosen or a row that is not an ObjectAttribute, the row is left
                 ' to the grid's own filtering.
                 If (sh IsNot Nothing) AndAlso (att IsNot Nothing) Then
