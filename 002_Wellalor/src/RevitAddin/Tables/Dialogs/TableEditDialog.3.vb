@@ -106,7 +106,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 End Try
 
             Catch ex As Exception
-
+                Throw
             End Try
         End Sub
 
