@@ -262,7 +262,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
                 ' Hidden columns are left out of the format grid.
                 GridControlFormatColumns.DataSource = _
-                    New SortedBindingList(Of TableColumn)(TableColumns.Where(Function(e As TableColumn) e.Hidden = False).ToList())
+                    New SortedBindingList(Of TableColumn)(TableColumns.Where(Function(tc As TableColumn) tc.Hidden = False).ToList())
 
                 ' Appearence
                 gcStyles.Enabled = ceUseStyles.Checked
