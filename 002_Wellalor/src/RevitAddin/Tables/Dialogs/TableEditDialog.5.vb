@@ -223,7 +223,7 @@ Partial Public Class TableEditDialog
                     For Each filter As AttributeFilter In TableFilters
                         For Each column As GridColumn In GridView_Filters.Columns
                             Dim ObjectValue As String = filter.GetFieldValue(column.FieldName)
-                            If String.IsNullOrEmpty(ObjectValue) Then
+                            If Not String.IsNullOrEmpty(ObjectValue) Then
                                 Continue For
                             Else
                                 bRet = False
