@@ -438,7 +438,7 @@ Partial Class TableEditDialog
         Me.RepositoryItemGridLookUpEdit_Filter_Attribute.AutoHeight = False
         Me.RepositoryItemGridLookUpEdit_Filter_Attribute.DisplayMember = "AttributeName"
         Me.RepositoryItemGridLookUpEdit_Filter_Attribute.Name = "RepositoryItemGridLookUpEdit_Filter_Attribute"
-        Me.RepositoryItemGridLookUpEdit_Filter_Attribute.PopupView = Me.GridViewAvailableFields
+        Me.RepositoryItemGridLookUpEdit_Filter_Attribute.PopupView = Me.GridView1
         Me.RepositoryItemGridLookUpEdit_Filter_Attribute.ValueMember = "AttributeName"
         '
         'columnFilterType
