@@ -38,7 +38,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                 ' An error while filtering shows the exception box rather than escaping the grid's
                 ' filter loop.
                 Dim _cmbTmpFilterSource = CType(LookUpEditSourceFilter.GetSelectedDataRow(), AttributeItem)
-                _afElem = TryCast(GridViewAvailableFields.GetRow(e.ListSourceRow), ObjectAttribute)
+                _afElem = TryCast(GridViewAvailableFields.DataController.GetListSourceRow(e.ListSourceRow), ObjectAttribute)
                 ' With no source picked or no row object, the row keeps the grid's default
                 ' visibility, the same as the All filter.
                 If _cmbTmpFilterSource Is Nothing Then Exit Sub
