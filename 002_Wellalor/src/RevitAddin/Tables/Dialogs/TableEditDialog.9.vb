@@ -166,7 +166,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             If column IsNot Nothing Then
                 If column.FieldName = "" Then
                     ' An empty value is rejected and the editor keeps focus until it is corrected.
-                    e.Valid = Not String.IsNullOrEmpty(e.Value.ToString())
+                    e.Valid = Not String.IsNullOrEmpty(e.Value?.ToString())
 
                     If Not e.Valid Then
                         e.ErrorText = _formatErrorText
@@ -182,7 +182,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             Dim style As DevExpress.Spreadsheet.Style = TryCast(view.GetRow(e.RowHandle), DevExpress.Spreadsheet.Style)
             If style Is Nothing Then Return
 
-            Dim styleFont As Font = style.ToFont()
+            Using styleFont As Font = style.ToFont()
             ' This em-height value is a fallback used only when no grid view info is available.
             e.RowHeight = styleFont.FontFamily.GetEmHeight(styleFont.Style)
 
@@ -192,6 +192,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             ' Adds 10% spacing above the font's pixel height. For example, a 20 px font gives a 22
             ' px row.
             e.RowHeight = CInt(1.1 * styleFont.GetHeight(viewInfo.GInfo.Graphics))
+            End Using
         End Sub
 
         Private Sub ceUseStyles_CheckedChanged(sender As Object, e As EventArgs) Handles ceUseStyles.CheckedChanged
