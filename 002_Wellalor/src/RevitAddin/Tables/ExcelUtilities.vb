@@ -61,7 +61,7 @@ Public Class ExcelUtilities
     Public Shared Function IsValidCellReference(ByVal cellReference As String) As Boolean
         ' Cell name validation using a regular expression.
         ' Between A1 ... XFD1048576, AA1, AA1048576 is allowed etc.
-        Dim regex As String = "^[A-Za-z]{1,2}" + "(([1-9]{1}" + "[0-9]{0,5})|" + "(10[0-3]" + "[0-9]{4})|" + "(104[0-7][0-9]{3})|" + "(1048[0-4][0-9]{2})|" + "(10485[0-6][0-9]{1})|" + "(104857[0-6]))$"
+        Dim regex As String = "^([A-Za-z]{1,2}|[A-Wa-w][A-Za-z]{2}|[Xx][A-Ea-e][A-Za-z]|[Xx][Ff][A-Da-d])" + "(([1-9]{1}" + "[0-9]{0,5})|" + "(10[0-3]" + "[0-9]{4})|" + "(104[0-7][0-9]{3})|" + "(1048[0-4][0-9]{2})|" + "(10485[0-6][0-9]{1})|" + "(104857[0-6]))$"
         Dim re As Regex = New Regex(regex, RegexOptions.IgnoreCase)
         Return re.IsMatch(cellReference)
     End Function
