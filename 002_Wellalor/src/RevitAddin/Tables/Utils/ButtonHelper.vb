@@ -50,9 +50,10 @@ Public Class ButtonHelper
             ' Size and offset
             If TypeOf c Is SimpleButton Then
                 Dim bg = CType(c, SimpleButton)
-                Dim graphics As Graphics = bg.CreateGraphics()
-                Dim bounds As SizeF = graphics.MeasureString(bg.Text, bg.Font)
-                prevWidth = (Convert.ToInt32(bounds.Width))
+                Using graphics As Graphics = bg.CreateGraphics()
+                    Dim bounds As SizeF = graphics.MeasureString(bg.Text, bg.Font)
+                    prevWidth = (Convert.ToInt32(bounds.Width))
+                End Using
             End If
 
             ' A control that is not a SimpleButton reuses the last measured width, or 70 if
