@@ -28,11 +28,16 @@ Namespace Wellalor.RevitAddin.Tables.Utils
         Private Function CompareAscending(a As Object, b As Object) As Integer
             Dim result As Integer
 
-            ' Order of fallback: IComparable, then equality as 0, then comparing ToString text.
+            ' Order of fallback: IComparable, then equality as 0, then Nothing before any value, then
+            ' comparing ToString text.
             If TypeOf a Is IComparable Then
                 result = CType(a, IComparable).CompareTo(b)
-            ElseIf a.Equals(b) Then
+            ElseIf Object.Equals(a, b) Then
                 result = 0
+            ElseIf a Is Nothing Then
+                result = -1
+            ElseIf b Is Nothing Then
+                result = 1
             Else
                 result = a.ToString().CompareTo(b.ToString())
             End If
