@@ -50,11 +50,12 @@ Namespace Wellalor.RevitAddin.Tables.Utils
         End Sub
 
         Public Function HasRequiredVersion() As Boolean
-            Dim key = Registry.LocalMachine.OpenSubKey("")
-            Dim val As Integer
-            val = CInt(key.GetValue(""))
+            Using key = Registry.LocalMachine.OpenSubKey("")
+                Dim val As Integer
+                val = CInt(key.GetValue(""))
 
-            Return val >= 10
+                Return val >= 10
+            End Using
         End Function
 
         Public Sub RunWithProgress(work As Action, owner As IWin32Window)
@@ -126,9 +127,16 @@ Namespace Wellalor.RevitAddin.Tables.Utils
             Return New System.Drawing.Font(name, size, styleFlags)
         End Function
 
+        Private Declare Function DeleteObject Lib "gdi32" (hObject As IntPtr) As Boolean
+
         Public Function ToBitmapSource(bmp As System.Drawing.Bitmap) As BitmapSource
             If bmp Is Nothing Then Throw New ArgumentNullException()
-            Return System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(bmp.GetHbitmap(), IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+            Dim hBitmap = bmp.GetHbitmap()
+            Try
+                Return System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hBitmap, IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+            Finally
+                DeleteObject(hBitmap)
+            End Try
         End Function
 
         ''' <summary>
