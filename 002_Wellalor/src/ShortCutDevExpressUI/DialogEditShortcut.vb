@@ -336,7 +336,11 @@ Public Class DialogEditShortcut
         EPEditShortcut.SetIconAlignment(ComboBoxName, ErrorIconAlignment.MiddleLeft)
 
         ' Centre on the owner when ShowDialog got one, otherwise on the screen.
-        Me.StartPosition = If(Me.Owner Is Nothing, FormStartPosition.CenterScreen, FormStartPosition.CenterParent)
+        If Me.Owner Is Nothing Then
+            Me.CenterToScreen()
+        Else
+            Me.CenterToParent()
+        End If
 
         ' Runs after LocalizeDialog, which sets the caption of barButtonItemNewCategory shown
         ' first in this menu.
