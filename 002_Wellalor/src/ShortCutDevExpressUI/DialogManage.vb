@@ -262,7 +262,11 @@ Namespace ShortCutDevExpressUI
     Private Sub FormLoad(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
       AdjustStringsForDialogType()
       ' Centres on the owner when one was given, otherwise on the screen.
-      Me.StartPosition = If(Me.Owner Is Nothing, FormStartPosition.CenterScreen, FormStartPosition.CenterParent)
+      If Me.Owner Is Nothing Then
+        Me.CenterToScreen()
+      Else
+        Me.CenterToParent()
+      End If
     End Sub
 
     ''' <summary>
