@@ -276,16 +276,16 @@ Public Class ShortcutContextMenu
     Private Sub ClearMenu()
         Dim iIndex As Integer
 
-        m_barSubItem_ShortcutAlphabetical.ItemLinks.Clear()
-        m_barSubItem_ShortcutRecent.ItemLinks.Clear()
-        m_barSubItem_ShortcutMostUsed.ItemLinks.Clear()
-        m_barSubItem_ShortcutCommon.ItemLinks.Clear()
+        DisposeLinkedItems(m_barSubItem_ShortcutAlphabetical.ItemLinks)
+        DisposeLinkedItems(m_barSubItem_ShortcutRecent.ItemLinks)
+        DisposeLinkedItems(m_barSubItem_ShortcutMostUsed.ItemLinks)
+        DisposeLinkedItems(m_barSubItem_ShortcutCommon.ItemLinks)
 
         ' Category submenus are always appended after Common, so every link past Common belongs to
         ' the previous build.
         iIndex = Me.ItemLinks.IndexOf(barItemLink_Common)
         While Me.ItemLinks.Count > iIndex + 1
-            Me.ItemLinks.RemoveAt(Me.ItemLinks.Count - 1)
+            RemoveAndDispose(Me.ItemLinks, Me.ItemLinks.Count - 1)
         End While
         ' Seven is the number of fixed links added by SetMenu. The separate recent entries are
         ' always inserted just before Common, so stepping down from Common's index removes only
@@ -293,10 +293,23 @@ Public Class ShortcutContextMenu
         ' removed.
         While Me.ItemLinks.Count > 7
             iIndex -= 1
-            Me.ItemLinks.RemoveAt(iIndex)
+            RemoveAndDispose(Me.ItemLinks, iIndex)
         End While
         ' This makes the next BeforePopup do a full BuildMenu.
         m_bUpdating = False
+    End Sub
+
+    Private Sub DisposeLinkedItems(links As BarItemLinkCollection)
+        While links.Count > 0
+            RemoveAndDispose(links, links.Count - 1)
+        End While
+    End Sub
+
+    Private Sub RemoveAndDispose(links As BarItemLinkCollection, iIndex As Integer)
+        Dim item As BarItem = links(iIndex).Item
+        links.RemoveAt(iIndex)
+        If TypeOf item Is BarSubItem Then DisposeLinkedItems(DirectCast(item, BarSubItem).ItemLinks)
+        item.Dispose()
     End Sub
 
 #Region "Private properties and event handlers"
