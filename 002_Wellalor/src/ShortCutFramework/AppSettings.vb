@@ -22,9 +22,12 @@ Public Class AppSettings
     Shared Sub New()
         ' load config 
         AppSettingsFileName = My.Application.Info.AssemblyName & ".dll.config"
-        ' Starts empty, so the single-argument GetConfigValue throws for every key until entries
-        ' are added to this collection.
-        pSettingsCollection = New KeyValueConfigurationCollection
+        ' Loaded from the settings file; when no file is found it starts empty, so the
+        ' single-argument GetConfigValue throws for every key until entries are added.
+        pSettingsCollection = GetGlobalConfiguration()
+        If pSettingsCollection Is Nothing Then
+            pSettingsCollection = New KeyValueConfigurationCollection
+        End If
     End Sub
 
 
