@@ -230,7 +230,7 @@ Namespace ShortCutFramework
 
                 Dim sourceRows As DataRow() = Shortcuts.Select("SourceName=" & QuoteValue(source.Key))
                 For Each row As DataRow In sourceRows
-                    If FindShortcuts(source.Value.Data, row.Field(Of String)("ShortcutName"), row.Field(Of String)("ShortcutType"), row.Field(Of String)("SourceName")).Length = 0 Then
+                    If source.Value.Data.Select("ShortcutType=" & QuoteValue(row.Field(Of String)("ShortcutType")) & " AND ShortcutName=" & QuoteValue(row.Field(Of String)("ShortcutName"))).Length = 0 Then
                         row.Delete()
                     End If
                 Next
