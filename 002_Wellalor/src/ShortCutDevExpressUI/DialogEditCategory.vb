@@ -225,7 +225,11 @@ Public Class DialogEditCategory
 
         Me.SetTexts()
         EPCategory.SetIconAlignment(TextBoxCategoryName, ErrorIconAlignment.MiddleLeft)
-        Me.StartPosition = If(Me.Owner Is Nothing, FormStartPosition.CenterScreen, FormStartPosition.CenterParent)
+        If Me.Owner Is Nothing Then
+            Me.CenterToScreen()
+        Else
+            Me.CenterToParent()
+        End If
 
     End Sub
 
