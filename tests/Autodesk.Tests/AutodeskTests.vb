@@ -88,13 +88,16 @@ Public Class AutodeskTests
 
     <Fact>
     Public Sub EditsAndSavesManifest()
-        Dim file = WriteFile("edit.addin", ManifestXml)
+        Dim file = WriteFile("edit.addin", ManifestXml.Replace("<VendorId>ACME</VendorId>", "<VendorId>ACME</VendorId><ProductVersion>2.1</ProductVersion><AllowLoadingIntoExistingSession>False</AllowLoadingIntoExistingSession>"))
         Dim manifest = AddInManifestUtility.GetRevitAddInManifest(file)
         manifest.AddInApplications(0).Name = "Renamed"
         manifest.AddInCommands.Clear()
         manifest.Save()
         Dim saved = AddInManifestUtility.GetRevitAddInManifest(file)
         Assert.Equal("Renamed", saved.AddInApplications.Single().Name)
+        Assert.Equal("2.1", saved.AddInApplications.Single().ProductVersion)
+        Assert.False(saved.AddInApplications.Single().AllowLoadingIntoExistingSession)
+        Assert.True(saved.AddInDBApplications.Single().AllowLoadingIntoExistingSession)
         Assert.Empty(saved.AddInCommands)
         Assert.True(saved.AddInDBApplications.Single().LoadInRevitWorker)
     End Sub
