@@ -285,7 +285,7 @@ Partial Public Class SimpleElementDialog
     Private Sub GridView1_CustomColumnDisplayText(ByVal sender As Object, ByVal e As CustomColumnDisplayTextEventArgs) Handles GridView1.CustomColumnDisplayText
         Dim oParm As ElementParameter
         Try
-            Dim oRowB As ElementRow = TryCast(GridView1.GetRow(e.ListSourceRowIndex), ElementRow)
+            Dim oRowB As ElementRow = TryCast(GridView1.DataController.GetListSourceRow(e.ListSourceRowIndex), ElementRow)
             oParm = TryCast(e.Column.Tag, ElementParameter)
             If oParm Is Nothing Then Return
             If oRowB Is Nothing Then Return
