@@ -116,7 +116,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 			' The resolved type is cached, so it is looked up once per instance.
 			If o_type Is Nothing Then
 				Try
-					o_type = Type.GetType(FullTypeName)
+					o_type = Type.GetType(FullTypeName, True)
 				Catch ex As Exception
 					Throw New Exceptions.InvalidDataException(String.Format(My.Resources.Strings.ClassProperty_NOTransformer, Me.FullTypeName))
 				End Try
