@@ -491,7 +491,7 @@ namespace DevExpress.XtraGrid.Views.Base
             foreach (DataGridViewRow r in Grid.Rows) if (Equals(r.DataBoundItem, item)) return r.Index;
             return GridControl.InvalidRowHandle;
         }
-        public int GetNextVisibleRow(int rowHandle) { for (int i = rowHandle + 1; Grid != null && i < Grid.Rows.Count; i++) if (Grid.Rows[i].Visible && !Grid.Rows[i].IsNewRow) return i; return GridControl.InvalidRowHandle; }
+        public int GetNextVisibleRow(int rowHandle) { for (int i = rowHandle < 0 ? 0 : rowHandle + 1; Grid != null && i < Grid.Rows.Count; i++) if (Grid.Rows[i].Visible && !Grid.Rows[i].IsNewRow) return i; return GridControl.InvalidRowHandle; }
         public int GetPrevVisibleRow(int rowHandle) { for (int i = Math.Min(rowHandle, Grid?.Rows.Count ?? 0) - 1; i >= 0; i--) if (Grid.Rows[i].Visible) return i; return GridControl.InvalidRowHandle; }
         public int[] GetSelectedRows()
         {
