@@ -160,6 +160,8 @@ Public Class ListsAndReportsTests
             Click(form, "bbiSharedParameterCategoryMatrix")
             ' The footer counts the parameters and, per category, the parameters bound to it.
             Assert.Equal({"k_SHAREDPARAMETER|Rooms|Walls", "Fire Rating||X", "1|0|1"}, Rows(form, 6).Select(Function(r) String.Join("|", r.Split("|"c).Where(Function(c, i) i = 0 OrElse i > 3))))
+            ' only the two category columns are centred
+            Assert.Equal({True, True, False}, {4, 5, 6}.Select(Function(c) Sheet(form).Columns(c).Alignment.Horizontal = DevExpress.Spreadsheet.SpreadsheetHorizontalAlignment.Center))
         End Using
     End Sub
 

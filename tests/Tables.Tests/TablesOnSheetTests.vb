@@ -259,6 +259,9 @@ Public Class TablesOnSheetTests
                 Assert.True(WallAttribute(doc, "Mark").SetValue(wall, "M"))
                 Assert.True(WallAttribute(doc, "Wall User Height").SetValue(wall, 6.1))
                 Assert.True(WallAttribute(doc, "Phase Created").SetValue(wall, "New Construction"))
+                ' a cleared cell leaves a yes/no unchanged and is no number for a length
+                Assert.False(storey.SetValue(level, Nothing))
+                Assert.Throws(Of Wellalor.RevitAddin.Tables.Exceptions.InvalidArgumentException)(Function() WallAttribute(doc, "Wall User Height").SetValue(wall, Nothing))
                 Assert.True(storey.SetValue(level, False))
                 t.Commit()
             End Using
@@ -581,15 +584,24 @@ Public Class TablesOnSheetTests
         Using form As MainForm = OpenMainForm()
             Click(form, "bbiNewInstanceSchedule", NewTableAnswer({"Walls"}, {"Mark", "Phase Created"}))
             Sheet(form).Selection = Sheet(form)(1, 1)
+            Dim searchEnded As Boolean
 
             Assert.Empty(Click(form, "bbiShowValueList", Sub(f)
                                                               If TypeOf f IsNot SimpleElementDialog Then Return
+                                                              ' a letter no row starts with, typed while no row has the focus, ends the search after one pass
+                                                              Dim view As DevExpress.XtraGrid.Views.Grid.GridView = Member(Of DevExpress.XtraGrid.Views.Grid.GridView)(f, "GridView1")
+                                                              view.GridControl.CurrentCell = Nothing
+                                                              Dim search As New Threading.Thread(Sub() f.GetType().GetMethod("GridView1_KeyUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {view, New KeyEventArgs(Keys.Q)}))
+                                                              search.Start()
+                                                              searchEnded = search.Join(5000)
+                                                              If Not searchEnded Then search.Abort()
                                                               For Each row As Object In Member(Of IEnumerable)(f, "m_oElementBList")
                                                                   If Member(Of Element)(row, "Element").Name = "New Construction" Then row.GetType().GetProperty("Selected").SetValue(row, True)
                                                               Next
                                                               f.DialogResult = DialogResult.OK
                                                           End Sub))
 
+            Assert.True(searchEnded)
             ' the cell takes the picked phase; the model keeps its own until the values are written back
             Assert.Equal("New Construction", Sheet(form)(1, 1).Value.ToString())
             Assert.Equal(2, Document(form).GetElement(New ElementId(22)).CreatedPhaseId.IntegerValue)
