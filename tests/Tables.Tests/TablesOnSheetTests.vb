@@ -580,6 +580,33 @@ Public Class TablesOnSheetTests
     End Sub
 
     <Fact>
+    Public Sub PastingSeveralTypesGivesEachPastedRowTheValuesOfItsOwnType()
+        Using form As MainForm = OpenMainForm()
+            Click(form, "bbiNewInstanceSchedule", Sub(f)
+                                                      If TypeOf f Is TableEditDialog Then
+                                                          Dim available As IEnumerable(Of ObjectAttribute) = Member(Of IEnumerable(Of ObjectAttribute))(f, "listAvailableAttributes")
+                                                          Invoke(f, "AddSelectedField", available.First(Function(a) a.Name = "Wall Attr Width" AndAlso a.Source = AttributeSource.TypeElement))
+                                                      End If
+                                                      NewTableAnswer({"Walls"}, {"Mark", "Elem Type"})(f)
+                                                  End Sub)
+            ' W3 is of type Lining 90 (0.09 m wide) and W4 of Generic 150 (0.15 m); Generic 150 and Lining 90 are pasted from W3 down
+            Sheet(form).Selection = Sheet(form)(3, 2)
+
+            Assert.Empty(Click(form, "bbiShowValueList", Sub(f)
+                                                              If TypeOf f IsNot SimpleElementDialog Then Return
+                                                              Member(Of DevExpress.XtraEditors.CheckEdit)(f, "CheckEditSpecialPaste").Checked = True
+                                                              For Each row As Object In Member(Of IEnumerable)(f, "m_oElementBList")
+                                                                  row.GetType().GetProperty("Selected").SetValue(row, True)
+                                                              Next
+                                                              f.DialogResult = DialogResult.OK
+                                                          End Sub))
+
+            Assert.Equal({"Generic 150", "Lining 90"}, {Sheet(form)(3, 2).Value.ToString(), Sheet(form)(4, 2).Value.ToString()})
+            Assert.Equal({"0.15 m", "0.09 m"}, {Sheet(form)(3, 0).Value.ToString(), Sheet(form)(4, 0).Value.ToString()})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PickingAnElementWritesItIntoTheSelectedCells()
         Using form As MainForm = OpenMainForm()
             Click(form, "bbiNewInstanceSchedule", NewTableAnswer({"Walls"}, {"Mark", "Phase Created"}))
