@@ -28,7 +28,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         Private listAvailableAttributes As SortedBindingList(Of ObjectAttribute)
         Private listSortGroupAttributes As SortedBindingList(Of ObjectAttribute)
         Private listLinks As New List(Of AttributeItem)
-        Private vQVx9GPL0h As Boolean
+        Private hasDefinedName As Boolean
         Private listFilters As SortedBindingList(Of AttributeFilter)
         Private listSortGroupColumns As SortedBindingList(Of SortGroupColumn)
         Private dqwxgVakAj As Boolean = False
@@ -39,7 +39,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         ''' </summary>
         Public Sub New(ByVal t As Data.Table, Optional ByVal wb As IWorkbook = Nothing)
             InitializeComponent()
-            vQVx9GPL0h = t.DefinedName IsNot Nothing
+            hasDefinedName = t.DefinedName IsNot Nothing
             table = t
             elements = TryCast(table.Datasource, ElementCollection)
             ' wb is used only when the table has no defined name. Otherwise the workbook of the
@@ -94,7 +94,7 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
 
                 ' Only tables without a defined name get their chosen attributes reordered by the
                 ' first taxonomy element.
-                If Not vQVx9GPL0h Then
+                If Not hasDefinedName Then
                     listSortGroupAttributes = New SortedBindingList(Of ObjectAttribute)(listSortGroupAttributes.OrderBy(Function(oa) oa.ToString().Split("."c)(0)))
                 End If
                 Try
