@@ -397,6 +397,28 @@ Public Class WorkbookFileTests
     End Sub
 
     <Fact>
+    Public Sub WithAutoSaveOnClosingTheApplicationMenuSavesTheDocumentInPlace()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "tables-" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Dim application As Object = GetType(MainForm).Assembly.GetType("My.MyProject").GetProperty("Application", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+        Using form As MainForm = OpenMainForm()
+            Using Answer(Of Form)(Sub(d) ChooseFile(d, file))
+                Command(form, DevExpress.XtraSpreadsheet.Commands.SpreadsheetCommandId.FileSaveAs)
+            End Using
+            Sheet(form)("E1").Value = 7
+            application.SaveMySettingsOnExit = True
+            Try
+                Invoke(form, "appMenu_CloseUp", Member(Of Object)(form, "appMenu"), EventArgs.Empty)
+            Finally
+                application.SaveMySettingsOnExit = False
+            End Try
+        End Using
+        Dim saved As New Workbook()
+        saved.LoadDocument(file)
+        Assert.Equal(7.0, saved.Worksheets(0)("E1").Value.NumericValue)
+        System.IO.File.Delete(file)
+    End Sub
+
+    <Fact>
     Public Sub RecentFilesKeepTheNewestFirstAndThePinnedOnesAcrossRuns()
         Settings("RecentFileList") = ""
         Dim recent As New Utils.MRUArrayList(New Panel(), Nothing, Nothing)
