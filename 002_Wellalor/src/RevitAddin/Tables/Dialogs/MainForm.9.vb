@@ -204,10 +204,8 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
         End Sub
 
         Private Sub GetActiveCell(ByVal sender As Object, ByVal e As ItemClickEventArgs)
-            Dim workBook As IWorkbook = sscMain.Document
             Dim ws As Worksheet = sscMain.ActiveWorksheet
             Dim selectedCell As Range = ws.Selection
-            Dim activeRange As Range = sscMain.SelectedCell
             Dim selectedCellAddress As String = selectedCell.GetReferenceA1(ReferenceElement.IncludeSheetName)
             Trace.TraceInformation(selectedCellAddress)
             Dim c As Cell = selectedCell(0)
