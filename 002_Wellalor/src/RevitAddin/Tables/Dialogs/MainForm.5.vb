@@ -86,30 +86,18 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
                       pasteRowIndex = Utils.Helpers.NextVisibleRowIndex(pasteRowIndex, ws)
                     Next
                   ElseIf otherColumn.BoundAttribute IsNot Nothing AndAlso otherColumn.BoundAttribute.Source = AttributeSource.TypeElement Then
-                    ' The lookup is by the column's attribute name, so a column whose name matches
-                    ' no parameter on the picked type is passed over.
-                    Dim param As Parameter = dialog.SelectedElement.LookupParameter(otherColumn.BoundAttribute.Name)
-                    If param IsNot Nothing Then
-                      Dim paramValue As String = String.Empty
-                      ' String parameters are read raw. Other storage types use the display
-                      ' string, which includes units and formatting.
-                      If param.StorageType = StorageType.String Then
-                        paramValue = param.AsString()
-                      Else
-                        paramValue = param.AsValueString()
-                      End If
-                      ' An empty value never overwrites a cell, so existing content stays when the
-                      ' type lacks a value.
-                      If Not String.IsNullOrEmpty(paramValue) Then
-                        Dim columnIndex As Integer = otherColumn.GetColumnIndex()
-                        For Each cell As DevExpress.Spreadsheet.Cell In ws.Selection
-                          ' Only visible rows of the original selection are updated, matching the
-                          ' rows written above.
-                          If ws.Rows(cell.RowIndex).Visible Then
-                            ws(cell.RowIndex, columnIndex).SetValue(paramValue)
-                          End If
-                        Next
-                      End If
+                    Dim paramValue As String = GetTypeParameterValue(dialog.SelectedElement, otherColumn.BoundAttribute.Name)
+                    ' An empty value never overwrites a cell, so existing content stays when the
+                    ' type lacks a value.
+                    If Not String.IsNullOrEmpty(paramValue) Then
+                      Dim columnIndex As Integer = otherColumn.GetColumnIndex()
+                      For Each cell As DevExpress.Spreadsheet.Cell In ws.Selection
+                        ' Only visible rows of the original selection are updated, matching the
+                        ' rows written above.
+                        If ws.Rows(cell.RowIndex).Visible Then
+                          ws(cell.RowIndex, columnIndex).SetValue(paramValue)
+                        End If
+                      Next
                     End If
                   End If
                 Next
@@ -130,6 +118,11 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
       End Try
     End Sub
 
+    ''' <summary>
+    ''' The type's value of the parameter of the column's attribute name, empty where the type has
+    ''' no parameter of that name. String parameters are read raw; other storage types give the
+    ''' display string, which includes units and formatting.
+    ''' </summary>
     Private Function GetTypeParameterValue(elem As Element, name As String) As String
       Dim param As Parameter = elem.LookupParameter(name)
       If param Is Nothing Then Return String.Empty
