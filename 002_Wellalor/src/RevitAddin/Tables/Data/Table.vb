@@ -376,13 +376,12 @@ Partial Public Class Table
         Catch ex As Exception
             Throw New ApplicationException(Resources.E_RefreshTableFailed, ex)
         Finally
-            If updatecolumns IsNot Nothing Then
-                For Each col As TableColumn In Columns
-                    If column_visibilities.ContainsKey(col.ID) Then
-                        col.Visible = column_visibilities(col.ID)
-                    End If
-                Next
-            End If
+            ' Only columns of an updatecolumns refresh are in the dictionary, as far as it got.
+            For Each col As TableColumn In Columns
+                If column_visibilities.ContainsKey(col.ID) Then
+                    col.Visible = column_visibilities(col.ID)
+                End If
+            Next
 
             If splitsSet Then
                 RestoreSplits()
