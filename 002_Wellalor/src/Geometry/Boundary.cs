@@ -364,7 +364,7 @@ namespace Wellalor.Geometry
 
         public override void Translate(double dx, double dy)
         {
-            foreach (Polygon polygon in _polygons)
+            foreach (CurvePolygon polygon in _polygons)
             {
                 polygon.Translate(dx, dy);
             }
@@ -496,7 +496,7 @@ namespace Wellalor.Geometry
         public ICollection<Triangle> Triangulate()
         {
             List<Triangle> triangles = new List<Triangle>();
-            if (_polygons.Count == 1 & _polygons[0] is Triangle)
+            if (_polygons.Count == 1 && _polygons[0] is Triangle)
             {
                 return triangles;
             }
