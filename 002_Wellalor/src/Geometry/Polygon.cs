@@ -504,10 +504,10 @@ namespace Wellalor.Geometry
             PointXY n1 = segement.StartPoint.Subtract(pm).Normalize();
             PointXY n2 = n1.Rotate(90);
 
-            // Probes one unit off the midpoint along n2. A positive ContainsPoint result there
-            // flips the sign, so one sign of value moves every edge to the same side of the
-            // polygon.
-            if (this.ContainsPoint(pm.Add(n2.Multiply(1))) > 0)
+            // n2 points to the right of the segment. With the clockwise winding order the sign
+            // flips, so one sign of value moves every edge to the same side of the polygon,
+            // however narrow it is.
+            if (Geometry.WindingOrder == WindingOrder.Clockwise)
             {
                 offset = -offset;
             }
