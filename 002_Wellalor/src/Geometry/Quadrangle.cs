@@ -45,10 +45,11 @@ namespace Wellalor.Geometry
                 throw new Exception("Invalid Quadrangle");
             }
 
-            // True when both pairs of opposite sides are parallel.
+            // True when both pairs of opposite sides are parallel and the first corner is a right
+            // angle.
             if (type == QuadrangleType.Rechtangle)
             {
-                return this.Segments[0].IsParallel(this.Segments[2]) & this.Segments[1].IsParallel(this.Segments[3]);
+                return this.Segments[0].IsParallel(this.Segments[2]) & this.Segments[1].IsParallel(this.Segments[3]) & GeomUtil.AlmostEqual(Math.Abs(this.Segments[0].GetRotationAngle(this.Segments[1])), 90);
             }
             else if (type == QuadrangleType.Trapez)
             {
