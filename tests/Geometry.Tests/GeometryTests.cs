@@ -33,6 +33,9 @@ public class GeometryTests
     {
         Assert.Equal(12, L.GetArea());
         Assert.Equal(96, WithHole().GetArea());
+        // A parallelogram is no rectangle: its pieces keep its area of 6.
+        Assert.Equal(6, P(0, 0, 1, 2, 4, 2, 3, 0).Fractionalise().Sum(p => p.GetArea()), 6);
+        Assert.Empty(B().Triangulate());
     }
 
     [Fact]
@@ -41,6 +44,8 @@ public class GeometryTests
         Assert.Equal(144, WithHole().Offset(1).GetArea());
         Assert.Equal(48, WithHole().Offset(-1).GetArea());
         Assert.Equal(32, B(L).Offset(1).GetArea());
+        // Narrower than one unit: 4 x 0.5 grows to 4.2 x 0.7.
+        Assert.Equal(2.94, B(Sq(0, 0, 4, 0.5)).Offset(0.1).GetArea(), 6);
     }
 
     [Fact]
@@ -162,6 +167,8 @@ public class GeometryTests
         Assert.Equal(1, circle.ContainsPoint(new PointXY(5, 0)));
         Assert.Equal(new PointXY(4, 0), upper.StartPoint);
         Assert.Equal(new PointXY(6, 0), upper.EndPoint);
+        B(circle).Translate(1, 0);
+        Assert.Equal(new PointXY(6, 0), circle.Center);
 
         Polyline polyline = new Polyline(new List<PointXY> { new PointXY(0, 0), new PointXY(1, 1), new PointXY(2, 0) });
         polyline.Translate(1, 0);
