@@ -48,8 +48,8 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub MainForm_Load(sender As Object, e As EventArgs)
-        ' Any exception stops the rest of loading. A failed start-file load leaves presets, the
-        ' shortcut menu, formatting and the tooltip handler unset.
+        ' Any exception stops the rest of loading, except a failed start-file load: that is
+        ' shown and loading goes on with the document already there, so the presets are loaded.
         Try
             m_MRU = New MRUArrayList(pcAppMenuFileLabels, My.Resources.PinOff, My.Resources.PinOn)
             AddHandler m_MRU.LabelClicked, AddressOf MRUList_LabelClicked
@@ -90,7 +90,11 @@ Partial Public Class MainForm
                 Case StartFileMode.EmptyFile
                     sscMain.CreateNewDocument()
                 Case StartFileMode.DefaultFile
-                    sscMain.LoadDocument(My.Settings.GlobalSettings.DefaultStartFilePath, DevExpress.Spreadsheet.DocumentFormat.Xlsx)
+                    Try
+                        sscMain.LoadDocument(My.Settings.GlobalSettings.DefaultStartFilePath, DevExpress.Spreadsheet.DocumentFormat.Xlsx)
+                    Catch ex As Exception
+                        Utils.Helpers.HandleException(ex)
+                    End Try
             End Select
 
             If Not String.IsNullOrEmpty(My.Settings.GlobalSettings.TablePresetsXmlString) Then
