@@ -86,7 +86,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 									existingcolrange.MoveTo(newcolrange)
 									Worksheet.DeleteCells(
 										existingcolrange,
-										DeleteMode.ShiftCellsUp)
+										DeleteMode.ShiftCellsLeft)
 								End If
 
 								tblcol.ConnectDefinedName(column.DefinedName)
@@ -99,7 +99,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 										ri,
 										existingcolindex,
 										rcol)
-								Worksheet.DeleteCells(todeletecolrange, DeleteMode.ShiftCellsUp)
+								Worksheet.DeleteCells(todeletecolrange, DeleteMode.ShiftCellsLeft)
 								Worksheet.DefinedNames.Remove(column.DefinedName)
 							End If
 						Else
@@ -143,7 +143,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
 						Worksheet _
 							.Range _
 							.FromLTRB(i, ri, i, rcol),
-						DeleteMode.ShiftCellsUp)
+						DeleteMode.ShiftCellsLeft)
 
 					Worksheet.DefinedNames.Remove(tblcol.DefinedName)
 				Next
@@ -218,11 +218,12 @@ Namespace Wellalor.RevitAddin.Tables.Data
 					End Try
 				Next
 
+				' With no visible data-linked column, the visible span is the table's own span.
 				If ld.Count > 0 Then
 					mLeftColumnIndex = ld.Min()
-					mTopRowIndex = lt.Min()
+					mTopRowIndex = If(lt.Count > 0, lt.Min(), mLeftColumnIndex)
 					mRightColumnIndex = ld.Max()
-					mBottomRowIndex = lt.Max()
+					mBottomRowIndex = If(lt.Count > 0, lt.Max(), mRightColumnIndex)
 				End If
 			End If
 
