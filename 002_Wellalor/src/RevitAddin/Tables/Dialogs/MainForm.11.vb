@@ -61,8 +61,9 @@ Namespace Wellalor.RevitAddin.Tables.Dialogs
             ' Starts one row below the top of the range to skip the header row.
             For compRow As Integer = compRange.TopRowIndex + 1 To compRange.BottomRowIndex
                 Dim key As String = compSheet(compRow, compKeyColumn).Value.ToString()
-                ' Rows with an empty key cannot be matched and are skipped on both sides.
-                If String.IsNullOrEmpty(key) Then Continue For
+                ' Rows with an empty key cannot be matched and are skipped on both sides. A
+                ' repeated key keeps its first row, as on the active side.
+                If String.IsNullOrEmpty(key) OrElse compItems.ContainsKey(key) Then Continue For
                 Dim values As String = CompareFunctions.GetRowValues(compSheet, compRow, mappings, False)
                 compItems.Add(key, New ComparingItem With {.RowIndex = compRow, .CompareString = values})
             Next
