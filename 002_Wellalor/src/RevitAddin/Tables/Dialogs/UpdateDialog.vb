@@ -71,7 +71,9 @@ Public Class UpdateDialog
 
 
     Private Sub client_DownloadFileCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
-        wpDownload.AllowNext = True
+        ' A failed or cancelled download leaves Next off, so no partial file is started.
+        If e.Error IsNot Nothing Then lcDownloadStatus.Text = e.Error.Message
+        wpDownload.AllowNext = e.Error Is Nothing AndAlso Not e.Cancelled
 
     End Sub
 
