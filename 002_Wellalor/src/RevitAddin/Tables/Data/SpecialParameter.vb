@@ -630,6 +630,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
             End If
 
             Me.SetElementOverrideGraphicSetting(obj, ogs)
+            retValue = True
             Return retValue
         End Function
 
@@ -643,6 +644,7 @@ Namespace Wellalor.RevitAddin.Tables.Data
                 Dim drawingColor As Drawing.Color = CType(value, Drawing.Color)
                 Dim newOgs As OverrideGraphicSettings = ogs.SetCutForegroundPatternColor(New Autodesk.Revit.DB.Color(drawingColor.R, drawingColor.G, drawingColor.B))
                 Me.SetElementOverrideGraphicSetting(obj, newOgs)
+                retValue = True
             End If
 
             Return retValue
