@@ -80,7 +80,7 @@ Public Class TableColumn
 	Public Shadows Function Clone() As Object
 		Dim rv As TableColumn = Nothing
 		Dim retValue As TableColumn = New TableColumn
-		retValue.BoundAttribute = Me.BoundAttribute
+		retValue.BoundAttribute = CType(Me.BoundAttribute.Clone(), ObjectAttribute)
 		retValue.CalculationType = Me.CalculationType
 		retValue.CreateDate = Me.CreateDate
 		retValue.HeaderText = Me.HeaderText
@@ -96,8 +96,8 @@ Public Class TableColumn
 		retValue.Table = Me.Table
 		retValue.Visible = Me.Visible
 		rv = retValue
-		' BoundAttribute must not be Nothing here, or this throws. The attribute's Host is pointed
-		' at the clone.
+		' BoundAttribute must not be Nothing here, or this throws. The clone's own copy of the
+		' attribute has the clone as its Host.
 		rv.BoundAttribute.Host = rv
 
 		' Only visible columns that already have a defined name are connected to the sheet. Other
