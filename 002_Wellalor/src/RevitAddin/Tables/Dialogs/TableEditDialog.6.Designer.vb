@@ -82,6 +82,7 @@ Partial Class TableEditDialog
         Me.GridColumn5 = New DevExpress.XtraGrid.Columns.GridColumn()
         Me.LabelControl_Appearance_OddRowStyle = New DevExpress.XtraEditors.LabelControl()
         Me.GridLookUpEdit_Appearence_GroupHeaderStyle = New DevExpress.XtraEditors.GridLookUpEdit()
+        Me.GridLookUpEdit_GridView_Appearance_GroupHeaderStyle = New DevExpress.XtraGrid.Views.Grid.GridView()
         Me.GridColumn4 = New DevExpress.XtraGrid.Columns.GridColumn()
         Me.ceUseStyles = New DevExpress.XtraEditors.CheckEdit()
         Me.CheckEdit_AppearanceShowGridlines = New DevExpress.XtraEditors.CheckEdit()
@@ -128,6 +129,7 @@ Partial Class TableEditDialog
         CType(Me.GridLookUpEdit_GridView_Appearance_GroupBlankStyle, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.GridLookUpEdit_Appearence_GroupFooterStyle.Properties, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.GridLookUpEdit_Appearence_GroupHeaderStyle.Properties, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.GridLookUpEdit_GridView_Appearance_GroupHeaderStyle, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.ceUseStyles.Properties, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.CheckEdit_AppearanceShowGridlines.Properties, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.GroupControl_Diagram, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -777,9 +779,16 @@ Partial Class TableEditDialog
         Me.GridLookUpEdit_Appearence_GroupHeaderStyle.Name = "GridLookUpEdit_Appearence_GroupHeaderStyle"
         Me.GridLookUpEdit_Appearence_GroupHeaderStyle.Properties.AutoHeight = False
         Me.GridLookUpEdit_Appearence_GroupHeaderStyle.Properties.Buttons.AddRange(New DevExpress.XtraEditors.Controls.EditorButton() {New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo)})
-        Me.GridLookUpEdit_Appearence_GroupHeaderStyle.Properties.View = Me.GridLookUpEdit_GridView_Appearance_FooterStyle
+        Me.GridLookUpEdit_Appearence_GroupHeaderStyle.Properties.View = Me.GridLookUpEdit_GridView_Appearance_GroupHeaderStyle
         Me.GridLookUpEdit_Appearence_GroupHeaderStyle.Size = New System.Drawing.Size(203, 18)
         Me.GridLookUpEdit_Appearence_GroupHeaderStyle.TabIndex = 7
+        '
+        'GridLookUpEdit_GridView_Appearance_GroupHeaderStyle
+        '
+        Me.GridLookUpEdit_GridView_Appearance_GroupHeaderStyle.Columns.AddRange(New DevExpress.XtraGrid.Columns.GridColumn() {Me.GridColumn4})
+        Me.GridLookUpEdit_GridView_Appearance_GroupHeaderStyle.Name = "GridLookUpEdit_GridView_Appearance_GroupHeaderStyle"
+        Me.GridLookUpEdit_GridView_Appearance_GroupHeaderStyle.OptionsView.ShowColumnHeaders = False
+        Me.GridLookUpEdit_GridView_Appearance_GroupHeaderStyle.OptionsView.ShowGroupPanel = False
         '
         'GridColumn4
         '
@@ -915,6 +924,7 @@ Partial Class TableEditDialog
         CType(Me.GridLookUpEdit_GridView_Appearance_GroupBlankStyle, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.GridLookUpEdit_Appearence_GroupFooterStyle.Properties, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.GridLookUpEdit_Appearence_GroupHeaderStyle.Properties, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.GridLookUpEdit_GridView_Appearance_GroupHeaderStyle, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.ceUseStyles.Properties, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.CheckEdit_AppearanceShowGridlines.Properties, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.GroupControl_Diagram, System.ComponentModel.ISupportInitialize).EndInit()
