@@ -301,6 +301,14 @@ Public Class SheetToolsTests
             Assert.Equal(Color.LightSalmon.ToArgb(), main("A3").Fill.BackgroundColor.ToArgb())
             Assert.Equal(Color.LightSalmon.ToArgb(), other("A3").Fill.BackgroundColor.ToArgb())
             Assert.True(main("A1").Fill.BackgroundColor.IsEmpty)
+
+            ' a key that stands twice in the other table is compared by its first row
+            other(2, otherKey).SetValue(other(1, otherKey).Value)
+            Using Answer(Of Form)(Sub(d) d.Close(), shown)
+                Click(form, "bbiDCompareSimple")
+            End Using
+            Assert.Empty(shown)
+            Assert.Equal(Color.LightYellow.ToArgb(), other("A2").Fill.BackgroundColor.ToArgb())
         End Using
     End Sub
 
@@ -530,6 +538,25 @@ Public Class TablePresetTests
             stored.TablePresetsXmlString = Nothing
             form.Close()
         End Using
+        Assert.Equal(manager.ShortcutsToXMLString(), stored.TablePresetsXmlString)
+
+        ' also when the start file is gone: its error shows, and the presets still load and are kept
+        Dim mode As Wellalor.RevitAddin.Tables.Configuration.StartFileMode = stored.StartFileMode
+        stored.StartFileMode = Wellalor.RevitAddin.Tables.Configuration.StartFileMode.DefaultFile
+        stored.DefaultStartFilePath = Path.Combine(Path.GetTempPath(), "no such start file.xlsx")
+        Dim shown As New List(Of String)
+        Try
+            Using closing As IDisposable = Answer(Of Form)(Sub(d) d.Close(), shown), form As MainForm = OpenMainForm()
+                Assert.Equal(1, Member(Of ShortCutFramework.ShortcutManager)(form, "m_shortcutManager").Count())
+                stored.TablePresetsXmlString = Nothing
+                ' back before closing saves the settings, so that the next run starts as before
+                stored.StartFileMode = mode
+                form.Close()
+            End Using
+        Finally
+            stored.StartFileMode = mode
+        End Try
+        Assert.Contains(shown, Function(text) text.Contains("no such start file"))
         Assert.Equal(manager.ShortcutsToXMLString(), stored.TablePresetsXmlString)
     End Sub
 

@@ -80,6 +80,9 @@ Public Class TablesOnSheetTests
                 Document(form).GetElement(New ElementId(23)).get_Parameter(BuiltInParameter.ALL_MODEL_MARK).Set("changed")
                 t.Commit()
             End Using
+            ' also with every column of the table hidden in the sheet
+            Sheet(form).Columns(0).Visible = False
+            Sheet(form).Columns(1).Visible = False
 
             Assert.Empty(Click(form, "bbiRefreshCurrentSheet"))
 
@@ -134,8 +137,8 @@ Public Class TablesOnSheetTests
                                                             NewTableAnswer({}, {"Elem Level"})(f)
                                                         End Sub))
 
-            ' The columns it leaves are emptied, not removed. One key column stays, so the rows still write into their elements.
-            Assert.StartsWith("Mark|Elem Level|||UniqueId" & vbLf & "W1|Level 1|||", Cells(Sheet(form)))
+            ' The columns it leaves are removed, and the key column moves left beside the others, so the rows still write into their elements.
+            Assert.StartsWith("Mark|Elem Level|UniqueId" & vbLf & "W1|Level 1|", Cells(Sheet(form)))
             Sheet(form)(1, 0).SetValue("edited")
             Assert.Empty(Click(form, "bbiApplyChangesInCurrentSheet"))
             Assert.Equal("edited", Mark(Document(form), 22))
@@ -263,6 +266,8 @@ Public Class TablesOnSheetTests
                 Assert.False(storey.SetValue(level, Nothing))
                 Assert.Throws(Of Wellalor.RevitAddin.Tables.Exceptions.InvalidArgumentException)(Function() WallAttribute(doc, "Wall User Height").SetValue(wall, Nothing))
                 Assert.True(storey.SetValue(level, False))
+                ' a cut fill colour is an override of the element in the active view
+                Assert.True(SpecialParameter.Create(SpecialParameterType.Graphic_CutFillColor).SetValue(wall, System.Drawing.Color.Red))
                 t.Commit()
             End Using
 
@@ -270,6 +275,7 @@ Public Class TablesOnSheetTests
             Assert.Equal(6.1 / 0.3048, wall.get_Parameter(BuiltInParameter.WALL_USER_HEIGHT_PARAM).AsDouble(), 6)
             Assert.Equal(3, wall.CreatedPhaseId.IntegerValue)
             Assert.Equal(0, level.get_Parameter(BuiltInParameter.LEVEL_IS_BUILDING_STORY).AsInteger())
+            Assert.Equal(255, doc.ActiveView.GetElementOverrides(wall.Id).CutForegroundPatternColor.Red)
         End Using
     End Sub
 
