@@ -33,6 +33,8 @@ Friend Module MainFormDriver
         If Settings("GlobalSettings") Is Nothing Then Settings("GlobalSettings") = New Wellalor.RevitAddin.Tables.Configuration.GlobalSettings()
         ' Each test opens the form as on a first run: a layout that an earlier, failed run stored can make the form's load fail.
         Settings("LastGUILayout") = Nothing
+        ' Mono's file dialogs start in the Desktop folder, as on a user's machine; where it is missing they stop on a message box.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         Dim form As New MainForm(uiDoc)
         form.Show()
         System.Windows.Forms.Application.DoEvents()
